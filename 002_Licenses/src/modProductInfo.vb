@@ -1,0 +1,11 @@
+Module modProductInfo
+   Public ccProgramGroupName As String = "mileLio"
+   Public ccProgramName As String = "mileLio Enterprise edition"
+   Public ccProgramCompany As String = "Contoso"
+   Public ccEventLogName As String = "server"
+   ''' <summary>
+   ''' Must match the installed service name, which is stopped and restarted after licence
+   ''' changes.
+   ''' </summary>
+   Public ccServiceName As String = "mileLioServer"
+End Module
