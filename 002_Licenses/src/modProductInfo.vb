@@ -7,5 +7,5 @@ Module modProductInfo
    ''' Must match the installed service name, which is stopped and restarted after licence
    ''' changes.
    ''' </summary>
-   Public ccServiceName As String = "mileLioServer"
+   Public ccServiceName As String = "MileLio Server Service"
 End Module
