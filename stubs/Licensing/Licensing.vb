@@ -56,15 +56,14 @@ Public Class LicensingService
 
    ''' <summary>
    ''' The licensing dialog. There is no licence service behind it, so nothing is activated or
-   ''' deactivated and the three flags come back False.
+   ''' deactivated: both flags come back False and IsAbout is left as it is.
    ''' </summary>
    Public Sub ShowAbout(ByVal Left As Integer, ByVal Top As Integer, ByVal Width As Integer, ByVal Height As Integer,
                         ByVal Language As String, ByVal Caption As String, ByVal ProductTitle As String,
                         ByVal ImageLocation As String, ByRef IsAbout As Boolean, ByRef WasActivated As Boolean,
-                        ByRef WasDeactivated As Boolean, ByVal ShowAboutOnly As Boolean)
+                        ByRef WasDeactivated As Boolean, ByVal Options As Boolean)
       _activated = False
       _deactivated = False
-      IsAbout = ShowAboutOnly
       WasActivated = _activated
       WasDeactivated = _deactivated
    End Sub
