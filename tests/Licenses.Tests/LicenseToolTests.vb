@@ -10,7 +10,7 @@ Public Class LicenseToolTests
     ''' </summary>
     <Fact>
     Public Sub MissingDatabaseIsReportedAndToolCloses()
-        Dim expected = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\Contoso\mileLio Enterprise edition\database.mdb"
+        Dim expected = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ValneRio\mileLio Enterprise edition\database.mdb"
         Dim shown As String = Nothing
         Dim caption As String = Nothing
         Dim ticks = 0
