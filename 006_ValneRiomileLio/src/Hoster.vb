@@ -668,7 +668,7 @@ Public Class Hoster
         If Main IsNot Nothing AndAlso Main._playerAliveTimestamps IsNot Nothing Then
             If Main._playerAliveTimestamps.Contains(id) Then
                 'remove player from collection
-                Main._playerAliveTimestamps.Remove(id)
+                Main._playerAliveTimestamps.Remove(CStr(id))
             End If
             If Main.FlowLayoutPanel1 IsNot Nothing Then
                 Dim pts As PlayerThumbnail

@@ -6,26 +6,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    'Variables for windows dll
-    Private Declare Function SetSystemTime Lib "kernel32" _
-    (ByRef lpSystemTime As SYSTEMTIME) _
-    As Integer
-
-    Private Structure SYSTEMTIME
-
-        Dim wYear As UShort
-        Dim wMonth As UShort
-
-        Dim wDayOfWeek As UShort
-        Dim wDay As UShort
-
-        Dim wHour As UShort
-        Dim wMinute As UShort
-
-        Dim wSecond As UShort
-        Dim wMilliseconds As UShort
-
-    End Structure
 
     'Purpose to convert to network time
     Public Sub SetSystemTime(ByVal value As Date)

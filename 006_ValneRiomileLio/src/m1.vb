@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
 
-Public Module m1
+Public Module TimeSyncronise
 #Region "Declarations"
     <StructLayout(LayoutKind.Sequential)> _
     Private Structure SYSTEMTIME

@@ -1,0 +1,113 @@
+Imports System.Collections.Generic
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Reflection
+Imports System.Runtime.Remoting
+Imports System.Runtime.Remoting.Channels
+Imports System.Runtime.Remoting.Channels.Tcp
+Imports System.Runtime.Serialization.Formatters
+Imports System.Threading
+Imports ValneRio.mileLio
+
+Public Class SchedulerTests
+
+    ''' <summary>
+    ''' The connect job as the program runs it: frmMain reads the server from its config file, its
+    ''' timer connects to a Server published in this process on a free loopback port, registers,
+    ''' fills the side grid with the connection, and then refuses to load anything because the
+    ''' server has no licence here.
+    ''' </summary>
+    <Fact>
+    Public Sub ConnectsToServerThenRefusesWithoutLicence()
+        Dim port As Integer = FreePort()
+        Dim props As IDictionary = New Hashtable From {{"name", "test server"}, {"port", port}}
+        Dim serverSink As New BinaryServerFormatterSinkProvider With {.TypeFilterLevel = TypeFilterLevel.Full}
+        Dim channel As New TcpChannel(props, New BinaryClientFormatterSinkProvider, serverSink)
+        ChannelServices.RegisterChannel(channel, False)
+        RemotingConfiguration.RegisterWellKnownServiceType(GetType(ValneRio.MileLio.Server), "Connect", WellKnownObjectMode.Singleton)
+
+        ' frmMain's config file sits two folders above CurrentUserApplicationData; keep it in a
+        ' folder of this test.
+        Dim config As String = Path.Combine(Path.GetTempPath(), "scheduler-tests-" & Guid.NewGuid.ToString("N"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+        Dim file As String = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(FileIO.SpecialDirectories.CurrentUserApplicationData)), "mileLio Scheduler.xml")
+        IO.File.WriteAllText(file, "<configuration><appSettings>" &
+            "<add key=""ServerComputerName"" value=""127.0.0.1"" />" &
+            "<add key=""ServerPortNumber"" value=""" & port & """ />" &
+            "<add key=""ServerActiveConnection"" value=""0"" /></appSettings></configuration>")
+
+        Dim shown As String = Nothing
+        Dim form As New frmMain
+        Dim timer As New Windows.Forms.Timer With {.Interval = 100}
+        Dim ticks As Integer = 0
+        AddHandler timer.Tick,
+            Sub()
+                ticks += 1
+                For Each f As Form In Application.OpenForms
+                    If f.GetType().Name = "MessageBoxForm" AndAlso shown Is Nothing Then
+                        ' Mono's message box keeps its text in this field; it runs on the
+                        ' scheduler's timer thread, so it is closed on that thread.
+                        shown = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
+                        f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = DialogResult.OK))
+                    End If
+                Next
+                If (shown IsNot Nothing AndAlso ticks > 5 AndAlso OutputLines(form.OutputWindowApplication).Exists(Function(l) l.EndsWith("Application registered"))) OrElse ticks > 600 Then
+                    timer.Stop()
+                    form.Close()
+                End If
+            End Sub
+        Try
+            timer.Start()
+            Application.Run(form)
+        Finally
+            timer.Dispose()
+            ChannelServices.UnregisterChannel(channel)
+            Try
+                Directory.Delete(config, True)
+            Catch
+            End Try
+        End Try
+
+        Assert.Equal("No valid license available or license expired.", shown)
+        Dim lines = OutputLines(form.OutputWindowApplication)
+        Assert.Contains(lines, Function(l) l.EndsWith("Connecting to 127.0.0.1:" & port))
+        Assert.Contains(lines, Function(l) l.EndsWith("Application registered"))
+        Assert.DoesNotContain(lines, Function(l) l.EndsWith("Application ready for operations"))
+        Dim grid As ServerProperties = form.PropertyGrid1.SelectedObject
+        Assert.Equal("127.0.0.1", grid.ServerName)
+        Assert.Equal(0, form.tvPlayers.Nodes.Count)
+    End Sub
+
+    ''' <summary>Lines added from another thread reach the pane through the UI thread.</summary>
+    <Fact>
+    Public Sub OutputWindowAddFromAnotherThreadIsPassedToTheUiThread()
+        Using f As New Form, ow As New OutputWindow
+            f.Controls.Add(ow)
+            f.Show()
+            Dim t As New Thread(Sub() ow.Add("from the server"))
+            t.Start()
+            t.Join()
+            ' Add only queued the line; it is added when the UI thread handles its messages.
+            Assert.Empty(OutputLines(ow))
+            Dim until As Date = Now.AddSeconds(10)
+            While OutputLines(ow).Count = 0 AndAlso Now < until
+                Application.DoEvents()
+            End While
+            Assert.Single(OutputLines(ow))
+            Assert.EndsWith("  from the server", OutputLines(ow)(0))
+        End Using
+    End Sub
+
+    Private Shared Function OutputLines(ByVal ow As OutputWindow) As List(Of String)
+        Dim list As ListBox = ow.Controls.OfType(Of ListBox).First
+        Return list.Items.Cast(Of String).ToList
+    End Function
+
+    Private Shared Function FreePort() As Integer
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+    End Function
+End Class
