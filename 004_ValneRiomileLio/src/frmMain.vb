@@ -398,7 +398,7 @@ Public Class frmMain
                     StartToolStripMenuItem_Click(Nothing, Nothing)
                 Else
                     If Not (myViewer Is Nothing) Then
-                        If myViewer.Running() = False Then
+                        If myViewer.Running = False Then
                             myLogging.LogDebug("CheckStartScreenSaver a5 ")
                             StartToolStripMenuItem_Click(Nothing, Nothing)
                         End If

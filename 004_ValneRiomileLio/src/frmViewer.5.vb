@@ -253,8 +253,8 @@ Partial Public Class frmViewer
                         runtime.InteropServices.Marshal.ReleaseComObject(sw)
                     End If
 
-                    Dim s1 As String = TelevisionLayer.Playlist
-                    Dim s2 As String = TickerLayer.Playlist
+                    Dim s1 As clsLocalDatabase.Schedule = TelevisionLayer.Playlist
+                    Dim s2 As clsLocalDatabase.Schedule = TickerLayer.Playlist
 
                     myLogging.LogDebug("StartPowerPointSlideShow 12")
                     Application.DoEvents()

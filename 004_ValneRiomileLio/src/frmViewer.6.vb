@@ -105,7 +105,7 @@ Partial Public Class frmViewer
         If WithPowerPointViewer = False Then
             Dim useThread As Boolean = False
             If useThread = True Then
-                Dim startpowerpointthread As New Thread(AddressOf StartPowerPointThread)
+                Dim startpowerpointthread As New Thread(AddressOf Me.StartPowerPointThread)
                 startpowerpointthread.IsBackground = True
                 startpowerpointthread.SetApartmentState(System.Threading.ApartmentState.STA)
                 startpowerpointthread.Priority = ThreadPriority.Lowest
@@ -122,7 +122,6 @@ Partial Public Class frmViewer
         End If
     End Sub
 
-    Private Delegate Sub StartPowerPointDel()
     Public Sub StartPowerPointThread()
         Dim d As New StartPowerPointDel(AddressOf StartPowerPointDoit)
         startpowerpointdoitrunnning = True

@@ -251,8 +251,8 @@ Partial Public Class frmViewer
                 'doet niet meteen.
             End Try
 
-            Dim televisionPlaylistItem As clsLocalDatabase.PlaylistItemDetail = TelevisionLayer.Playlist
-            Dim tickerPlaylistItem As clsLocalDatabase.PlaylistItemDetail
+            Dim televisionPlaylistItem As clsLocalDatabase.Schedule = TelevisionLayer.Playlist
+            Dim tickerPlaylistItem As clsLocalDatabase.Schedule
 
 
             tickerPlaylistItem = TickerLayer.Playlist
@@ -260,11 +260,11 @@ Partial Public Class frmViewer
             Try
                 ' Reporting needs an active video playlist, a connected server and a viewer.
                 ' Failures are swallowed so the server never interrupts playback.
-                If CurrentPlaylist(Type.ptVideo) IsNot Nothing Then
+                If CurrentPlaylist(AssignmentType.Video) IsNot Nothing Then
                     If myServer.Connected Then
                         If myViewer IsNot Nothing Then
 
-                            myServer.UpdatePlaylistInfo(myServer._clientid, myPlayer.Player, CurrentPlaylist(Type.ptVideo).Name, sCurrentName, "", 0, sNextName, dtNextExpiration)
+                            myServer.UpdatePlaylistInfo(myServer._clientid, myPlayer.Player, CurrentPlaylist(AssignmentType.Video).Name, sCurrentName, "", 0, sNextName, dtNextExpiration)
                         End If
                     End If
                 End If
@@ -310,11 +310,11 @@ Partial Public Class frmViewer
             cthread.Start()
 
             Try
-                If CurrentPlaylist(Type.ptVideo) IsNot Nothing Then
+                If CurrentPlaylist(AssignmentType.Video) IsNot Nothing Then
                     If myServer.Connected Then
                         If myViewer IsNot Nothing Then
 
-                            myServer.UpdatePlaylistInfo(myServer._clientid, myPlayer.Player, CurrentPlaylist(Type.ptVideo).Name, sCurrentName, "", 0, sNextName, dtNextExpiration)
+                            myServer.UpdatePlaylistInfo(myServer._clientid, myPlayer.Player, CurrentPlaylist(AssignmentType.Video).Name, sCurrentName, "", 0, sNextName, dtNextExpiration)
                         End If
                     End If
                 End If
