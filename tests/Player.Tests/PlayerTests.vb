@@ -1,0 +1,168 @@
+Imports System.Runtime.Remoting
+Imports System.Runtime.Remoting.Channels
+Imports System.Runtime.Remoting.Channels.Tcp
+Imports System.Runtime.Serialization.Formatters
+Imports System.Threading
+Imports ValneRio.mileLio
+Imports ValneRio.MileLio.IServer
+
+''' <summary>
+''' A Server of 001 published as "Connect" on a free loopback port of this test process, with its
+''' data in a folder of its own, and the player kernel's globals kept in a config folder of the
+''' tests. The server holds this computer's player, in a group with a playlist assigned all day.
+''' </summary>
+Friend Module Site
+    Public ReadOnly Port As Integer
+    Public ReadOnly Instance As ValneRio.MileLio.Server
+
+    Sub New()
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath, "player-tests-" & Guid.NewGuid.ToString("N")))
+        Dim folder As String = Path.Combine(Path.GetTempPath, "player-tests-site-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "site.xml"), "<configuration><appSettings /></configuration>")
+        File.WriteAllText(Path.Combine(folder, "database.mdb"), "")
+        ModServer._EnvironmentVariable_ExecutingAssemblyLocation = folder
+
+        Dim provServer As New BinaryServerFormatterSinkProvider With {.TypeFilterLevel = TypeFilterLevel.Full}
+        Dim props As New Hashtable From {{"port", 0}, {"bindTo", "127.0.0.1"}, {"machineName", "127.0.0.1"}}
+        Dim chan As New TcpChannel(props, New BinaryClientFormatterSinkProvider, provServer)
+        ChannelServices.RegisterChannel(chan, False)
+        RemotingConfiguration.CustomErrorsMode = CustomErrorsModes.Off
+        Port = New Uri(CType(chan.ChannelData, ChannelDataStore).ChannelUris(0)).Port
+        Instance = New ValneRio.MileLio.Server
+        RemotingServices.Marshal(Instance, "Connect")
+
+        Dim id As Guid = SchedulerSession()
+        Instance.AddPlayer(id, New Player With {.Name = Environment.MachineName, .ProgramType = 0})
+        Instance.AddGroup(id, New Group With {.Name = "Lobby"})
+        Instance.SaveGroupPlayers(id, Find(Of Group)(Instance.Groups(id), "Lobby"), New Collection From {Environment.MachineName})
+        Instance.AddPlaylist(id, New Playlist With {.Name = "Welcome", .Type = PlaylistType.Video})
+        Dim welcome As Playlist = Find(Of Playlist)(Instance.Playlists(id), "Welcome")
+        Instance.SavePlaylistItems(id, welcome, New Collection From {New PlaylistItem With {.PlaylistID = CDbl(welcome.DBID), .Sequence = 1, .FileName = "/tmp/welcome.jpg"}})
+        Instance.AddTicker(id, New Ticker With {.Name = "News", .Text = "Hello"})
+        Instance.AddAssignment(id, New Assignment With {.Group = "Lobby", .Playlist = "Welcome", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P2,
+            .DateFrom = Today.AddDays(-1), .DateTo = Today.AddDays(1), .TimeFrom = TimeSpan.Zero, .TimeTo = New TimeSpan(23, 59, 0),
+            .Mondays = True, .Tuesdays = True, .Wednesdays = True, .Thursdays = True, .Fridays = True, .Saturdays = True, .Sundays = True})
+    End Sub
+
+    ''' <summary>A session as the scheduler opens one, for changing the server's data.</summary>
+    Public Function SchedulerSession() As Guid
+        Return Instance.Connect("*", "scheduler", False, Nothing, "", New Hashtable)
+    End Function
+
+    Public Function Find(Of T)(ByVal c As Collection, ByVal name As String) As T
+        For Each o As Object In c
+            If o.Name = name Then Return o
+        Next
+        Return Nothing
+    End Function
+
+    Public Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Double = 15) As Boolean
+        Dim until As Date = Now.AddSeconds(seconds)
+        Do Until condition() OrElse Now > until
+            Thread.Sleep(50)
+        Loop
+        Return condition()
+    End Function
+
+    ''' <summary>Points the kernel's connection at the test server, as frmMain does from the config file.</summary>
+    Public Sub Configure(ByVal active As Boolean)
+        myServer.ServerComputerName = "127.0.0.1"
+        myServer.ServerPortNumber = Port
+        myServer.ServerAuthenticationString = ""
+        myServer.ServerActiveConnection = active
+    End Sub
+End Module
+
+Public Class PlayerTests
+
+    ''' <summary>
+    ''' The connect-and-load job: the kernel's connection connects, finds the player record named
+    ''' after this computer, loads groups, memberships, playlists, items, tickers and assignments
+    ''' into the local database, and works out the playlist that plays now through the group.
+    ''' </summary>
+    <Fact>
+    Public Sub ConnectsAndLoadsItsSchedule()
+        Configure(True)
+        Try
+            myServer.Start()
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            Assert.Equal(Environment.MachineName, myPlayer.Player.Name)
+            Assert.Equal(1, myLocalDatabase.Groups.Count)
+            Assert.Equal(Environment.MachineName, CType(myLocalDatabase.GroupPlayers(1), GroupPlayer).Player)
+            Assert.Equal(1, myLocalDatabase.PlaylistItems.Count)
+            Assert.Equal("News", CType(myLocalDatabase.Tickers(1), Ticker).Name)
+            Assert.Equal(1, myLocalDatabase.Assignments.Count)
+            Assert.Equal("Welcome", myLocalDatabase.CurrentPlaylist(AssignmentType.Video).Name)
+        Finally
+            myServer.Stop()
+        End Try
+        Assert.False(myServer.Connected)
+    End Sub
+
+    ''' <summary>
+    ''' In passive mode the server cannot call the player: the connection's heartbeat fetches the
+    ''' queued changes and hands them to the Hoster, which applies them to the local database.
+    ''' </summary>
+    <Fact>
+    Public Sub PassivePlayerFetchesServerChanges()
+        Configure(False)
+        Try
+            myServer.Start()
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            Instance.AddPlaylist(SchedulerSession(), New Playlist With {.Name = "Evening", .Type = PlaylistType.Video})
+            Assert.True(WaitFor(Function() Find(Of Playlist)(myLocalDatabase.Playlists, "Evening") IsNot Nothing), "change not fetched")
+        Finally
+            myServer.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A computer the server has no player record for is not connected: it keeps trying, and its
+    ''' session is not left open on the server.
+    ''' </summary>
+    <Fact>
+    Public Sub UnknownPlayerStaysDisconnected()
+        Configure(True)
+        Dim name As String = myPlayer.PlayerName
+        myPlayer.PlayerName = "NOSUCHPLAYER"
+        Try
+            myServer.Start()
+            Thread.Sleep(1500)
+            Assert.False(myServer.Connected)
+            Assert.Null(_server)
+        Finally
+            myServer.Stop()
+            myPlayer.PlayerName = name
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The settings dialog's test connection answers from the server: it passes with the player
+    ''' authentication string the server holds, fails with another one, and fails with the error
+    ''' kept when no server listens on the port.
+    ''' </summary>
+    <Fact>
+    Public Sub SettingsDialogTestsTheConnection()
+        Dim id As Guid = SchedulerSession()
+        Instance.SaveSetting(id, "Authentication string player", "secret")
+        Try
+            ' server.exe has a frmSettings of the same name: the kernel's is taken from its assembly.
+            Using f As Object = Activator.CreateInstance(GetType(frmMain).Assembly.GetType("ValneRio.mileLio.frmSettings"))
+                f.ServerComputerName = "127.0.0.1"
+                f.ServerPortNumber = Port
+                f.ServerAuthenticationString = "secret"
+                Assert.True(f.ConnectionSuccess())
+                f.ServerAuthenticationString = "guess"
+                Assert.False(f.ConnectionSuccess())
+                Assert.Equal("", f.LastError)
+                f.ServerPortNumber = 1
+                Assert.False(f.ConnectionSuccess())
+                Assert.NotEqual("", f.LastError)
+            End Using
+        Finally
+            Instance.SaveSetting(id, "Authentication string player", "")
+        End Try
+    End Sub
+
+End Class
