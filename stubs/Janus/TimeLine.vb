@@ -181,9 +181,19 @@ Namespace Janus.Windows.TimeLine
                 Return ValueOf(_owner.TextMember)
             End Get
         End Property
-        Public ReadOnly Property ToolTipText As String
+        Private _toolTipText As String
+        ''' <summary>The tip shown over the item: the ToolTipMember column unless set here.</summary>
+        Public Property ToolTipText As String
             Get
-                Return ValueOf(_owner.ToolTipMember)
+                Return If(_toolTipText, ValueOf(_owner.ToolTipMember))
+            End Get
+            Set(value As String)
+                _toolTipText = value
+            End Set
+        End Property
+        Friend ReadOnly Property IsLive As Boolean
+            Get
+                Return _row.Row.RowState <> DataRowState.Detached AndAlso _row.Row.RowState <> DataRowState.Deleted
             End Get
         End Property
         Public Property Selected As Boolean
@@ -223,7 +233,7 @@ Namespace Janus.Windows.TimeLine
         ''' <summary>Removes every item by deleting its row from the DataSource.</summary>
         Public Sub Clear()
             For Each i In _owner.CurrentItems().ToArray()
-                i.DataRow.Delete()
+                If i.IsLive Then i.DataRow.Delete()
             Next
         End Sub
         ''' <summary>Enumerates a snapshot, so rows may be deleted while going through it.</summary>
@@ -785,6 +795,7 @@ Namespace Janus.Windows.TimeLine
                 FirstDate = FromUnits(Units(_first) + If(e.KeyCode = Keys.Left, -1, 1))
             ElseIf e.KeyCode = Keys.Delete AndAlso AllowEdit Then
                 For Each it In SelectedItems.List.ToArray()
+                    If Not it.IsLive Then Continue For
                     it.DataRow.Delete()
                     RaiseEvent ItemRemoved(Me, New ItemEventArgs(it))
                 Next
