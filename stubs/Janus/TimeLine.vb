@@ -663,7 +663,9 @@ Namespace Janus.Windows.TimeLine
                 Using p As New Pen(If(sel, SystemColors.Highlight, Color.DimGray), If(sel, 3, 1))
                     g.DrawRectangle(p, r)
                 End Using
-                TextRenderer.DrawText(g, it.Text, Font, r, Color.Black, TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.SingleLine)
+                ' The text starts at the left edge when the bar began before it.
+                Dim tr = Rectangle.FromLTRB(Math.Max(r.Left, 0) + 2, r.Top, r.Right, r.Bottom)
+                TextRenderer.DrawText(g, it.Text, Font, tr, Color.Black, TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or TextFormatFlags.SingleLine)
             Next
             If HighlightCurrentTime Then
                 Dim nx = X(Now)

@@ -146,7 +146,7 @@ Namespace Janus.Windows.UI.Dock
         End Sub
     End Class
 
-    ''' <summary>Docks its panels in ContainerControl as the recorded panel info says.</summary>
+    ''' <summary>Docks its panels (children of ContainerControl) as the recorded panel info says.</summary>
     Public Class UIPanelManager
         Inherits Component
         Implements ISupportInitialize
@@ -195,7 +195,6 @@ Namespace Janus.Windows.UI.Dock
                     If d.Item1 = PanelDockStyle.Left OrElse d.Item1 = PanelDockStyle.Right Then p.Width = d.Item2.Width
                     If d.Item1 = PanelDockStyle.Top OrElse d.Item1 = PanelDockStyle.Bottom Then p.Height = d.Item2.Height
                     p.Visible = d.Item3
-                    If ContainerControl IsNot Nothing AndAlso p.Parent Is Nothing Then ContainerControl.Controls.Add(p)
                 End If
             Next
         End Sub
