@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Drawing
 
 ''' <summary>
