@@ -27,7 +27,8 @@ Public Class clsServerConnection
     Public ServerActiveConnection As Boolean = True
 
     ''' <summary>
-    ''' The session id the server gave at Connect; the first argument of every server call.
+    ''' The session id the server gave at Connect (a Guid as text); the first argument of every
+    ''' server call.
     ''' </summary>
     Public _clientid As Object
 
@@ -136,7 +137,8 @@ Public Class clsServerConnection
 
         Dim srv As Server = CType(Activator.GetObject(GetType(Server), "tcp://" & ServerComputerName & ":" & ServerPortNumber & "/Connect"), Server)
         _client = New Hoster
-        _clientid = srv.Connect("*", myPlayer.PlayerName, ServerActiveConnection, _client, ServerAuthenticationString, New Hashtable)
+        ' Kept as text: the viewer also hands it to the log as a String.
+        _clientid = srv.Connect("*", myPlayer.PlayerName, ServerActiveConnection, _client, ServerAuthenticationString, New Hashtable).ToString
         Dim player As Server.Player = Nothing
         _server = srv
         Try

@@ -163,6 +163,10 @@ Public Class frmMain
             If My.Computer.Name.ToLower <> "devstation" Then
                 'let's look for the current process
                 currentp = Process.GetCurrentProcess
+                ' Under a runtime host such as Mono every managed program's main module is the
+                ' runtime itself, so the file name cannot tell copies of this program from other
+                ' programs: then nothing is killed.
+                If Not String.Equals(currentp.MainModule.FileName, System.Reflection.Assembly.GetEntryAssembly.Location, StringComparison.OrdinalIgnoreCase) Then Exit Sub
                 plist = Process.GetProcesses()
                 For ipos = 0 To plist.Length - 1
                     otherp = plist(ipos)
