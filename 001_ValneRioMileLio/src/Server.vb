@@ -560,10 +560,11 @@ Public NotInheritable Class Server
     Public Overrides Sub SaveGroupPlayers(ByVal clientId As Object, ByVal group As Group, ByVal playerNames As Collection)
         Touch(clientId)
         SyncLock _lock
-            Dim existing As List(Of DataRow) = Find("GroupPlayer", "Group", NameByID(GetType(Group), group.DBID))
+            Dim sGroup As String = NameByID(GetType(Group), group.DBID)
+            Dim existing As List(Of DataRow) = Find("GroupPlayer", "Group", sGroup)
             Dim list As New Collection
             For Each name As String In playerNames
-                Dim gp As New GroupPlayer With {.Group = group.Name, .Player = name}
+                Dim gp As New GroupPlayer With {.Group = sGroup, .Player = name}
                 For Each r As DataRow In existing
                     If String.Compare(r("Player") & "", name, True) = 0 Then gp.DBID = r("DBID").ToString
                 Next

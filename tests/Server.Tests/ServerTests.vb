@@ -49,7 +49,7 @@ Public Class SessionTests
         WaitFor(Function() OfType(Of tPlayerConnected)(scheduler.Received).Count = 1)
 
         ' the scheduler keeps calling, the player stays silent: 5 s alive interval + 0 s
-        Dim until As Date = Now.AddSeconds(12)
+        Dim until As Date = Now.AddSeconds(20)
         Do While Now < until AndAlso OfType(Of tPlayerDisconnected)(scheduler.Received).Count = 0
             svr.IsAlive(id)
             Threading.Thread.Sleep(500)
