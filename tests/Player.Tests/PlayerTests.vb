@@ -79,14 +79,23 @@ Public Class PlayerTests
     ''' <summary>
     ''' The connect-and-load job: the kernel's connection connects, finds the player record named
     ''' after this computer, loads groups, memberships, playlists, items, tickers and assignments
-    ''' into the local database, and works out the playlist that plays now through the group.
+    ''' into the local database, works out the playlist that plays now through the group, and logs
+    ''' that it is connected, which reaches the schedulers through the server.
     ''' </summary>
     <Fact>
     Public Sub ConnectsAndLoadsItsSchedule()
         Configure(True)
+        Dim watcher As Guid = SchedulerSession()
+        Dim logged As String = ""
         Try
             myServer.Start()
             Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            Assert.True(WaitFor(Function()
+                                    For Each n As Object In Instance.GetNotifications(watcher)
+                                        If TypeOf n Is ValneRio.MileLio.Notifications.tLogPlayerMessage Then logged &= n.Message & vbLf
+                                    Next
+                                    Return logged.Contains("Connected to server 127.0.0.1:" & Port & " as player " & Environment.MachineName)
+                                End Function), "connection not logged to the server")
             Assert.Equal(Environment.MachineName, myPlayer.Player.Name)
             Assert.Equal(1, myLocalDatabase.Groups.Count)
             Assert.Equal(Environment.MachineName, CType(myLocalDatabase.GroupPlayers(1), GroupPlayer).Player)
