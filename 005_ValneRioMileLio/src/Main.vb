@@ -113,7 +113,7 @@ Module Main
                             modProductInfo.ccEventLogName)
 
             sFileName = System.Reflection.Assembly.GetExecutingAssembly().Location
-            sFileName = System.IO.Path.GetDirectoryName(sFileName) + "\PlayerKernel.EXE"
+            sFileName = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(sFileName), "PlayerKernel.EXE")
             If File.Exists(sFileName) Then
                 'Start new process.
                 If sArgs.Length = 0 Then
