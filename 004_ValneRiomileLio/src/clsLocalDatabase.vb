@@ -19,6 +19,7 @@ Public Class clsLocalDatabase
     Dim _NextPlaylist(5) As Schedule
     Dim _CurrentFileName As String
     Dim _CurrentSequence As Double
+    Dim _PlaylistInfoSent As String = ""
 
     Sub New()
         Call LoadLocalDb()
@@ -687,7 +688,7 @@ Public Class clsLocalDatabase
 
             Try
                 'setup folder
-                arbitraryFolder = myIO.TempFolder & "\" & ccProgramCompany & "\" & playlistid
+                arbitraryFolder = IO.Path.Combine(myIO.TempFolder, ccProgramCompany, CStr(playlistid))
                 If IO.Directory.Exists(arbitraryFolder) = False Then
                     IO.Directory.CreateDirectory(arbitraryFolder)
                 End If
@@ -704,7 +705,8 @@ Public Class clsLocalDatabase
                         [extension] = ".ppt"
                 End Select
 
-                filename = arbitraryFolder + "\" + arbitraryName + [extension]
+                ' Built with the system's separator: the image control opens the file by this name as it is.
+                filename = IO.Path.Combine(arbitraryFolder, arbitraryName + [extension])
                 Return filename
             Catch ex As Exception
 
@@ -1501,6 +1503,14 @@ NextRecord:
 
         CurrentPlaylist(type) = GetCurrentPlaylist(type)
         NextPlaylist(type) = GetNextPlaylist(type)
+        ' The server is told the viewer's current and next playlist when they change.
+        If type = Server.AssignmentType.Playlist And Not myViewer Is Nothing Then
+            Dim info As String = If(CurrentPlaylist(type) Is Nothing, "", CurrentPlaylist(type).Name) & vbLf & If(NextPlaylist(type) Is Nothing, "", NextPlaylist(type).Name & " " & NextPlaylist(type).TimeFrom)
+            If info <> _PlaylistInfoSent Then
+                _PlaylistInfoSent = info
+                UpdateServerPlaylistInfo()
+            End If
+        End If
 
     End Sub
 
