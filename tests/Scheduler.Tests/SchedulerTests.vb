@@ -38,22 +38,41 @@ Public Class SchedulerTests
             "<add key=""ServerActiveConnection"" value=""0"" /></appSettings></configuration>")
 
         Dim shown As String = Nothing
+        Dim lines As New List(Of String)
         Dim form As New frmMain
         Dim timer As New Windows.Forms.Timer With {.Interval = 100}
         Dim ticks As Integer = 0
+        Dim grid As ServerProperties = Nothing
+        Dim players As Integer = -1
         AddHandler timer.Tick,
             Sub()
                 ticks += 1
-                For Each f As Form In Application.OpenForms
-                    If f.GetType().Name = "MessageBoxForm" AndAlso shown Is Nothing Then
-                        ' Mono's message box keeps its text in this field; it runs on the
-                        ' scheduler's timer thread, so it is closed on that thread.
-                        shown = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
-                        f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = DialogResult.OK))
+                Dim boxOpen As Boolean = False
+                Dim forms As Form()
+                Try
+                    ' The box opens and closes on another thread, which may change the list meanwhile.
+                    forms = Application.OpenForms.Cast(Of Form).ToArray
+                Catch ex As InvalidOperationException
+                    Return
+                End Try
+                For Each f As Form In forms
+                    If f.GetType().Name = "MessageBoxForm" Then
+                        boxOpen = True
+                        If shown Is Nothing Then
+                            ' Mono's message box keeps its text in this field; it runs on the
+                            ' scheduler's timer thread, so it is closed on that thread.
+                            shown = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
+                            f.BeginInvoke(New MethodInvoker(Sub() f.DialogResult = DialogResult.OK))
+                        End If
                     End If
                 Next
-                If (shown IsNot Nothing AndAlso ticks > 5 AndAlso OutputLines(form.OutputWindowApplication).Exists(Function(l) l.EndsWith("Application registered"))) OrElse ticks > 600 Then
-                    timer.Stop()
+                If grid Is Nothing Then lines = OutputLines(form.OutputWindowApplication)
+                ' Once the box has gone the form is closed; Close is repeated until it takes.
+                If (shown IsNot Nothing AndAlso Not boxOpen AndAlso lines.Exists(Function(l) l.EndsWith("Application registered"))) OrElse ticks > 600 Then
+                    If grid Is Nothing Then
+                        grid = form.PropertyGrid1.SelectedObject
+                        players = form.tvPlayers.Nodes.Count
+                    End If
                     form.Close()
                 End If
             End Sub
@@ -70,13 +89,12 @@ Public Class SchedulerTests
         End Try
 
         Assert.Equal("No valid license available or license expired.", shown)
-        Dim lines = OutputLines(form.OutputWindowApplication)
         Assert.Contains(lines, Function(l) l.EndsWith("Connecting to 127.0.0.1:" & port))
         Assert.Contains(lines, Function(l) l.EndsWith("Application registered"))
         Assert.DoesNotContain(lines, Function(l) l.EndsWith("Application ready for operations"))
-        Dim grid As ServerProperties = form.PropertyGrid1.SelectedObject
+        Assert.True(grid.Connected)
         Assert.Equal("127.0.0.1", grid.ServerName)
-        Assert.Equal(0, form.tvPlayers.Nodes.Count)
+        Assert.Equal(0, players)
     End Sub
 
     ''' <summary>Lines added from another thread reach the pane through the UI thread.</summary>
