@@ -411,14 +411,19 @@ Public Class clsLocalDatabase
         Public Sub AddItem(ByVal ID As String, ByVal Priority As Double, ByVal TimeFrom As Date, ByVal TimeTo As Date)
             ' Only the window from 75 minutes before now to 15 minutes after now is kept. For
             ' example, at 12:00 an item running 08:00 to 18:00 is stored as 10:45 to 12:15.
-            If TimeFrom < Now.AddMinutes(-75) Then
-                TimeFrom = Now.AddMinutes(-75)
+            ' Now is taken at the whole minute, so clamped items fall on the same minute slots as
+            ' each other and as items starting on the minute (with the seconds of Now, two
+            ' overlapping items took turns every few seconds, and the winner's end came at once).
+            Dim NowMinute As Date = Now
+            NowMinute = NowMinute.AddTicks(-(NowMinute.Ticks Mod TimeSpan.TicksPerMinute))
+            If TimeFrom < NowMinute.AddMinutes(-75) Then
+                TimeFrom = NowMinute.AddMinutes(-75)
             End If
-            If TimeTo > Now.AddMinutes(15) Then
-                TimeTo = Now.AddMinutes(15)
+            If TimeTo > NowMinute.AddMinutes(15) Then
+                TimeTo = NowMinute.AddMinutes(15)
             End If
             ' Slots are matched by exact Date key, so two items share a slot only when their
-            ' starts differ by whole minutes. A clamped start keeps the seconds of Now.
+            ' starts differ by whole minutes.
             Dim t As Date = TimeFrom
             Do While t <= TimeTo
                 If sl.Contains(t) Then

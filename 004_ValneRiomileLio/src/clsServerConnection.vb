@@ -175,14 +175,15 @@ Public Class clsServerConnection
 
     ''' <summary>
     ''' Replaces the local collections with the server's. Hoster only applies changes to them, so
-    ''' they must be complete. Text messages have no read method; they come by notification only.
+    ''' they must be complete, keyed by DBID as Hoster finds them. Text messages have no read method;
+    ''' they come by notification only.
     ''' </summary>
     Private Sub LoadData(ByVal srv As Server)
         myLocalDatabase.Groups = srv.Groups(_clientid)
         Dim groupplayers As New Collection
         For Each g As Server.Group In myLocalDatabase.Groups
             For Each gp As Server.GroupPlayer In srv.GroupPlayers(_clientid, CDbl(g.DBID))
-                groupplayers.Add(gp)
+                groupplayers.Add(gp, gp.DBID)
             Next
         Next
         myLocalDatabase.GroupPlayers = groupplayers
@@ -190,7 +191,7 @@ Public Class clsServerConnection
         Dim items As New Collection
         For Each pl As Server.Playlist In myLocalDatabase.Playlists
             For Each pi As Server.PlaylistItem In srv.PlaylistItems(_clientid, CDbl(pl.DBID), False)
-                items.Add(pi)
+                items.Add(pi, pi.DBID)
             Next
         Next
         myLocalDatabase.PlaylistItems = items

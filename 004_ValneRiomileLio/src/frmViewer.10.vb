@@ -58,6 +58,23 @@ Partial Public Class frmViewer
     End Sub
 
     ''' <summary>
+    ''' Closes the viewer when set, as for any modal form; from another thread (the commands, the
+    ''' tray) it is set on the viewer's own thread, as closing a form from elsewhere hangs under Mono.
+    ''' </summary>
+    Public Shadows Property DialogResult() As DialogResult
+        Get
+            Return MyBase.DialogResult
+        End Get
+        Set(ByVal value As DialogResult)
+            If InvokeRequired Then
+                Invoke(New MethodInvoker(Sub() MyBase.DialogResult = value))
+            Else
+                MyBase.DialogResult = value
+            End If
+        End Set
+    End Property
+
+    ''' <summary>
     ''' Puts the mouse pointer in the bottom right corner of the viewer, out of the content, and
     ''' remembers where it is, so screen saver mode only ends on a move made by someone else.
     ''' </summary>

@@ -373,14 +373,15 @@ Partial Public Class frmViewer
 
 
         'close powerpoint TV, ticker and MMS if running here
+        ' (forms are hidden on their own thread: from another one that hangs under Mono)
         If Not _pptv Is Nothing Then
-            _pptv.Stop()
+            _pptv.Invoke(New frmTV.StopDel(AddressOf _pptv.Stop))
         End If
         If Not _ppTicker Is Nothing Then
             _ppTicker.Stop()
         End If
         If Not _ppmms Is Nothing Then
-            _ppmms.Stop()
+            _ppmms.Invoke(New StopDel(AddressOf _ppmms.Stop))
         End If
 
         'UI have this functions within stop
@@ -403,12 +404,12 @@ Partial Public Class frmViewer
         AudioStop()
 
         If _ppmms IsNot Nothing Then
-            _ppmms.Stop()
+            _ppmms.Invoke(New StopDel(AddressOf _ppmms.Stop))
         End If
 
         Running = False
 
-        Me.Visible = False
+        Invoke(New MethodInvoker(Sub() Me.Visible = False))
 
         ResetCursor()
 

@@ -257,7 +257,8 @@ Partial Public Class frmViewer
 
                 myLogging.LogDebug("StopPlaylist 16")
                 If Not _pptv Is Nothing Then
-                    _pptv.Stop()
+                    ' On the forms' own thread, as they are started (hiding a form from another thread hangs under Mono).
+                    _pptv.Invoke(New frmTV.StopDel(AddressOf _pptv.Stop))
                 End If
                 myLogging.LogDebug("StopPlaylist 17")
                 If ClearPlaylistInfo Then
@@ -270,7 +271,7 @@ Partial Public Class frmViewer
 
                 myLogging.LogDebug("StopPlaylist 16")
                 If Not _ppmms Is Nothing Then
-                    _ppmms.Stop()
+                    _ppmms.Invoke(New StopDel(AddressOf _ppmms.Stop))
                 End If
                 myLogging.LogDebug("StopPlaylist 17")
                 If ClearPlaylistInfo Then

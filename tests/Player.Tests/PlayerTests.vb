@@ -1,3 +1,4 @@
+Imports System.Drawing
 Imports System.Runtime.Remoting
 Imports System.Runtime.Remoting.Channels
 Imports System.Runtime.Remoting.Channels.Tcp
@@ -32,18 +33,47 @@ Friend Module Site
         Instance = New ValneRio.MileLio.Server
         RemotingServices.Marshal(Instance, "Connect")
 
+        ' Three plain images the player fetches and shows in turn.
+        Media = Path.Combine(folder, "media")
+        Directory.CreateDirectory(Media)
+        For Each c As Color In {Color.Red, Color.Lime, Color.Blue}
+            Using bmp As New Bitmap(64, 48)
+                Using g As Graphics = Graphics.FromImage(bmp)
+                    g.Clear(c)
+                End Using
+                bmp.Save(Path.Combine(Media, c.Name & ".png"), Imaging.ImageFormat.Png)
+            End Using
+        Next
+        TempFolder = Path.Combine(folder, "temp")
+
         Dim id As Guid = SchedulerSession()
-        Instance.AddPlayer(id, New Player With {.Name = Environment.MachineName, .ProgramType = 0})
+        Instance.AddPlayer(id, New Player With {.Name = Environment.MachineName, .ProgramType = 0, .LogUsage = True, .TempFolder = TempFolder})
         Instance.AddGroup(id, New Group With {.Name = "Lobby"})
         Instance.SaveGroupPlayers(id, Find(Of Group)(Instance.Groups(id), "Lobby"), New Collection From {Environment.MachineName})
-        Instance.AddPlaylist(id, New Playlist With {.Name = "Welcome", .Type = PlaylistType.Video})
-        Dim welcome As Playlist = Find(Of Playlist)(Instance.Playlists(id), "Welcome")
-        Instance.SavePlaylistItems(id, welcome, New Collection From {New PlaylistItem With {.PlaylistID = CDbl(welcome.DBID), .Sequence = 1, .FileName = "/tmp/welcome.jpg"}})
-        Instance.AddTicker(id, New Ticker With {.Name = "News", .Text = "Hello"})
-        Instance.AddAssignment(id, New Assignment With {.Group = "Lobby", .Playlist = "Welcome", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P2,
-            .DateFrom = Today.AddDays(-1), .DateTo = Today.AddDays(1), .TimeFrom = TimeSpan.Zero, .TimeTo = New TimeSpan(23, 59, 0),
-            .Mondays = True, .Tuesdays = True, .Wednesdays = True, .Thursdays = True, .Fridays = True, .Saturdays = True, .Sundays = True})
+        AddImages(id, "Welcome", "Red", "Lime")
+        Instance.AddTicker(id, New Ticker With {.Name = "News", .Text = "Hello ={VAR NOW yyyy}="})
+        Instance.AddAssignment(id, AllDay(New Assignment With {.Group = "Lobby", .Playlist = "Welcome", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P2}))
     End Sub
+
+    Public ReadOnly Media As String
+    Public ReadOnly TempFolder As String
+
+    ''' <summary>A video playlist of the named test images, copied to the player, each shown one second.</summary>
+    Public Sub AddImages(ByVal id As Guid, ByVal name As String, ByVal ParamArray colors() As String)
+        If Find(Of Playlist)(Instance.Playlists(id), name) Is Nothing Then Instance.AddPlaylist(id, New Playlist With {.Name = name, .Type = PlaylistType.Video, .CopyLocal = True, .AdvanceTime = 1})
+        Dim items As New Collection
+        For i As Integer = 0 To colors.Length - 1
+            items.Add(New PlaylistItem With {.Sequence = i + 1, .FileName = Path.Combine(Media, colors(i) & ".png")})
+        Next
+        Instance.SavePlaylistItems(id, Find(Of Playlist)(Instance.Playlists(id), name), items)
+    End Sub
+
+    ''' <summary>In force all day, every day, from yesterday to tomorrow.</summary>
+    Public Function AllDay(ByVal a As Assignment) As Assignment
+        a.DateFrom = Today.AddDays(-1) : a.DateTo = Today.AddDays(1)
+        a.Mondays = True : a.Tuesdays = True : a.Wednesdays = True : a.Thursdays = True : a.Fridays = True : a.Saturdays = True : a.Sundays = True
+        Return a
+    End Function
 
     ''' <summary>A session as the scheduler opens one, for changing the server's data.</summary>
     Public Function SchedulerSession() As Guid
@@ -99,7 +129,7 @@ Public Class PlayerTests
             Assert.Equal(Environment.MachineName, myPlayer.Player.Name)
             Assert.Equal(1, myLocalDatabase.Groups.Count)
             Assert.Equal(Environment.MachineName, CType(myLocalDatabase.GroupPlayers(1), GroupPlayer).Player)
-            Assert.Equal(1, myLocalDatabase.PlaylistItems.Count)
+            Assert.Equal(2, myLocalDatabase.PlaylistItems.Count)
             Assert.Equal("News", CType(myLocalDatabase.Tickers(1), Ticker).Name)
             Assert.Equal(1, myLocalDatabase.Assignments.Count)
             Assert.Equal("Welcome", myLocalDatabase.CurrentPlaylist(AssignmentType.Video).Name)

@@ -1,0 +1,235 @@
+Imports System.Data
+Imports System.Drawing
+Imports System.Linq
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+Imports ValneRio.mileLio
+Imports ValneRio.MileLio.IServer
+
+Public Class CommandTests
+
+    ''' <summary>
+    ''' Commands the kernel carries out itself: the scheduler's start and stop of the viewer and a
+    ''' file put into the Upgrade folder the launcher reads. The server's clock, sent at connect,
+    ''' goes to kernel32's SetSystemTime, which Mono lacks: the attempt is logged.
+    ''' </summary>
+    <Fact>
+    Public Sub ViewerStartsAndStopsAndFilesArrive()
+        Configure(True)
+        Dim name As String = Environment.MachineName
+        Try
+            myServer.Start()
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            Instance.StartViewer(SchedulerSession(), name)
+            Assert.True(WaitFor(Function() Showing() <> Color.Empty, 30), "viewer not started")
+            Instance.PutFile(SchedulerSession(), name, "new.txt", {1, 2, 3})
+            Dim upgrade As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "ValneRio", "mileLio Enterprise Edition", "mileLio Player", "Upgrade", "new.txt")
+            Assert.True(WaitFor(Function() File.Exists(upgrade) AndAlso File.ReadAllBytes(upgrade).Length = 3), "file not put")
+            Instance.StopViewer(SchedulerSession(), name)
+            Assert.True(WaitFor(Function() myViewer Is Nothing), "viewer not stopped")
+            Assert.True(WaitFor(Function() ReadLog().Contains("Failed to set new system time")), "clock not handed on")
+        Finally
+            myServer.Stop()
+        End Try
+    End Sub
+
+    Private Function ReadLog() As String
+        Try
+            Using r As New StreamReader(New FileStream(myLogging.LogFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                Return r.ReadToEnd
+            End Using
+        Catch
+            Return ""
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Reboot and restart, sent by the scheduler, end a kernel run as its own process: reboot hands
+    ''' "Shutdown /r" to the system (a stand-in first on the PATH records it) and restart starts the
+    ''' launcher beside the kernel (a stand-in, too); then the kernel closes itself.
+    ''' </summary>
+    <Fact>
+    Public Sub RebootAndRestartHandTheSystemItsCommand()
+        Dim folder As String = Path.Combine(Path.GetTempPath, "player-kernel-" & Guid.NewGuid.ToString("N"))
+        Dim bin As String = Path.Combine(folder, "bin")
+        Directory.CreateDirectory(Path.Combine(folder, "config", "ValneRio"))
+        Directory.CreateDirectory(bin)
+        For Each f As String In Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory)
+            File.Copy(f, Path.Combine(bin, Path.GetFileName(f)))
+        Next
+        Dim calls As String = Path.Combine(folder, "calls.txt")
+        For Each stub As String In {Path.Combine(folder, "Shutdown"), Path.Combine(bin, "Player.EXE")}
+            File.WriteAllText(stub, "#!/bin/sh" & vbLf & "echo ""$(basename $0) $*"" >> '" & calls & "'" & vbLf)
+            Process.Start("chmod", "+x """ & stub & """").WaitForExit()
+        Next
+        File.WriteAllText(Path.Combine(folder, "config", "ValneRio", "mileLio Player.xml"), "<configuration><appSettings><add key=""ServerComputerName"" value=""127.0.0.1"" /><add key=""ServerPortNumber"" value=""" & Port & """ /><add key=""StartWarningGiven"" value=""1"" /></appSettings></configuration>")
+        Dim name As String = Environment.MachineName
+
+        For Each command As Action In {Sub() Instance.RebootPlayer(SchedulerSession(), name), Sub()
+                                                                                   Instance.StartViewer(SchedulerSession(), name)
+                                                                                   Thread.Sleep(2000)
+                                                                                   Instance.RestartPlayer(SchedulerSession(), name)
+                                                                               End Sub}
+            Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(bin, "PlayerKernel.EXE") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+            psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(folder, "config")
+            psi.EnvironmentVariables("HOME") = folder
+            psi.EnvironmentVariables("MONO_IOMAP") = "all"
+            psi.EnvironmentVariables("PATH") = folder & ":" & Environment.GetEnvironmentVariable("PATH")
+            Using kernel As Process = Process.Start(psi)
+                kernel.BeginOutputReadLine()
+                kernel.BeginErrorReadLine()
+                Dim sent As Boolean = False
+                Try
+                    Assert.True(WaitFor(Function()
+                                            Try
+                                                If Not sent Then command()
+                                                sent = True
+                                            Catch ex As Exception
+                                            End Try
+                                            Return sent
+                                        End Function, 40), "kernel not connected")
+                    Assert.True(kernel.WaitForExit(20000), "kernel did not close")
+                Finally
+                    If Not kernel.HasExited Then kernel.Kill()
+                End Try
+            End Using
+        Next
+        Assert.Equal({"Shutdown /r /t 10 /c mileLio Player remote reboot", "Player.EXE"}, File.ReadAllLines(calls).Select(Function(l) l.Trim))
+    End Sub
+
+End Class
+
+Public Class TrayTests
+
+    ''' <summary>
+    ''' The tray program: its menu starts and stops the viewer; the settings file is watched, and
+    ''' ScreenSaverActive set there starts the viewer as a screen saver, which ends, and says so in
+    ''' the file, when the mouse is moved.
+    ''' </summary>
+    <Fact>
+    Public Sub TrayMenuAndWatchedSettingsRunTheViewer()
+        Dim config As String = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(Microsoft.VisualBasic.FileIO.SpecialDirectories.CurrentUserApplicationData)), "mileLio Player.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(config))
+        File.WriteAllText(config, "<configuration><appSettings><add key=""ServerComputerName"" value=""127.0.0.1"" /><add key=""ServerPortNumber"" value=""" & Port & """ /><add key=""StartWarningGiven"" value=""1"" /></appSettings></configuration>")
+        Dim main As New frmMain
+        Try
+            main.Show()
+            Assert.Equal(config, _configfile)
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            main.StartToolStripMenuItem.PerformClick()
+            Assert.True(WaitFor(Function() myViewer IsNot Nothing AndAlso myViewer.VideoLayer IsNot Nothing, 20), "viewer not started")
+            main.StopToolStripMenuItem.PerformClick()
+            Assert.True(WaitFor(Function() myViewer Is Nothing), "viewer not stopped")
+
+            myLogging.SaveConfigFileSetting(_configfile, "ScreenSaverActive", "1")
+            Assert.True(WaitFor(Function() myViewer IsNot Nothing AndAlso myViewer.VideoLayer IsNot Nothing AndAlso myPlayer.ScreenSaverMode, 20), "screen saver not started")
+            Thread.Sleep(500)
+            Cursor.Position = New Point(myViewer.Left + 5, myViewer.Top + 5)
+            Assert.True(WaitFor(Function() myViewer Is Nothing), "screen saver not ended")
+            Assert.Equal("0", myLogging.GetConfigFileSetting(_configfile, "ScreenSaverActive"))
+        Finally
+            main.Close()
+            main.Dispose()
+        End Try
+    End Sub
+
+End Class
+
+Public Class RuleTests
+
+    Private Shared Function Days(ByVal a As Assignment, ByVal ParamArray d() As DayOfWeek) As Assignment
+        a.DateFrom = Today.AddDays(-1) : a.DateTo = Today.AddDays(1)
+        a.Mondays = d.Contains(DayOfWeek.Monday) : a.Tuesdays = d.Contains(DayOfWeek.Tuesday) : a.Wednesdays = d.Contains(DayOfWeek.Wednesday)
+        a.Thursdays = d.Contains(DayOfWeek.Thursday) : a.Fridays = d.Contains(DayOfWeek.Friday) : a.Saturdays = d.Contains(DayOfWeek.Saturday) : a.Sundays = d.Contains(DayOfWeek.Sunday)
+        Return a
+    End Function
+
+    ''' <summary>
+    ''' The schedule: of the assignments in force now the highest priority plays (P1 before P3); one
+    ''' of higher priority on another weekday does not; one later today is the next playlist.
+    ''' </summary>
+    <Fact>
+    Public Sub ScheduleChoosesByPriorityDayAndTime()
+        Dim all() As DayOfWeek = [Enum].GetValues(GetType(DayOfWeek))
+        Dim soon As TimeSpan = TimeSpan.FromMinutes(Math.Floor(Now.TimeOfDay.TotalMinutes) + 5)
+        myPlayer.Player = New Player With {.DBID = "1", .Name = "RULES"}
+        myLocalDatabase.Groups = New Collection
+        myLocalDatabase.GroupPlayers = New Collection
+        myLocalDatabase.Tickers = New Collection
+        myLocalDatabase.Playlists = New Collection
+        For Each n As String In {"A", "B", "C", "D"}
+            myLocalDatabase.Playlists.Add(New Playlist With {.DBID = CStr(myLocalDatabase.Playlists.Count + 1), .Name = n, .Type = PlaylistType.Video})
+        Next
+        myLocalDatabase.Assignments = New Collection From {
+            Days(New Assignment With {.DBID = "1", .Player = "rules", .Playlist = "A", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P3}, all),
+            Days(New Assignment With {.DBID = "2", .Player = "RULES", .Playlist = "B", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P1}, Today.DayOfWeek),
+            Days(New Assignment With {.DBID = "3", .Player = "RULES", .Playlist = "C", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P0}, Today.AddDays(1).DayOfWeek),
+            Days(New Assignment With {.DBID = "4", .Player = "RULES", .Playlist = "D", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P0, .TimeFrom = soon, .TimeTo = soon.Add(TimeSpan.FromMinutes(5))}, all)}
+        myLocalDatabase.RefreshPlaylists(AssignmentType.Video)
+        Assert.Equal("B", myLocalDatabase.CurrentPlaylist(AssignmentType.Video).Name)
+        ' Near midnight the later one would fall on tomorrow's timeline.
+        If soon.TotalHours < 23.8 Then Assert.Equal("D", myLocalDatabase.NextPlaylist(AssignmentType.Video).Name)
+    End Sub
+
+    ''' <summary>
+    ''' Synchronization times: each quarter hour is due at the next quarter, every two hours at the
+    ''' next even hour, at a time of day at that time today or, once past, tomorrow; a missing local
+    ''' folder is due at once, and without synchronization nothing is due.
+    ''' </summary>
+    <Fact>
+    Public Sub SynchronizationIsDueOnTheSchedule()
+        Dim local As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "player-sync-" & Guid.NewGuid.ToString("N"))).FullName
+        Dim p As New Player With {.Name = "RULES", .FolderSynchronization = True, .LocalFolder = local}
+        myPlayer.Player = p
+        Dim t As Date = Now
+        p.SynchronizeSchedule = PlayerSynchronizeSchedule.Each15Minutes
+        mySynchronization.CalculateNextSynchronization()
+        Assert.Equal(t.Date.AddHours(t.Hour).AddMinutes((t.Minute \ 15 + 1) * 15), mySynchronization.NextSynchronization, TimeSpan.FromSeconds(1))
+        p.SynchronizeSchedule = PlayerSynchronizeSchedule.Each2Hours
+        mySynchronization.CalculateNextSynchronization()
+        Assert.Equal(t.Date.AddHours((t.Hour \ 2 + 1) * 2), mySynchronization.NextSynchronization, TimeSpan.FromSeconds(1))
+        p.SynchronizeSchedule = PlayerSynchronizeSchedule.AtTime
+        p.SynchronizeAt = Math.Floor(Now.AddHours(-1).TimeOfDay.TotalMinutes) * 60
+        mySynchronization.CalculateNextSynchronization()
+        Dim at As Date = Today.AddSeconds(p.SynchronizeAt)
+        Assert.Equal(If(at <= Now, at.AddDays(1), at), mySynchronization.NextSynchronization, TimeSpan.FromSeconds(1))
+        p.LocalFolder = Path.Combine(local, "missing")
+        mySynchronization.CalculateNextSynchronization()
+        Assert.InRange(mySynchronization.NextSynchronization, Now.AddSeconds(-2), Now)
+        p.FolderSynchronization = False
+        mySynchronization.CalculateNextSynchronization()
+        Assert.Equal(#12/31/9999#, mySynchronization.NextSynchronization)
+    End Sub
+
+    ''' <summary>
+    ''' Usage: an item playing longer than a quarter of an hour is reported in parts, the part so far
+    ''' when the usage timer finds it that old and the rest when it stops.
+    ''' </summary>
+    <Fact>
+    Public Sub LongUsageIsReportedInParts()
+        Configure(True)
+        Try
+            myServer.Start()
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            Dim started As Date = Date.UtcNow.AddMinutes(-16)
+            myLogging.UsageStart("Radio", AssignmentType.Audio, "song.mp3")
+            myLogging.UsageInfo(AssignmentType.Audio).Start = started
+            GetType(clsLogging).GetMethod("_tmrUsage_Elapsed", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(myLogging, {Nothing, Nothing})
+            Thread.Sleep(1000)
+            myLogging.UsageStop(AssignmentType.Audio)
+                Dim rows As List(Of DataRow) = Nothing
+            Assert.True(WaitFor(Function()
+                                    rows = Instance.GetUsage(SchedulerSession(), {Environment.MachineName}, {CDbl(AssignmentType.Audio)}, Today.AddDays(-1), Today.AddDays(1)).Rows.Cast(Of DataRow).Where(Function(r) r("Playlist") = "Radio").OrderBy(Function(r) CDate(r("Start"))).ToList
+                                    Return rows.Count = 2
+                                End Function), "usage not reported in two parts")
+            Assert.Equal(started, CDate(rows(0)("Start")))
+            Assert.Equal(CDate(rows(0)("Stop")), CDate(rows(1)("Start")))
+            Assert.True(CDate(rows(1)("Stop")) > CDate(rows(1)("Start")))
+            Assert.Equal("song.mp3", rows(1)("Item"))
+        Finally
+            myServer.Stop()
+        End Try
+    End Sub
+
+End Class
