@@ -50,7 +50,8 @@ Public Class frmMain
             ' The path drops the last two folders of the per-user application data path. For
             ' example, ...\Roaming\Company\Product\1.0 becomes
             ' ...\Roaming\Company\ProgramName.xml.
-            _configfile = Path.GetDirectoryName(Path.GetDirectoryName(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)) & "\" & ccProgramName & ".xml"
+            ' Joined with the system's separator, so the settings watcher below knows the file by its name.
+            _configfile = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(My.Computer.FileSystem.SpecialDirectories.CurrentUserApplicationData)), ccProgramName & ".xml")
 
             'title
             Me.Text = ccProgramName

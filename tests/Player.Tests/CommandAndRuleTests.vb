@@ -109,6 +109,7 @@ Public Class TrayTests
     ''' </summary>
     <Fact>
     Public Sub TrayMenuAndWatchedSettingsRunTheViewer()
+        Configure(True)  ' the test site first: it sets the config folder
         Dim config As String = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(Microsoft.VisualBasic.FileIO.SpecialDirectories.CurrentUserApplicationData)), "mileLio Player.xml")
         Directory.CreateDirectory(Path.GetDirectoryName(config))
         File.WriteAllText(config, "<configuration><appSettings><add key=""ServerComputerName"" value=""127.0.0.1"" /><add key=""ServerPortNumber"" value=""" & Port & """ /><add key=""StartWarningGiven"" value=""1"" /></appSettings></configuration>")
@@ -117,8 +118,12 @@ Public Class TrayTests
             main.Show()
             Assert.Equal(config, _configfile)
             Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            main.ContextMenuStrip1.Show(0, 0)
+            Assert.False(main.StopToolStripMenuItem.Enabled)
             main.StartToolStripMenuItem.PerformClick()
             Assert.True(WaitFor(Function() myViewer IsNot Nothing AndAlso myViewer.VideoLayer IsNot Nothing, 20), "viewer not started")
+            main.ContextMenuStrip1.Show(0, 0)
+            Assert.False(main.StartToolStripMenuItem.Enabled)
             main.StopToolStripMenuItem.PerformClick()
             Assert.True(WaitFor(Function() myViewer Is Nothing), "viewer not stopped")
 
