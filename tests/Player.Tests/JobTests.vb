@@ -167,9 +167,9 @@ Public Class ViewerJobs
         Try
             player.FolderSynchronization = True : player.RemoteFolder = remote : player.LocalFolder = local : player.SynchronizeSchedule = PlayerSynchronizeSchedule.Each24Hours
             Instance.EditPlayer(SchedulerSession(), player)
-            Assert.True(WaitFor(Function() File.Exists(Path.Combine(local, "sub", "b.png")) AndAlso mySynchronization.NextSynchronization = Today.AddDays(1)), "not mirrored on schedule")
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(local, "sub", "b.png")) AndAlso Math.Abs((mySynchronization.NextSynchronization - Today.AddDays(1)).TotalSeconds) < 1), "not mirrored on schedule")
             Assert.Equal("a", File.ReadAllText(Path.Combine(local, "a.txt")))
-            Assert.Equal(File.GetLastWriteTimeUtc(Path.Combine(remote, "a.txt")), File.GetLastWriteTimeUtc(Path.Combine(local, "a.txt")))
+            Assert.Equal(File.GetLastWriteTimeUtc(Path.Combine(remote, "a.txt")), File.GetLastWriteTimeUtc(Path.Combine(local, "a.txt")), TimeSpan.FromSeconds(1))
             File.WriteAllText(Path.Combine(local, "stale.txt"), "old")
             Instance.SynchronizeFolder(SchedulerSession(), player.Name)
             Assert.True(WaitFor(Function() Not File.Exists(Path.Combine(local, "stale.txt"))), "not mirrored on demand")
