@@ -96,6 +96,7 @@ Public Class CommandTests
             End Using
         Next
         Assert.Equal({"Shutdown /r /t 10 /c mileLio Player remote reboot", "Player.EXE"}, File.ReadAllLines(calls).Select(Function(l) l.Trim))
+        Directory.Delete(folder, True)
     End Sub
 
 End Class
