@@ -102,7 +102,7 @@ Partial Public Class frmViewer
                                         If myPresentationSlide.SlideShowTransition.AdvanceOnTime = Microsoft.Office.Core.MsoTriState.msoFalse Then : myPresentationSlide.SlideShowTransition.AdvanceOnTime = Microsoft.Office.Core.MsoTriState.msoTrue : End If
                                         If myPresentationSlide.SlideShowTransition.AdvanceTime = 0 Then : myPresentationSlide.SlideShowTransition.AdvanceTime = 5 : End If
                                     Next
-                                    System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentationSlide)
+                                    If System.Runtime.InteropServices.Marshal.IsComObject(myPresentationSlide) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentationSlide)
                                     Exit For
                                 Catch ex As Exception
                                     Thread.Sleep(100)
@@ -142,7 +142,7 @@ Partial Public Class frmViewer
                                         Next
                                     End If
                                     StartPowerPointSlideShow(myPresentation, LoopUntilStopped)
-                                    System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
+                                    If System.Runtime.InteropServices.Marshal.IsComObject(myPresentation) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
                                     Exit For
                                 Catch ex As Exception
                                     Thread.Sleep(100)
@@ -402,7 +402,7 @@ Partial Public Class frmViewer
                                     If Not myPresentation.SlideShowSettings.LoopUntilStopped = Microsoft.Office.Core.MsoTriState.msoFalse Then : myPresentation.SlideShowSettings.LoopUntilStopped = Microsoft.Office.Core.MsoTriState.msoFalse : myPresentation.Saved = Microsoft.Office.Core.MsoTriState.msoTrue : End If
                                     myPowerPoint.SlideShowWindows(1).View.Exit()
                                 End If
-                                If Not myPresentation Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
+                                If Not myPresentation Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myPresentation) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
                             End If
                         End If
 
@@ -496,7 +496,7 @@ Partial Public Class frmViewer
                                         End Try
                                     End If
                                 End If
-                                If Not myPresentation Is Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
+                                If Not myPresentation Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myPresentation) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
                             End If
                         End If
                     End If

@@ -97,7 +97,7 @@ Partial Public Class frmViewer
                         End If
                     Next
                 Next
-                If sh IsNot Nothing Then
+                If sh IsNot Nothing AndAlso runtime.InteropServices.Marshal.IsComObject(sh) Then
                     runtime.InteropServices.Marshal.ReleaseComObject(sh)
                 End If
                 SetAspectRatio(p)
@@ -145,7 +145,7 @@ Partial Public Class frmViewer
                         ' When LoopUntilStopped is True, the show loops until stopped. Otherwise
                         ' LoopUntilStopped is set to 0 (msoFalse) so it ends after the last slide.
                         If Not p.SlideShowSettings.LoopUntilStopped = True Then p.SlideShowSettings.LoopUntilStopped = True
-                        If sh IsNot Nothing Then
+                        If sh IsNot Nothing AndAlso runtime.InteropServices.Marshal.IsComObject(sh) Then
                             runtime.InteropServices.Marshal.ReleaseComObject(sh)
                         End If
                     Else
@@ -249,7 +249,7 @@ Partial Public Class frmViewer
                         BringPowerPointToFront(sw.Presentation.FullName)
                         myLogging.LogDebug("StartPowerPointSlideShow 11")
                     End If
-                    If Not sw Is Nothing Then
+                    If Not sw Is Nothing AndAlso runtime.InteropServices.Marshal.IsComObject(sw) Then
                         runtime.InteropServices.Marshal.ReleaseComObject(sw)
                     End If
 
@@ -493,7 +493,7 @@ Partial Public Class frmViewer
                     End If
                 End If
             End If
-            If sh IsNot Nothing Then
+            If sh IsNot Nothing AndAlso runtime.InteropServices.Marshal.IsComObject(sh) Then
                 runtime.InteropServices.Marshal.ReleaseComObject(sh)
             End If
         Catch ex As Exception

@@ -53,7 +53,7 @@ Partial Public Class frmViewer
                                     Dim msoSh As Microsoft.Office.Interop.PowerPoint.Shape = sl.Shapes.AddMediaObject(newfn, sh.Left, sh.Top, sh.Width, sh.Height)
                                     PowerPointSpecific.AddEffect(sl, msoSh)
                                     sh.Delete()
-                                    If Not msoSh Is Nothing Then
+                                    If Not msoSh Is Nothing AndAlso Marshal.IsComObject(msoSh) Then
                                         Marshal.ReleaseComObject(msoSh)
                                     End If
                                 Catch ex2 As Exception

@@ -1,5 +1,6 @@
 Imports System.Data
 Imports System.Drawing
+Imports System.IO.Compression
 Imports System.Linq
 Imports System.Threading
 Imports ValneRio.mileLio
@@ -123,6 +124,31 @@ Public Class ViewerJobs
             Instance.DeletePlaylist(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Evening"))
         End Try
         Assert.True(Shows(Color.Lime), "group playlist did not come back")
+    End Sub
+
+    ''' <summary>
+    ''' Presentations: a playlist of a presentation assigned on the server is fetched and played as a
+    ''' slide show through PowerPoint, every slide set to advance on time (5 seconds where none set).
+    ''' </summary>
+    <Fact>
+    Public Sub PlaysAPresentationAsASlideShow()
+        Dim pptx As String = Path.Combine(Media, "Talk.pptx")
+        Using z As ZipArchive = ZipFile.Open(pptx, ZipArchiveMode.Create)
+            z.CreateEntry("ppt/slides/slide1.xml") : z.CreateEntry("ppt/slides/slide2.xml")
+        End Using
+        Try
+            Instance.AddPlaylist(SchedulerSession(), New Playlist With {.Name = "Talk", .Type = PlaylistType.Video, .CopyLocal = True})
+            Instance.SavePlaylistItems(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Talk"), New Collection From {New PlaylistItem With {.Sequence = 1, .FileName = pptx}})
+            Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = Environment.MachineName, .Playlist = "Talk", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P1}))
+            Assert.True(WaitFor(Function() myViewer.myPowerPoint IsNot Nothing AndAlso myViewer.myPowerPoint.SlideShowWindows.Count = 1, 20), "slide show not run")
+            Dim show As Microsoft.Office.Interop.PowerPoint.Presentation = myViewer.myPowerPoint.SlideShowWindows(1).Presentation
+            Assert.Equal(myViewer.VideoLayer.PlaylistItems(1).LocalFilename, show.FullName)
+            Assert.Equal(File.ReadAllBytes(pptx), File.ReadAllBytes(show.FullName))
+            Assert.Equal({5.0F, 5.0F}, Enumerable.Range(1, show.Slides.Count).Select(Function(i) show.Slides(i).SlideShowTransition).Select(Function(t) If(t.AdvanceOnTime = Microsoft.Office.Core.MsoTriState.msoTrue, t.AdvanceTime, 0)))
+        Finally
+            Instance.DeletePlaylist(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Talk"))
+        End Try
+        Assert.True(Shows(Color.Lime) AndAlso myViewer.myPowerPoint.SlideShowWindows.Count = 0, "group playlist did not come back")
     End Sub
 
     ''' <summary>
