@@ -1005,17 +1005,23 @@ Public Class AssignmentEditor
     ''' again only when the call returns without an exception.
     ''' </summary>
     Private Sub SaveToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveToolStripButton.Click
+        ' The server gets the priorities on its own scale (the Assignments getter lowers audio
+        ' and streaming ones in place); the editor keeps its display scale afterwards.
+        Dim list As Collection = Nothing
         Try
             If Not _server Is Nothing Then
+                list = Assignments
                 If Not _Player Is Nothing Then
-                    _server.SaveAssignments(_clientid, 0, _Player.DBID, _Assignments)
+                    _server.SaveAssignments(_clientid, 0, _Player.DBID, list)
                 ElseIf Not _Group Is Nothing Then
-                    _server.SaveAssignments(_clientid, _Group.DBID, 0, _Assignments)
+                    _server.SaveAssignments(_clientid, _Group.DBID, 0, list)
                 End If
                 SaveToolStripButton.Enabled = False
             End If
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, ccProgramName)
+        Finally
+            If list IsNot Nothing Then Assignments = Nothing : Assignments = list
         End Try
     End Sub
 
@@ -1329,6 +1335,8 @@ Public Class AssignmentEditor
             Select Case MsgBox(s, MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.OkCancel, ccProgramName)
                 Case MsgBoxResult.Yes
                     TimeLine.Items.Clear()
+                    ' the list that is saved goes with the bars
+                    _Assignments.Clear()
                     Changed = True
                 Case MsgBoxResult.Cancel
                     SetControls()

@@ -328,6 +328,8 @@ Public Class PlaylistDetails
         ' Both are emptied together so that keys start again at "1" on the next add.
         Me._itemproperties.Clear()
         SetControls()
+        ' an emptied list is a change to save, as a removed item is
+        RaiseEvent Changed()
     End Sub
 
     Private Sub ContextMenuStripFiles_Opening(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ContextMenuStripFiles.Opening

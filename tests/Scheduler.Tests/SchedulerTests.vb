@@ -10,6 +10,7 @@ Imports System.Runtime.Serialization.Formatters
 Imports System.Threading
 Imports ValneRio.mileLio
 
+<Collection("frmMain")>
 Public Class SchedulerTests
 
     ''' <summary>
@@ -20,17 +21,9 @@ Public Class SchedulerTests
     ''' </summary>
     <Fact>
     Public Sub ConnectsToServerThenRefusesWithoutLicence()
-        Dim port As Integer = FreePort()
-        Dim props As IDictionary = New Hashtable From {{"name", "test server"}, {"port", port}}
-        Dim serverSink As New BinaryServerFormatterSinkProvider With {.TypeFilterLevel = TypeFilterLevel.Full}
-        Dim channel As New TcpChannel(props, New BinaryClientFormatterSinkProvider, serverSink)
-        ChannelServices.RegisterChannel(channel, False)
-        RemotingConfiguration.RegisterWellKnownServiceType(GetType(ValneRio.MileLio.Server), "Connect", WellKnownObjectMode.Singleton)
-
-        ' frmMain's config file sits two folders above CurrentUserApplicationData; keep it in a
-        ' folder of this test.
-        Dim config As String = Path.Combine(Path.GetTempPath(), "scheduler-tests-" & Guid.NewGuid.ToString("N"))
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", config)
+        ' a Server published in this test process on a free loopback port (see Harness)
+        Dim h As New Harness(connect:=False)
+        Dim port As Integer = Harness.Port
         Dim file As String = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(FileIO.SpecialDirectories.CurrentUserApplicationData)), "mileLio Scheduler.xml")
         IO.File.WriteAllText(file, "<configuration><appSettings>" &
             "<add key=""ServerComputerName"" value=""127.0.0.1"" />" &
@@ -81,11 +74,7 @@ Public Class SchedulerTests
             Application.Run(form)
         Finally
             timer.Dispose()
-            ChannelServices.UnregisterChannel(channel)
-            Try
-                Directory.Delete(config, True)
-            Catch
-            End Try
+            h.Dispose()
         End Try
 
         Assert.Equal("No valid license available or license expired.", shown)
@@ -122,10 +111,4 @@ Public Class SchedulerTests
         Return list.Items.Cast(Of String).ToList
     End Function
 
-    Private Shared Function FreePort() As Integer
-        Dim l As New TcpListener(IPAddress.Loopback, 0)
-        l.Start()
-        FreePort = CType(l.LocalEndpoint, IPEndPoint).Port
-        l.Stop()
-    End Function
 End Class

@@ -1,0 +1,75 @@
+Imports System.Linq
+Imports ValneRio.mileLio
+Imports ValneRio.MileLio.IServer
+
+''' <summary>The rules the scheduler's jobs rest on.</summary>
+<Collection("frmMain")>
+Public Class RuleTests
+
+    <Fact>
+    Public Sub DeleteAllInTheAssignmentEditorEmptiesWhatIsSaved()
+        Using h As New Harness(Sub(s, id)
+                                   s.AddPlayer(id, New Player With {.Name = "PC1"})
+                                   s.AddPlaylist(id, New Playlist With {.Name = "Clips", .Type = PlaylistType.Video})
+                                   s.AddAssignment(id, New Assignment With {.Player = "PC1", .Playlist = "Clips", .Priority = 101, .DateFrom = Today, .DateTo = Today,
+                                       .Mondays = True, .Tuesdays = True, .Wednesdays = True, .Thursdays = True, .Fridays = True, .Saturdays = True, .Sundays = True})
+                               End Sub)
+            h.Form.tvPlayers.SelectedNode = h.Form.tvPlayers.Nodes(0)
+            Harness.WithDialog(Of AssignmentEditor)(Sub() h.Run("ToolStripMenuItemAssignments_Click", Nothing, EventArgs.Empty),
+                Sub(ed)
+                    Harness.MessageOf(Sub() ed.btnDeleteAll.PerformClick(), DialogResult.Yes)
+                    ed.DialogResult = DialogResult.OK
+                End Sub)
+            Assert.Equal(0, h.Other.Assignments(h.OtherId).Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChangingAPlaylistsSelectionModeClearsItsItemsOnlyWhenConfirmed()
+        Using h As New Harness(Sub(s, id)
+                                   s.AddPlaylist(id, New Playlist With {.Name = "Clips", .Type = PlaylistType.Video, .Selection = PlaylistSelection.Files})
+                                   s.SavePlaylistItems(id, s.Playlists(id)("1"), New Collection From {New PlaylistItem With {.FileName = "/media/a.jpg", .Sequence = 1}})
+                               End Sub)
+            Dim f As frmMain = h.Form
+            f.tvPlaylists.SelectedNode = f.tvPlaylists.Nodes(1).Nodes("1")
+            h.Run("tvPlaylists_DoubleClick", f.tvPlaylists, EventArgs.Empty)
+            Dim tab As PlaylistTab = f.TabControlMain.TabPages.OfType(Of PlaylistTab).Single
+            Dim details As PlaylistDetails = tab.Controls.OfType(Of PlaylistDetails).Single
+            tab.ShowProperties()
+            Dim props As PlaylistProperties = f.PropertyGrid1.SelectedObject
+            Assert.Equal("This update will clear the list of selected items in your playlist. Do you want to continue?",
+                         Harness.MessageOf(Sub() props.Selection = PlaylistSelection.Folder, DialogResult.No))
+            Assert.Equal(PlaylistSelection.Files, props.Selection)
+            Assert.Equal(1, details.ListBoxItems.Items.Count)
+            _ShowWarningPlaylistModified = False
+            Harness.MessageOf(Sub() props.Selection = PlaylistSelection.Folder, DialogResult.Yes)
+            Assert.Equal(0, details.ListBoxItems.Items.Count)
+            Assert.True(tab.Modified)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ServerLogLinesGoToTheServerPaneAndErrorsAlsoToTheErrorPane()
+        Using h As New Harness
+            Dim hoster As New Hoster With {.Main = h.Form}
+            hoster.Notifications(New ArrayList From {
+                New ValneRio.MileLio.Notifications.tLogServerMessage With {.EventType = EventLogEntryType.Information, .Message = "started"},
+                New ValneRio.MileLio.Notifications.tLogServerMessage With {.EventType = EventLogEntryType.Error, .Message = "disk full"}})
+            Harness.Pump(Function() h.Lines(h.Form.OutputServerApplication).Count = 2)
+            Assert.EndsWith("Server: disk full", h.Lines(h.Form.OutputWindowErrors).Single)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TelevisionIsOfferedOnlyWhenBothChannelBoundsAreSet()
+        Using h As New Harness(Sub(s, id) s.SaveSetting(id, "Minimum television channel", "0"))
+            Assert.False(h.Form.ButtonCommandNewTelevisionAssignment.Enabled)
+            h.Other.SaveSetting(h.OtherId, "Minimum television channel", "1")
+            h.Other.SaveSetting(h.OtherId, "Maximum television channel", "5")
+            ' the setting notices make the form read the settings again
+            Harness.Pump(Function() _TelevisionChannels.Count = 5)
+            h.Run("SetControls")
+            Assert.True(h.Form.ButtonCommandNewTelevisionAssignment.Enabled)
+        End Using
+    End Sub
+End Class
