@@ -137,6 +137,7 @@ Public Class TrayTests
         Finally
             main.Close()
             main.Dispose()
+            myServer.Stop()  ' as the program's exit (CloseAll) does, so the next test connects anew
         End Try
     End Sub
 
