@@ -49,7 +49,8 @@ Partial Public Class frmMain
 
         'Closing the application
         Try
-            For Each _TabPage As TabPage In Me.TabControlMain.TabPages
+            ' over a copy: pages are removed as the loop goes
+            For Each _TabPage As TabPage In New ArrayList(Me.TabControlMain.TabPages)
                 Dim _modified As Boolean = False
                 'Save the file if it is modified
                 If TypeOf _TabPage Is PlayerTab Then

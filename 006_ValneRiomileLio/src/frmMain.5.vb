@@ -534,7 +534,8 @@ Partial Public Class frmMain
         Dim p As TabPage = TabControlMain.SelectedTab
         If Not p Is Nothing Then
             Dim asrc As TabPage
-            For Each asrc In TabControlMain.TabPages
+            ' over a copy: pages are removed as the loop goes
+            For Each asrc In New ArrayList(TabControlMain.TabPages)
                 ' Every tab except the selected one goes through the save prompt. It is then
                 ' removed, whether or not it was saved.
                 If asrc.Equals(p) = False Then

@@ -36,6 +36,9 @@ Public NotInheritable Class Harness
         ChannelServices.RegisterChannel(chan, False)
         RemotingConfiguration.CustomErrorsMode = CustomErrorsModes.Off
         Port = New Uri(CType(chan.ChannelData, ChannelDataStore).ChannelUris(0)).Port
+        ' Mono's file dialog keeps its recent files in ~/.mono/mwf_config; once that list is full of
+        ' deleted test folders the dialog no longer closes on Open, so each run starts without it.
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "mwf_config"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath, "scheduler-tests-" & Guid.NewGuid.ToString("N")))
     End Sub
 

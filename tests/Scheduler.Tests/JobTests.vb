@@ -225,7 +225,8 @@ Public Class JobTests
                                              Next
                                          End Sub
         walk(d)
-        all.OfType(Of ComboBox).First(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown).Text = file
+        Dim label As Label = all.OfType(Of Label).First(Function(l) l.Text = "File name:")
+        all.OfType(Of ComboBox).Where(Function(c) c.GetType Is GetType(ComboBox)).OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First.Text = file
         all.OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
     End Sub
 
@@ -243,6 +244,7 @@ Public Class JobTests
             Dim tab As PlaylistTab = f.TabControlMain.TabPages.OfType(Of PlaylistTab).Single
             Dim details As PlaylistDetails = tab.Controls.OfType(Of PlaylistDetails).Single
             ' the first change warns once
+            _ShowWarningPlaylistModified = True
             Harness.WithDialog(Of frmWarningPlaylistModified)(
                 Sub() Harness.WithDialog(Of Form)(Sub() details.btnAdd.PerformClick(), Sub(d) ChooseFile(d, Path.Combine(folder, "a.jpg"))),
                 Sub(d) d.Close())
@@ -457,6 +459,56 @@ Public Class JobTests
             Dim sent = h.Other.GetNotifications(pid).Cast(Of Object).ToList
             Assert.Equal({Path.Combine("lib", "a.dll"), "Player.exe"}, sent.OfType(Of ValneRio.MileLio.Notifications.tPutFile).Select(Function(p) p.FileName).OrderBy(Function(n) n.Length))
             Assert.IsType(Of tRestartPlayer)(sent.Last)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TabStripOutputPanesConnectionAndAbout()
+        Using h As New Harness(AddressOf Seed)
+            Dim f As frmMain = h.Form
+            f.OpenPlayerInfo("PC1")
+            f.tvTickers.SelectedNode = f.tvTickers.Nodes(0)
+            h.Run("tvTickers_DoubleClick", f.tvTickers, EventArgs.Empty)
+            f.tvPlaylists.SelectedNode = f.tvPlaylists.Nodes(1).Nodes("1")
+            h.Run("tvPlaylists_DoubleClick", f.tvPlaylists, EventArgs.Empty)
+            Dim docs = Function() f.TabControlMain.TabPages.Cast(Of TabPage).Where(Function(t) TypeOf t Is PlayerTab OrElse TypeOf t Is PlaylistTab OrElse TypeOf t Is TickerTabNoPreview).ToList
+            Assert.Equal(3, docs().Count)
+            ' close others: the modified player tab asks first and is saved
+            Dim player As PlayerTab = docs().OfType(Of PlayerTab).Single
+            _ShowWarningPlayerModified = False
+            player._properties.Description = "hall"
+            f.TabControlMain.SelectedTab = docs().OfType(Of PlaylistTab).Single
+            Assert.Equal("Do you want to save the changes?", Harness.MessageOf(Sub() h.Run("ContextMenuStripMainCloseAllBut_Click", Nothing, EventArgs.Empty), DialogResult.Yes))
+            Assert.IsType(Of PlaylistTab)(docs().Single)
+            Assert.Equal("hall", CType(h.Other.Players(h.OtherId)("1"), Player).Description)
+            h.Run("ContextMenuStripMainClose_Click", Nothing, EventArgs.Empty)
+            Assert.Empty(docs())
+
+            ' a player's log pane, opened and closed
+            f.OpenPlayerLogging("PC1")
+            Dim pane As TabPage = f.TabControlOutputs.TabPages.Cast(Of TabPage).Last
+            Assert.Equal("1", pane.Controls.OfType(Of OutputWindow).Single.PlayerID)
+            f.TabControlOutputs.SelectedTab = pane
+            h.Run("ToolStripOutputTabsClose_Click", Nothing, EventArgs.Empty)
+            Assert.DoesNotContain(pane, f.TabControlOutputs.TabPages.Cast(Of TabPage))
+
+            Harness.WithDialog(Of frmAbout)(Sub() h.Run("ButtonCommandAbout_Click", Nothing, Nothing), Sub(d) d.Close())
+
+            ' disconnect ends the session and empties the views; connect lets the timer connect again
+            Dim session As Guid = _clientid
+            h.Run("ButtonCommandFileDisconnect_Click", Nothing, Nothing)
+            Assert.Equal(0, f.tvPlayers.Nodes.Count)
+            Assert.ThrowsAny(Of Exception)(Sub() h.Other.IsAlive(session))
+            h.Run("ButtonCommandFileConnect_Click", Nothing, Nothing)
+            Dim box As Form = Nothing
+            Harness.Pump(Function()
+                             box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType.Name = "MessageBoxForm")
+                             Return box IsNot Nothing
+                         End Function, 15)
+            ' the timer thread connected, then stopped at the licence check
+            box.BeginInvoke(New MethodInvoker(Sub() box.DialogResult = DialogResult.OK))
+            Assert.NotEqual(session, _clientid)
+            h.Other.IsAlive(_clientid)
         End Using
     End Sub
 End Class
