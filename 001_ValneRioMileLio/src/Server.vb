@@ -649,6 +649,8 @@ Public NotInheritable Class Server
                 If Array.IndexOf(players, r("Player") & "") >= 0 AndAlso Array.IndexOf(types, CDbl(r("Type"))) >= 0 AndAlso _
                    r("Start") >= dateFrom.Date AndAlso r("Start") < dateTo.Date.AddDays(1) Then GetUsage.ImportRow(r)
             Next
+            ' Unchanged rows, as a database read gives them: the report deletes the rows it merges.
+            GetUsage.AcceptChanges()
         End SyncLock
     End Function
 
