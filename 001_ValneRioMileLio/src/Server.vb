@@ -96,7 +96,7 @@ Public NotInheritable Class Server
             _MaxSchedulers = lic.MaxSchedulers : _MaxPlayers = lic.MaxPlayers
         Catch ex As Exception
             If TypeOf ex Is TargetInvocationException Then ex = ex.InnerException
-            WriteToEventLog("License could not be read: " & ex.Message, ccProgramName, EventLogEntryType.Warning, ccEventLogName)
+            Log("License could not be read: " & ex.Message, EventLogEntryType.Warning)
         End Try
     End Sub
 
@@ -143,8 +143,8 @@ Public NotInheritable Class Server
                 th.IsBackground = True
                 th.Start(s)
             End If
+            Enqueue(s, New tSetSystemTime With {.Time = DateTime.UtcNow})
             If s.IsPlayer Then
-                Enqueue(s, New tSetSystemTime With {.Time = DateTime.UtcNow})
                 Dim p As Player = PlayerByName(computerName)
                 If p IsNot Nothing Then Send(New tPlayerConnected With {.ID = CDbl(p.DBID)}, False)
             End If
@@ -222,8 +222,14 @@ Public NotInheritable Class Server
                 Next
             End SyncLock
         Catch ex As Exception
-            WriteToEventLog(ex.Message, ccProgramName, EventLogEntryType.Error, ccEventLogName)
+            Log(ex.Message, EventLogEntryType.Error)
         End Try
+    End Sub
+
+    ''' <summary>Writes the line to the event log and sends it to every client (tLogServerMessage).</summary>
+    Private Sub Log(ByVal message As String, ByVal eventType As EventLogEntryType)
+        WriteToEventLog(message, ccProgramName, eventType, ccEventLogName)
+        Send(New tLogServerMessage With {.EventType = eventType, .Message = message})
     End Sub
 
     Private Sub Enqueue(ByVal s As Session, ByVal notice As Object)
@@ -261,6 +267,7 @@ Public NotInheritable Class Server
                 Catch ex As Exception When TypeOf ex Is RemotingException OrElse TypeOf ex Is System.Net.Sockets.SocketException
                     Drop(s)
                 Catch ex As Exception
+                    ' event log only: sent to the clients, the line would come back to this failing one
                     WriteToEventLog("Notification to " & s.ComputerName & " failed: " & ex.Message, ccProgramName, EventLogEntryType.Warning, ccEventLogName)
                 End Try
             End If
@@ -663,7 +670,7 @@ Public NotInheritable Class Server
                 smtp.Send(msg)
             End Using
         Catch ex As Exception
-            WriteToEventLog("Mail to " & toAddress & " failed: " & ex.Message, ccProgramName, EventLogEntryType.Error, ccEventLogName)
+            Log("Mail to " & toAddress & " failed: " & ex.Message, EventLogEntryType.Error)
             If throwOnError Then Throw New Exception(ex.Message)
         End Try
     End Sub

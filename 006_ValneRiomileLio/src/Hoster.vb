@@ -51,6 +51,10 @@ Public Class Hoster
                                 Dim Msg As MileLio.Notifications.tLogServerMessage
                                 Msg = o
                                 LogServerMessage(Msg.EventType, Msg.Message)
+                            Case TypeOf o Is MileLio.Notifications.tSetSystemTime
+                                Dim Msg As MileLio.Notifications.tSetSystemTime
+                                Msg = o
+                                SetSystemTime(Msg.Time)
                             Case TypeOf o Is MileLio.Notifications.tLogPlayerMessage
                                 Dim Msg As MileLio.Notifications.tLogPlayerMessage
                                 Msg = o

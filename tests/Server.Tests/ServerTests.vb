@@ -254,6 +254,7 @@ Public Class PlayerTests
         Assert.Equal("PC1", OfType(Of tPlayerThumbnail)(scheduler.Received)(0).Player.Name)
         Assert.Equal(0, OfType(Of tLogPlayerMessage)(player.Received).Count)
         Assert.Equal(1, OfType(Of tSetSystemTime)(player.Received).Count)
+        Assert.Equal(1, OfType(Of tSetSystemTime)(scheduler.Received).Count)
     End Sub
 
     <Fact>
