@@ -40,6 +40,8 @@ Public NotInheritable Class Harness
         ' deleted test folders the dialog no longer closes on Open, so each run starts without it.
         File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".mono", "mwf_config"))
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath, "scheduler-tests-" & Guid.NewGuid.ToString("N")))
+        ' the dialog then opens in the Desktop folder, and its Save refuses one that does not exist
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
     End Sub
 
     ''' <summary>With connect False only the server is published (for the connect job's own test).</summary>
@@ -79,11 +81,12 @@ Public NotInheritable Class Harness
         _watchdog = New Windows.Forms.Timer With {.Interval = 1000}
         AddHandler _watchdog.Tick,
             Sub()
-                For Each d As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal).ToList
+                For Each d As Form In OpenForms.Where(Function(x) x.Modal)
                     If Not opened.ContainsKey(d) Then opened(d) = Now
                     If Now > opened(d).AddSeconds(60) Then
                         _stuck = d.Text
-                        d.Close()
+                        ' on the dialog's own thread (a message box of the form's timer has its own)
+                        d.BeginInvoke(New MethodInvoker(AddressOf d.Close))
                     End If
                 Next
             End Sub
@@ -104,6 +107,16 @@ Public NotInheritable Class Harness
         ' from now on the form's timer keeps the connection alive (IsAlive every 5 s)
         SetField("_canconnect", True)
     End Sub
+
+    ''' <summary>The open forms; a box on another thread may change the list meanwhile, then it is read again.</summary>
+    Public Shared Function OpenForms() As List(Of Form)
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form).ToList
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Function
 
     Public Sub KeepAlive(ByVal id As Guid)
         SyncLock _alive
@@ -156,11 +169,11 @@ Public NotInheritable Class Harness
     Public Shared Function WithDialog(Of T As Form)(ByVal action As Action, ByVal answer As Action(Of T)) As T
         Dim seen As T = Nothing
         Dim failure As Exception = Nothing
-        Dim before As New List(Of Form)(Application.OpenForms.Cast(Of Form))
+        Dim before As List(Of Form) = OpenForms()
         Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler tmr.Tick,
             Sub()
-                Dim f As T = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Modal AndAlso Not before.Contains(x))
+                Dim f As T = OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Modal AndAlso Not before.Contains(x))
                 If f IsNot Nothing AndAlso seen Is Nothing Then
                     seen = f
                     tmr.Stop()
@@ -294,6 +307,11 @@ Public NotInheritable Class Harness
         _keepAlive.Dispose()
         _watchdog?.Dispose()
         If Form IsNot Nothing Then
+            ' notices still on their way are handled while the form is connected: after the disconnect
+            ' they would open an error box on the server's thread, and Mono's X11 driver can then hang
+            ' the test thread
+            Dim quiet As Date = Now.AddSeconds(1)
+            Pump(Function() Now > quiet)
             SetField("_canconnect", False)
             Try
                 Run("DisconnectServer")

@@ -63,6 +63,10 @@ Public Class JobTests
             Harness.Pump(Function() CType(f._players("1"), Player).CurrentPlaylist = "Clips")
             h.Other.Disconnect(pid)
             Harness.Pump(Function() Not f._playerAliveTimestamps.Contains("1"))
+            ' a line of the server's log (a mail that failed) in the server and errors panes
+            h.Other.SendMail(h.OtherId, "a@b.c", "d@e.f", "", "127.0.0.1", "s", "b", 1, False, "", "", False, False)
+            Harness.Pump(Function() h.Lines(f.OutputWindowErrors).Any(Function(l) l.Contains("Server: Mail to d@e.f failed")))
+            Assert.Contains(h.Lines(f.OutputServerApplication), Function(l) l.Contains("Mail to d@e.f failed"))
         End Using
     End Sub
 
@@ -180,6 +184,7 @@ Public Class JobTests
             f.tvPlayers.SelectedNode = PlayerNode(f, "1")
             Dim shown As Integer
             Dim atSave As List(Of Double) = Nothing
+            Dim zoom As Object() = Nothing
             Harness.WithDialog(Of AssignmentEditor)(Sub() h.Run("ToolStripMenuItemAssignments_Click", Nothing, EventArgs.Empty),
                 Sub(ed)
                     Harness.WithDialog(Of PlaylistAssignment)(Sub() Harness.Call(ed, "OpenNewVideoPlaylistAssignment"), Sub(d) d.btnOK.PerformClick())
@@ -192,6 +197,11 @@ Public Class JobTests
                             d.btnOK.PerformClick()
                         End Sub)
                     shown = ed.TimeLine.Items.Count
+                    ' zoom from the menus: hours under days, 200 wide, kept for the next editor
+                    ed.ToolStripSplitButtonIntervalHour.PerformClick()
+                    ed.ToolStripSplitButtonIntervalSize200.PerformClick()
+                    zoom = {ed.TimeLine.MiddleTier.Interval, ed.TimeLine.BottomTier.Interval, ed.TimeLine.IntervalSize, AssignmentInterval, AssignmentIntervalSize}
+                    AssignmentInterval = Janus.Windows.TimeLine.TimeLineInterval.Day : AssignmentIntervalSize = 100
                     ' the audio filter hides the audio item
                     ed.ToolStripButtonAudioIncluded.Checked = False
                     Harness.Call(ed, "ToolStripButtonAudioIncluded_Click", Nothing, EventArgs.Empty)
@@ -206,6 +216,7 @@ Public Class JobTests
                     ed.DialogResult = DialogResult.OK
                 End Sub)
             Assert.Equal(5, shown)
+            Assert.Equal(New Object() {Janus.Windows.TimeLine.TimeLineInterval.Day, Janus.Windows.TimeLine.TimeLineInterval.Hour, 200, Janus.Windows.TimeLine.TimeLineInterval.Hour, 200}, zoom)
             Dim saved = h.Other.Assignments(h.OtherId, 1, False).Cast(Of Assignment).ToDictionary(Function(a) CInt(a.Type))
             ' the Save button and the closing OK both send the server's scale
             Assert.Equal({102.0, 300.0, 200.0, 102.0}, atSave)
@@ -226,8 +237,26 @@ Public Class JobTests
                                          End Sub
         walk(d)
         Dim label As Label = all.OfType(Of Label).First(Function(l) l.Text = "File name:")
-        all.OfType(Of ComboBox).Where(Function(c) c.GetType Is GetType(ComboBox)).OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First.Text = file
-        all.OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+        Dim name As ComboBox = all.OfType(Of ComboBox).Where(Function(c) c.GetType Is GetType(ComboBox)).OrderBy(Function(c) Math.Abs(c.Top - label.Top)).First
+        ' the dialog fills its folder view after it opens and may clear the name meanwhile: typed again until it takes
+        For attempt As Integer = 1 To 20
+            Harness.Pump()
+            If d.DialogResult <> DialogResult.None Then Exit Sub
+            name.Text = file
+            all.OfType(Of Button).First(Function(b) {"Open", "Save"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+        Next
+    End Sub
+
+    ''' <summary>Answers Mono's folder dialog by opening the named nodes of its tree in turn.</summary>
+    Private Shared Sub ChooseFolder(ByVal d As Form, ParamArray names() As String)
+        Dim tv As TreeView = d.Controls.OfType(Of TreeView).Single
+        Dim node As TreeNode = tv.Nodes(0)
+        For Each name As String In names
+            node.Expand()
+            node = node.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = name)
+        Next
+        tv.SelectedNode = node
+        d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
     End Sub
 
     <Fact>
@@ -274,6 +303,19 @@ Public Class JobTests
             details.btnClear.PerformClick()
             Assert.Equal("This playlist contains no files nor folders.", Harness.MessageOf(Sub() details.btnSave.PerformClick()))
             Assert.Equal(0, h.Other.PlaylistItems(h.OtherId, 1, False).Count)
+            ' a folder playlist: the folder is opened in the dialog's tree under the home folder, as a user would
+            Dim mine As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "scheduler-tests-" & Guid.NewGuid.ToString("N"))
+            Directory.CreateDirectory(mine)
+            Try
+                tab.ShowProperties()
+                CType(f.PropertyGrid1.SelectedObject, PlaylistProperties).Selection = PlaylistSelection.Folder
+                Harness.WithDialog(Of Form)(Sub() details.btnAdd.PerformClick(), Sub(d) ChooseFolder(d, "Personal", Path.GetFileName(mine)))
+                details.btnSave.PerformClick()
+                Assert.Equal(mine, CType(h.Other.PlaylistItems(h.OtherId, 1, False)(1), PlaylistItem).Folder)
+                Assert.Equal(PlaylistSelection.Folder, CType(h.Other.Playlists(h.OtherId)("1"), Playlist).Selection)
+            Finally
+                Directory.Delete(mine)
+            End Try
         End Using
     End Sub
 
@@ -395,7 +437,7 @@ Public Class JobTests
         End Using
     End Sub
 
-    <Fact(Skip:="Unreliable in the full run under Mono: the export file dialog is at times left open")>
+    <Fact>
     Public Sub UsageReportShowsConsolidatesAndExports()
         Using h As New Harness(AddressOf Seed)
             Dim start As Date = DateTime.UtcNow.Date.AddHours(1)
@@ -462,7 +504,7 @@ Public Class JobTests
         End Using
     End Sub
 
-    <Fact(Skip:="Unreliable in the full run under Mono: the reconnect at times comes after the check")>
+    <Fact>
     Public Sub TabStripOutputPanesConnectionAndAbout()
         Using h As New Harness(AddressOf Seed)
             Dim f As frmMain = h.Form
@@ -500,13 +542,22 @@ Public Class JobTests
             Assert.Equal(0, f.tvPlayers.Nodes.Count)
             Assert.ThrowsAny(Of Exception)(Sub() h.Other.IsAlive(session))
             h.Run("ButtonCommandFileConnect_Click", Nothing, Nothing)
-            Dim box As Form = Nothing
-            Harness.Pump(Function()
-                             box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.GetType.Name = "MessageBoxForm")
-                             Return box IsNot Nothing
-                         End Function, 15)
-            ' the timer thread connected, then stopped at the licence check
-            box.BeginInvoke(New MethodInvoker(Sub() box.DialogResult = DialogResult.OK))
+            ' the timer thread connects, then stops at the licence check: its box is answered (again, should
+            ' the answer come before the box's own loop starts) until it has gone. This thread handles no
+            ' messages meanwhile: Mono's X11 driver can hang a thread that draws while a box of another
+            ' thread runs its loop.
+            Dim seen As Boolean
+            Dim until As Date = Now.AddSeconds(15)
+            Do While Now < until
+                Dim box As Form = Harness.OpenForms.FirstOrDefault(Function(x) x.GetType.Name = "MessageBoxForm")
+                If box Is Nothing AndAlso seen Then Exit Do
+                If box IsNot Nothing Then
+                    seen = True
+                    box.BeginInvoke(New MethodInvoker(Sub() box.DialogResult = DialogResult.OK))
+                End If
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.True(seen)
             Assert.NotEqual(session, _clientid)
             h.Other.IsAlive(_clientid)
         End Using
