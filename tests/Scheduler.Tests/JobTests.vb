@@ -174,6 +174,21 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub QuickAddDialogsOfTheRibbonAddAssignments()
+        Using h As New Harness(Sub(s, id)
+                                   Seed(s, id)
+                                   s.SaveSetting(id, "Minimum television channel", "1")
+                                   s.SaveSetting(id, "Maximum television channel", "3")
+                               End Sub)
+            Harness.WithDialog(Of PlaylistAssignment)(Sub() h.Run("ButtonCommandNewAssignment_Click", Nothing, Nothing), Sub(d) d.btnOK.PerformClick())
+            Harness.WithDialog(Of TickerAssignment)(Sub() h.Run("ButtonCommandNewTickerAssignment_Click", Nothing, Nothing), Sub(d) d.btnOK.PerformClick())
+            Harness.WithDialog(Of VideoSignalAssignment)(Sub() h.Run("ButtonCommandNewTelevisionAssignment_Click", Nothing, Nothing), Sub(d) d.btnOK.PerformClick())
+            Dim added = h.Other.Assignments(h.OtherId).Cast(Of Assignment).OrderBy(Function(a) a.Type).ToList
+            Assert.Equal({"PC1:1:Clips:", "PC1:3::", "PC1:4::News"}, added.Select(Function(a) a.Player & ":" & a.Type & ":" & a.Playlist & ":" & a.Ticker))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub AssignmentEditorAddsEachKindAndSavesOnTheServersScale()
         Using h As New Harness(Sub(s, id)
                                    Seed(s, id)
