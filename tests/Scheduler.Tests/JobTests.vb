@@ -173,13 +173,15 @@ Public Class JobTests
         End Using
     End Sub
 
+    Private Shared Sub SeedWithTelevision(ByVal s As IServer, ByVal id As Guid)
+        Seed(s, id)
+        s.SaveSetting(id, "Minimum television channel", "1")
+        s.SaveSetting(id, "Maximum television channel", "3")
+    End Sub
+
     <Fact>
     Public Sub QuickAddDialogsOfTheRibbonAddAssignments()
-        Using h As New Harness(Sub(s, id)
-                                   Seed(s, id)
-                                   s.SaveSetting(id, "Minimum television channel", "1")
-                                   s.SaveSetting(id, "Maximum television channel", "3")
-                               End Sub)
+        Using h As New Harness(AddressOf SeedWithTelevision)
             Harness.WithDialog(Of PlaylistAssignment)(Sub() h.Run("ButtonCommandNewAssignment_Click", Nothing, Nothing), Sub(d) d.btnOK.PerformClick())
             Harness.WithDialog(Of TickerAssignment)(Sub() h.Run("ButtonCommandNewTickerAssignment_Click", Nothing, Nothing), Sub(d) d.btnOK.PerformClick())
             Harness.WithDialog(Of VideoSignalAssignment)(Sub() h.Run("ButtonCommandNewTelevisionAssignment_Click", Nothing, Nothing), Sub(d) d.btnOK.PerformClick())
@@ -190,11 +192,7 @@ Public Class JobTests
 
     <Fact>
     Public Sub AssignmentEditorAddsEachKindAndSavesOnTheServersScale()
-        Using h As New Harness(Sub(s, id)
-                                   Seed(s, id)
-                                   s.SaveSetting(id, "Minimum television channel", "1")
-                                   s.SaveSetting(id, "Maximum television channel", "3")
-                               End Sub)
+        Using h As New Harness(AddressOf SeedWithTelevision)
             Dim f As frmMain = h.Form
             f.tvPlayers.SelectedNode = PlayerNode(f, "1")
             Dim shown As Integer
