@@ -205,12 +205,15 @@ Public Class clsLogging
             End If
 
             ' Write Debug information to file
-            Dim intFile As Integer = FreeFile()
-            ' Opened, appended and closed for each line with shared access, so several logging
-            ' threads can write and the date rollover takes effect on the next line.
-            FileOpen(intFile, LogFile(), OpenMode.Append, , OpenShare.Shared)
-            PrintLine(intFile, Now & vbTab & LogMsg)
-            FileClose(intFile)
+            ' Opened, appended and closed for each line with shared access, so the date rollover
+            ' takes effect on the next line. One logging thread at a time: two threads could get
+            ' the same free file number, and the second line would be lost.
+            SyncLock GetType(clsLogging)
+                Dim intFile As Integer = FreeFile()
+                FileOpen(intFile, LogFile(), OpenMode.Append, , OpenShare.Shared)
+                PrintLine(intFile, Now & vbTab & LogMsg)
+                FileClose(intFile)
+            End SyncLock
 
             ' Again only once per day
             If ExpiryDate < Now Then
