@@ -29,6 +29,7 @@ Public NotInheritable Class Harness
     Private ReadOnly _keepAlive As Timer
     Private _watchdog As Windows.Forms.Timer
     Private _stuck As String
+    Private Shared _last As ValneRio.MileLio.Server
 
     Shared Sub New()
         Dim props As New Hashtable From {{"port", 0}, {"bindTo", "127.0.0.1"}, {"machineName", "127.0.0.1"}}
@@ -51,7 +52,10 @@ Public NotInheritable Class Harness
         File.WriteAllText(Path.Combine(Folder, "site.xml"), "<configuration><appSettings /></configuration>")
         File.WriteAllText(Path.Combine(Folder, "database.mdb"), "")
         ValneRio.MileLio.ModServer._EnvironmentVariable_ExecutingAssemblyLocation = Folder
+        ' the server of a harness whose constructor failed, never disposed, would hold "Connect"
+        If _last IsNot Nothing Then RemotingServices.Disconnect(_last)
         Instance = New ValneRio.MileLio.Server
+        _last = Instance
         RemotingServices.Marshal(Instance, "Connect")
         Other = CType(Activator.GetObject(GetType(ValneRio.MileLio.Server), "tcp://127.0.0.1:" & Port & "/Connect"), IServer)
         OtherId = Other.Connect("*", "OTHER", False, Nothing, "", New Hashtable)
