@@ -41,14 +41,8 @@ Public Class SchedulerTests
             Sub()
                 ticks += 1
                 Dim boxOpen As Boolean = False
-                Dim forms As Form()
-                Try
-                    ' The box opens and closes on another thread, which may change the list meanwhile.
-                    forms = Application.OpenForms.Cast(Of Form).ToArray
-                Catch ex As InvalidOperationException
-                    Return
-                End Try
-                For Each f As Form In forms
+                ' The box opens and closes on another thread, which may change the list meanwhile.
+                For Each f As Form In Harness.OpenForms
                     If f.GetType().Name = "MessageBoxForm" Then
                         boxOpen = True
                         If shown Is Nothing Then
