@@ -26,6 +26,8 @@ Public NotInheritable Class Server
     Private _IsDemo, _IsLicensed As Boolean
     Private _EndDate As Date = Today
     Private _MaxSchedulers, _MaxPlayers As Double
+    Private _tickerTexts As New Hashtable
+    Private _tickerRefreshed As New Hashtable
 
     Private Class Session
         Public ID As Guid
@@ -57,7 +59,7 @@ Public NotInheritable Class Server
             End With
         End If
         LoadLicense()
-        _tmr = New System.Threading.Timer(AddressOf DropDeadSessions, Nothing, 5000, 5000)
+        _tmr = New System.Threading.Timer(AddressOf TimerTick, Nothing, 1000, 1000)
     End Sub
 
     Public Overrides Function InitializeLifetimeService() As Object
@@ -100,13 +102,18 @@ Public NotInheritable Class Server
         End Try
     End Sub
 
+    ''' <summary>As clsLicense gives it at its load: demo or licensed up to EndDate only, also when that passes while the service runs.</summary>
+    Private Function LicenseValid() As Boolean
+        Return (_IsDemo Or _IsLicensed) And Now <= _EndDate
+    End Function
+
     Public Overrides Function IsDemo(ByVal clientId As Object) As Boolean
         Touch(clientId)
-        Return _IsDemo
+        Return _IsDemo And LicenseValid()
     End Function
     Public Overrides Function IsLicensed(ByVal clientId As Object) As Boolean
         Touch(clientId)
-        Return _IsLicensed
+        Return _IsLicensed And LicenseValid()
     End Function
     Public Overrides Function EndDate(ByVal clientId As Object) As Date
         Touch(clientId)
@@ -128,14 +135,19 @@ Public NotInheritable Class Server
         Dim sAuthentication As String = Setting(If(s.IsPlayer, "Authentication string player", "Authentication string scheduler"))
         If sAuthentication & "" <> "" AndAlso sAuthentication <> authentication Then Throw New Exception("Authentication failed.")
         SyncLock _lock
-            ' The counts of a valid licence limit the computers connected at once; without one the
-            ' scheduler itself refuses to work after connecting.
-            If _IsDemo Or _IsLicensed Then
+            ' The counts of a valid licence limit the computers connected at once. A player needs one; a
+            ' scheduler without one connects, reads the licence and then refuses to work itself.
+            If LicenseValid() Then
                 Dim others As New Hashtable
                 For Each o As Session In _sessions.Values
                     If o.IsPlayer = s.IsPlayer AndAlso String.Compare(o.ComputerName, computerName, True) <> 0 Then others(o.ComputerName.ToUpper) = o
                 Next
-                If others.Count >= If(s.IsPlayer, _MaxPlayers, _MaxSchedulers) Then Throw New Exception("The license allows no more " & If(s.IsPlayer, "players", "schedulers") & ".")
+                Dim max As Double = _MaxSchedulers
+                Dim sKind As String = "schedulers"
+                If s.IsPlayer Then max = _MaxPlayers : sKind = "players"
+                If others.Count >= max Then Throw New Exception("The license allows no more " & sKind & ".")
+            ElseIf s.IsPlayer Then
+                Throw New Exception("No valid license available or license expired.")
             End If
             _sessions(s.ID.ToString) = s
             If s.Active Then
@@ -224,6 +236,36 @@ Public NotInheritable Class Server
         Catch ex As Exception
             Log(ex.Message, EventLogEntryType.Error)
         End Try
+    End Sub
+
+    ''' <summary>The work of the server's timer, every second.</summary>
+    Private Sub TimerTick(ByVal state As Object)
+        DropDeadSessions(state)
+        RefreshTickerTexts()
+    End Sub
+
+    ''' <summary>
+    ''' Works out anew the text of each ticker whose RefreshRate (seconds) has passed since it was last
+    ''' worked out, and sends it to the players (tTickerTextChanged) when it changed.
+    ''' </summary>
+    Private Sub RefreshTickerTexts()
+        For Each t As Ticker In Items(GetType(Ticker))
+            If t.RefreshRate > 0 AndAlso Now >= CDate(_tickerRefreshed(t.DBID)).AddSeconds(t.RefreshRate) Then
+                _tickerRefreshed(t.DBID) = Now
+                Try
+                    Dim sText As String = TextOf(t)
+                    If sText <> _tickerTexts(t.DBID) & "" Then
+                        _tickerTexts(t.DBID) = sText
+                        Dim notice As New tTickerTextChanged
+                        notice.ID = CDbl(t.DBID)
+                        notice.Text = sText
+                        Send(notice, True, False)
+                    End If
+                Catch ex As Exception
+                    Log("Ticker " & t.Name & ": " & ex.Message, EventLogEntryType.Warning)
+                End Try
+            End If
+        Next
     End Sub
 
     ''' <summary>Writes the line to the event log and sends it to every client (tLogServerMessage).</summary>
@@ -775,6 +817,10 @@ Public NotInheritable Class Server
             t = FromRow(GetType(Ticker), r)
         Next
         If t Is Nothing Then Throw New Exception("Ticker " & tickerId & " does not exist.")
+        Return TextOf(t)
+    End Function
+
+    Private Function TextOf(ByVal t As Ticker) As String
         If t.Mode = TickerDisplayMode.Fixed Then
             Return System.Text.RegularExpressions.Regex.Replace(t.Text & "", "=\{VAR NOW (.*?)\}=", Function(m) Now.ToString(m.Groups(1).Value))
         End If

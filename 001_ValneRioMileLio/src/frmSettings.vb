@@ -3,7 +3,8 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' Site settings shown by ProjectInstaller after install: the port the service listens on, kept as
-''' ServerPortNumber in the config file MileLioServer reads (two folders above AllUsersApplicationData).
+''' ServerPortNumber in the config file MileLioServer reads (CommonApplicationData\ValneRio\mileLio Server.xml,
+''' whichever program shows the form).
 ''' </summary>
 Public Class frmSettings
     Inherits Form
@@ -41,7 +42,7 @@ Public Class frmSettings
 
     Private ReadOnly Property ConfigFileName() As String
         Get
-            Return Path.GetDirectoryName(Path.GetDirectoryName(My.Computer.FileSystem.SpecialDirectories.AllUsersApplicationData)) & "\" & ccProgramName & ".xml"
+            Return Path.Combine(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), ccProgramCompany), ccProgramName & ".xml")
         End Get
     End Property
 

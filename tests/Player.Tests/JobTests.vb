@@ -154,24 +154,38 @@ Public Class ViewerJobs
     ''' <summary>
     ''' Ticker, video signal and streaming video: their assignments start the layers. The ticker
     ''' takes its text from the server with the date fields filled in (the WPF strip itself cannot
-    ''' load under Mono); the video signal opens in its window over the viewer on its channel; the
-    ''' streaming video plays its address in the media player control.
+    ''' load under Mono), and new texts as its refresh rate passes; the video signal opens in its
+    ''' window over the viewer on its channel; the streaming video plays its address in the media
+    ''' player control.
     ''' </summary>
     <Fact>
     Public Sub TickerVideoSignalAndStreamingLayersStart()
         Dim player As Player = Find(Of Player)(Instance.Players(SchedulerSession()), Environment.MachineName)
+        Dim news As Ticker = Find(Of Ticker)(Instance.Tickers(SchedulerSession()), "News")
         Try
             Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = player.Name, .Ticker = "News", .Type = AssignmentType.Ticker, .Priority = PlaylistPriority.Ticker}))
             Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = player.Name, .Type = AssignmentType.Television, .Priority = PlaylistPriority.Television, .TVChannel = 5, .TVMode = TVMode.Window, .TVLeft = 10, .TVTop = 20, .TVWidth = 200, .TVHeight = 150}))
             Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = player.Name, .Type = AssignmentType.MMS, .Priority = PlaylistPriority.P2, .MMSChannel = "mms://127.0.0.1/live"}))
             Assert.True(WaitFor(Function() myViewer._ppTicker IsNot Nothing, 20), "ticker not started")
             Assert.Equal("Hello " & Now.Year, myViewer.TickerLayer.Playlist.TickerText)
+            ' a ticker whose refresh rate has passed gets its text from the server anew
+            news.Text = "Time ={VAR NOW HH:mm:ss}=" : news.RefreshRate = 1
+            Instance.EditTicker(SchedulerSession(), news)
+            Const changed As String = "TickerTextChanged Time ??:??:??"
+            Assert.True(_viewer.Seen(Of tLogPlayerMessage)(Function(n) n.Message Like changed), "ticker text not refreshed")
+            Dim first As String
+            SyncLock _viewer.Notices
+                first = _viewer.Notices.OfType(Of tLogPlayerMessage).First(Function(n) n.Message Like changed).Message
+            End SyncLock
+            Assert.True(_viewer.Seen(Of tLogPlayerMessage)(Function(n) n.Message Like changed AndAlso n.Message <> first), "ticker text refreshed once only")
             Assert.True(WaitFor(Function() myViewer._pptv.Ready AndAlso myViewer._pptv.Visible), "video signal not shown")
             Assert.Equal(New Rectangle(myViewer.Left + 10, myViewer.Top + 20, 200, 150), myViewer._pptv.Bounds)
             Assert.Equal(5, myViewer.TelevisionLayer.Playlist.TVChannel)
             Assert.True(WaitFor(Function() myViewer._ppmms.wmMMS.URL = "mms://127.0.0.1/live" AndAlso myViewer._ppmms.Visible), "stream not played")
         Finally
             Instance.SaveAssignments(SchedulerSession(), 0, CDbl(player.DBID), New Collection)
+            news.Text = "Hello ={VAR NOW yyyy}=" : news.RefreshRate = 0
+            Instance.EditTicker(SchedulerSession(), news)
         End Try
         Assert.True(WaitFor(Function() myViewer.TelevisionLayer.Playlist Is Nothing AndAlso myViewer.MMSLayer.Playlist Is Nothing AndAlso myViewer.TickerLayer.Playlist Is Nothing, 20), "layers not stopped")
     End Sub

@@ -31,6 +31,8 @@ Friend Module Site
         RemotingConfiguration.CustomErrorsMode = CustomErrorsModes.Off
         Port = New Uri(CType(chan.ChannelData, ChannelDataStore).ChannelUris(0)).Port
         Instance = New ValneRio.MileLio.Server
+        ' players connect only under a valid licence
+        License(Instance, Today.AddDays(1), 10)
         RemotingServices.Marshal(Instance, "Connect")
 
         ' Three plain images the player fetches and shows in turn.

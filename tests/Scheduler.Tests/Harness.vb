@@ -12,8 +12,9 @@ Imports ValneRio.MileLio.IServer
 ''' <summary>
 ''' A real Server published at "Connect" on a loopback channel of this test process, and the
 ''' scheduler's frmMain connected to it by its own ConnectServer (active mode: the server pushes
-''' its notices to frmMain's Hoster). The licence check of GetServerData refuses here, so the
-''' harness goes on from the point after it: the populate steps GetServerData would run.
+''' its notices to frmMain's Hoster). The jobs' tests begin behind the licence check of
+''' GetServerData: the harness runs the populate steps GetServerData would run after it, and gives
+''' its server a licence state in memory, so that the tests' players connect.
 ''' </summary>
 Public NotInheritable Class Harness
     Implements IDisposable
@@ -55,6 +56,8 @@ Public NotInheritable Class Harness
         ' the server of a harness whose constructor failed, never disposed, would hold "Connect"
         If _last IsNot Nothing Then RemotingServices.Disconnect(_last)
         Instance = New ValneRio.MileLio.Server
+        ' the jobs' tests begin behind the licence check, and their players connect only under a valid licence
+        If connect Then License(Instance, Today.AddDays(1), 10)
         _last = Instance
         RemotingServices.Marshal(Instance, "Connect")
         Other = CType(Activator.GetObject(GetType(ValneRio.MileLio.Server), "tcp://127.0.0.1:" & Port & "/Connect"), IServer)

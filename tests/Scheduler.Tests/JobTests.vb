@@ -445,8 +445,8 @@ Public Class JobTests
                     maxPlayers = d.txtMaxPlayers.Text
                     d.Close()
                 End Sub)
-            Assert.False(licensed)
-            Assert.Equal("0", maxPlayers)
+            Assert.True(licensed)
+            Assert.Equal("10", maxPlayers)
         End Using
     End Sub
 
@@ -555,22 +555,8 @@ Public Class JobTests
             Assert.Equal(0, f.tvPlayers.Nodes.Count)
             Assert.ThrowsAny(Of Exception)(Sub() h.Other.IsAlive(session))
             h.Run("ButtonCommandFileConnect_Click", Nothing, Nothing)
-            ' the timer thread connects, then stops at the licence check: its box is answered (again, should
-            ' the answer come before the box's own loop starts) until it has gone. This thread handles no
-            ' messages meanwhile: Mono's X11 driver can hang a thread that draws while a box of another
-            ' thread runs its loop.
-            Dim seen As Boolean
-            Dim until As Date = Now.AddSeconds(15)
-            Do While Now < until
-                Dim box As Form = Harness.OpenForms.FirstOrDefault(Function(x) x.GetType.Name = "MessageBoxForm")
-                If box Is Nothing AndAlso seen Then Exit Do
-                If box IsNot Nothing Then
-                    seen = True
-                    box.BeginInvoke(New MethodInvoker(Sub() box.DialogResult = DialogResult.OK))
-                End If
-                Threading.Thread.Sleep(50)
-            Loop
-            Assert.True(seen)
+            ' the timer connects again and, under the licence of the test's server, loads the data anew
+            Harness.Pump(Function() _clientid <> session AndAlso f.tvPlayers.Nodes.Count > 0, 20)
             Assert.NotEqual(session, _clientid)
             h.Other.IsAlive(_clientid)
         End Using

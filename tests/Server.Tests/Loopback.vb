@@ -35,12 +35,16 @@ Friend Module Loopback
         Return folder
     End Function
 
-    ''' <summary>Starts a Server as the program would from that folder and returns a remoting proxy to it.</summary>
-    Public Function StartServer(ByVal folder As String, Optional ByRef instance As Server = Nothing) As IServer
+    ''' <summary>
+    ''' Starts a Server as the program would from that folder and returns a remoting proxy to it; unless
+    ''' licensed is False the test gives it a licence for ten players (see License).
+    ''' </summary>
+    Public Function StartServer(ByVal folder As String, Optional ByRef instance As Server = Nothing, Optional ByVal licensed As Boolean = True) As IServer
         Dim uri As String = "Connect" & Guid.NewGuid.ToString("N")
         SyncLock _lock
             ModServer._EnvironmentVariable_ExecutingAssemblyLocation = folder
             instance = New Server
+            If licensed Then License(instance, Today.AddDays(1), 10)
             RemotingServices.Marshal(instance, uri)
         End SyncLock
         Return CType(Activator.GetObject(GetType(Server), "tcp://127.0.0.1:" & Port() & "/" & uri), IServer)

@@ -59,14 +59,32 @@ Public Class SessionTests
     End Sub
 
     <Fact>
-    Public Sub LicenceIsNotLicensedWhenItsDatabaseCannotBeRead()
-        Dim svr As IServer = StartServer(NewSiteFolder)
+    Public Sub LicenceIsNotLicensedWhenItsDatabaseCannotBeReadAndAdmitsNoPlayer()
+        Dim svr As IServer = StartServer(NewSiteFolder, Nothing, False)
+        ' a scheduler connects, reads the licence and refuses itself; a player is refused by the server
         Dim id As Guid = svr.Connect("*", "A", False, New TestScheduler, "", New Hashtable)
         Assert.False(svr.IsDemo(id))
         Assert.False(svr.IsLicensed(id))
         Assert.Equal(Today, svr.EndDate(id))
         Assert.Equal(0.0, svr.MaxSchedulers(id))
         Assert.Equal(0.0, svr.MaxPlayers(id))
+        Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Function() svr.Connect("*", "PC1", False, New TestPlayer, "", New Hashtable))
+        Assert.Equal("No valid license available or license expired.", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub LicenceLimitsPlayersByCountAndEndsAtItsEndDate()
+        Dim instance As Server = Nothing
+        Dim svr As IServer = StartServer(NewSiteFolder, instance, False)
+        License(instance, Today.AddDays(1), 1)
+        Dim id As Guid = svr.Connect("*", "PC1", False, New TestPlayer, "", New Hashtable)
+        svr.Connect("*", "pc1", False, New TestPlayer, "", New Hashtable)
+        Assert.Equal("The license allows no more players.", Assert.ThrowsAny(Of Exception)(Function() svr.Connect("*", "PC2", False, New TestPlayer, "", New Hashtable)).Message)
+        ' the end date passes while the server runs
+        License(instance, Now.AddSeconds(-1), 1)
+        Assert.False(svr.IsLicensed(id))
+        Assert.Equal("No valid license available or license expired.", Assert.ThrowsAny(Of Exception)(Function() svr.Connect("*", "PC1", False, New TestPlayer, "", New Hashtable)).Message)
+        svr.Connect("*", "S", False, New TestScheduler, "", New Hashtable)
     End Sub
 
     <Fact>
@@ -264,6 +282,22 @@ Public Class PlayerTests
         svr.AddTicker(id, New Ticker With {.Name = "News", .Text = "Year ={VAR NOW yyyy}= news"})
         Dim t As Ticker = svr.Tickers(id)(1)
         Assert.Equal("Year " & Now.Year & " news", svr.TickerText(id, CDbl(t.DBID)))
+    End Sub
+
+    <Fact>
+    Public Sub TickerTextsAreWorkedOutAgainAfterTheirRefreshRateAndSentToPlayers()
+        Dim svr As IServer = StartServer(NewSiteFolder)
+        Dim scheduler As New TestScheduler, player As New TestPlayer
+        Dim id As Guid = svr.Connect("*", "S", True, scheduler, "", New Hashtable)
+        svr.Connect("*", "PC1", True, player, "", New Hashtable)
+        svr.AddTicker(id, New Ticker With {.Name = "Clock", .Text = "Time ={VAR NOW HH:mm:ss}=", .RefreshRate = 2})
+        svr.AddTicker(id, New Ticker With {.Name = "Still", .Text = "Time ={VAR NOW HH:mm:ss}="})
+        WaitFor(Function() OfType(Of tTickerTextChanged)(player.Received).Count >= 2, 10)
+        Dim texts As List(Of tTickerTextChanged) = OfType(Of tTickerTextChanged)(player.Received)
+        Assert.All(texts, Sub(t) Assert.Equal(1.0, t.ID))
+        Assert.NotEqual(texts(0).Text, texts(1).Text)
+        Assert.Matches("^Time \d\d:\d\d:\d\d$", texts(1).Text)
+        Assert.Empty(OfType(Of tTickerTextChanged)(scheduler.Received))
     End Sub
 
     <Fact>
