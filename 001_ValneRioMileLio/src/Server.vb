@@ -1,4 +1,3 @@
-Imports System.Collections.Generic
 Imports System.Data
 Imports System.Drawing
 Imports System.IO
@@ -131,8 +130,11 @@ Public NotInheritable Class Server
 
 #Region "Sessions and notifications"
     Public Overrides Function Connect(ByVal domain As String, ByVal computerName As String, ByVal activeConnection As Boolean, ByVal client As Object, ByVal authentication As String, ByVal extraParameters As Hashtable) As Guid
-        Dim s As New Session With {.ID = Guid.NewGuid, .ComputerName = computerName, .IsPlayer = TypeOf client Is PlayerApplication, .Active = activeConnection AndAlso client IsNot Nothing, .Client = client}
-        Dim sAuthentication As String = Setting(If(s.IsPlayer, "Authentication string player", "Authentication string scheduler"))
+        Dim s As New Session
+        s.ID = Guid.NewGuid : s.ComputerName = computerName : s.IsPlayer = TypeOf client Is PlayerApplication
+        s.Active = activeConnection AndAlso client IsNot Nothing : s.Client = client
+        Dim sAuthentication As String = Setting("Authentication string scheduler")
+        If s.IsPlayer Then sAuthentication = Setting("Authentication string player")
         If sAuthentication & "" <> "" AndAlso sAuthentication <> authentication Then Throw New Exception("Authentication failed.")
         SyncLock _lock
             ' The counts of a valid licence limit the computers connected at once. A player needs one; a
@@ -155,10 +157,14 @@ Public NotInheritable Class Server
                 th.IsBackground = True
                 th.Start(s)
             End If
-            Enqueue(s, New tSetSystemTime With {.Time = DateTime.UtcNow})
-            If s.IsPlayer Then
-                Dim p As Player = PlayerByName(computerName)
-                If p IsNot Nothing Then Send(New tPlayerConnected With {.ID = CDbl(p.DBID)}, False)
+            Dim time As New tSetSystemTime
+            time.Time = DateTime.UtcNow
+            Enqueue(s, time)
+            Dim p As Player = PlayerByName(computerName)
+            If s.IsPlayer And p IsNot Nothing Then
+                Dim connected As New tPlayerConnected
+                connected.ID = CDbl(p.DBID)
+                Send(connected, False)
             End If
         End SyncLock
         Return s.ID
@@ -173,9 +179,11 @@ Public NotInheritable Class Server
     Public Overrides Sub IsAlive(ByVal clientId As Object)
         SyncLock _lock
             Dim s As Session = Touch(clientId)
-            If s.IsPlayer Then
-                Dim p As Player = PlayerByName(s.ComputerName)
-                If p IsNot Nothing Then Send(New tIsAlive With {.ID = CDbl(p.DBID)}, False)
+            Dim p As Player = PlayerByName(s.ComputerName)
+            If s.IsPlayer And p IsNot Nothing Then
+                Dim alive As New tIsAlive
+                alive.ID = CDbl(p.DBID)
+                Send(alive, False)
             End If
         End SyncLock
     End Sub
@@ -216,9 +224,11 @@ Public NotInheritable Class Server
             s.Closed = True
             _sessions.Remove(s.ID.ToString)
             s.Signal.Set()
-            If s.IsPlayer Then
-                Dim p As Player = PlayerByName(s.ComputerName)
-                If p IsNot Nothing Then Send(New tPlayerDisconnected With {.ID = CDbl(p.DBID)}, False)
+            Dim p As Player = PlayerByName(s.ComputerName)
+            If s.IsPlayer And p IsNot Nothing Then
+                Dim disconnected As New tPlayerDisconnected
+                disconnected.ID = CDbl(p.DBID)
+                Send(disconnected, False)
             End If
         End SyncLock
     End Sub
@@ -271,7 +281,10 @@ Public NotInheritable Class Server
     ''' <summary>Writes the line to the event log and sends it to every client (tLogServerMessage).</summary>
     Private Sub Log(ByVal message As String, ByVal eventType As EventLogEntryType)
         WriteToEventLog(message, ccProgramName, eventType, ccEventLogName)
-        Send(New tLogServerMessage With {.EventType = eventType, .Message = message})
+        Dim notice As New tLogServerMessage
+        notice.EventType = eventType
+        notice.Message = message
+        Send(notice)
     End Sub
 
     Private Sub Enqueue(ByVal s As Session, ByVal notice As Object)
@@ -285,7 +298,9 @@ Public NotInheritable Class Server
     Private Function Send(ByVal notice As Object, Optional ByVal toPlayers As Boolean = True, Optional ByVal toSchedulers As Boolean = True, Optional ByVal playerName As String = Nothing) As Integer
         SyncLock _lock
             For Each s As Session In _sessions.Values
-                If If(s.IsPlayer, toPlayers AndAlso (playerName Is Nothing OrElse String.Compare(s.ComputerName, playerName, True) = 0), toSchedulers) Then
+                Dim bSend As Boolean = toSchedulers
+                If s.IsPlayer Then bSend = toPlayers AndAlso (playerName Is Nothing OrElse String.Compare(s.ComputerName, playerName, True) = 0)
+                If bSend Then
                     Enqueue(s, notice)
                     Send += 1
                 End If
@@ -336,10 +351,13 @@ Public NotInheritable Class Server
     Public Overrides Sub SaveSetting(ByVal clientId As Object, ByVal name As String, ByVal value As String)
         SyncLock _lock
             Touch(clientId)
-            Dim rows As List(Of DataRow) = Find("Setting", "Name", name)
-            If rows.Count = 0 Then _db.Tables("Setting").Rows.Add(name, value) Else rows(0)("Value") = value
+            Dim rows As ArrayList = Find("Setting", "Name", name)
+            If rows.Count = 0 Then _db.Tables("Setting").Rows.Add(name, value) Else CType(rows(0), DataRow)("Value") = value
             Save()
-            Send(New tServerSettingEvent With {.Name = name, .Value = value})
+            Dim notice As New tServerSettingEvent
+            notice.Name = name
+            notice.Value = value
+            Send(notice)
         End SyncLock
     End Sub
 #End Region
@@ -377,15 +395,15 @@ Public NotInheritable Class Server
     End Function
 
     ''' <summary>The rows whose column holds value, compared as text without regard to case.</summary>
-    Private Function Find(ByVal table As String, ByVal column As String, ByVal value As Object) As List(Of DataRow)
-        Find = New List(Of DataRow)
+    Private Function Find(ByVal table As String, ByVal column As String, ByVal value As Object) As ArrayList
+        Find = New ArrayList
         For Each r As DataRow In _db.Tables(table).Rows
             If String.Compare(r(column).ToString, CStr(value), True) = 0 Then Find.Add(r)
         Next
     End Function
 
     Private Function RowOf(ByVal value As Object) As DataRow
-        Dim rows As List(Of DataRow) = Find(value.GetType.Name, "DBID", value.DBID & "")
+        Dim rows As ArrayList = Find(value.GetType.Name, "DBID", value.DBID & "")
         If rows.Count = 0 OrElse value.DBID & "" = "" Then Throw New Exception(value.GetType.Name & " " & value.Name & " does not exist.")
         Return rows(0)
     End Function
@@ -393,7 +411,9 @@ Public NotInheritable Class Server
     Private Function Items(ByVal t As Type, Optional ByVal column As String = Nothing, Optional ByVal value As Object = Nothing) As Collection
         Items = New Collection
         SyncLock _lock
-            For Each r As DataRow In If(column Is Nothing, _db.Tables(t.Name).Select(), Find(t.Name, column, value).ToArray)
+            Dim rows As IEnumerable = _db.Tables(t.Name).Select()
+            If column IsNot Nothing Then rows = Find(t.Name, column, value)
+            For Each r As DataRow In rows
                 Dim o As Object = FromRow(t, r)
                 Items.Add(o, o.DBID)
             Next
@@ -420,14 +440,15 @@ Public NotInheritable Class Server
 
     Private Shared Function Notice(ByVal value As Object, ByVal action As EventAction) As Object
         Select Case True
-            Case TypeOf value Is Player : Return New tPlayer With {.Action = action, .Player = value}
-            Case TypeOf value Is Group : Return New tGroup With {.Action = action, .Group = value}
-            Case TypeOf value Is GroupPlayer : Return New tGroupPlayer With {.Action = action, .GroupPlayer = value}
-            Case TypeOf value Is Playlist : Return New tPlaylist With {.Action = action, .Playlist = value}
-            Case TypeOf value Is PlaylistItem : Return New tPlaylistItem With {.Action = action, .PlaylistItem = value}
-            Case TypeOf value Is Ticker : Return New tTicker With {.Action = action, .Ticker = value}
-            Case Else : Return New tAssignment With {.Action = action, .Assignment = value}
+            Case TypeOf value Is Player : Notice = New tPlayer : Notice.Player = value
+            Case TypeOf value Is Group : Notice = New tGroup : Notice.Group = value
+            Case TypeOf value Is GroupPlayer : Notice = New tGroupPlayer : Notice.GroupPlayer = value
+            Case TypeOf value Is Playlist : Notice = New tPlaylist : Notice.Playlist = value
+            Case TypeOf value Is PlaylistItem : Notice = New tPlaylistItem : Notice.PlaylistItem = value
+            Case TypeOf value Is Ticker : Notice = New tTicker : Notice.Ticker = value
+            Case Else : Notice = New tAssignment : Notice.Assignment = value
         End Select
+        Notice.Action = action
     End Function
 
     ''' <summary>Adds a row with a new DBID and notifies everyone. Names of players, groups, playlists and tickers must be unique.</summary>
@@ -508,8 +529,8 @@ Public NotInheritable Class Server
     ''' Makes the stored rows among existing match list: an item whose DBID is stored (and not negative) is
     ''' updated, any other is added, and existing rows missing from list are deleted.
     ''' </summary>
-    Private Sub ReplaceRows(ByVal existing As List(Of DataRow), ByVal list As Collection)
-        Dim kept As New List(Of DataRow)
+    Private Sub ReplaceRows(ByVal existing As ArrayList, ByVal list As Collection)
+        Dim kept As New ArrayList
         For Each value As Object In list
             Dim r As DataRow = Nothing
             For Each e As DataRow In existing
@@ -555,13 +576,14 @@ Public NotInheritable Class Server
     ''' <summary>The items of a playlist in Sequence order.</summary>
     Public Overrides Function PlaylistItems(ByVal clientId As Object, ByVal playlistId As Double, ByVal flag As Boolean) As Collection
         Touch(clientId)
-        Dim list As New List(Of PlaylistItem)
-        For Each item As PlaylistItem In Items(GetType(PlaylistItem), "PlaylistID", playlistId)
-            list.Add(item)
+        Dim list As Collection = Items(GetType(PlaylistItem), "PlaylistID", playlistId)
+        Dim sequences(list.Count - 1) As Double, sorted(list.Count - 1) As PlaylistItem
+        For i As Integer = 1 To list.Count
+            sequences(i - 1) = list(i).Sequence : sorted(i - 1) = list(i)
         Next
-        list.Sort(Function(a, b) a.Sequence.CompareTo(b.Sequence))
+        Array.Sort(sequences, sorted)
         PlaylistItems = New Collection
-        For Each item As PlaylistItem In list
+        For Each item As PlaylistItem In sorted
             PlaylistItems.Add(item, item.DBID)
         Next
     End Function
@@ -610,10 +632,11 @@ Public NotInheritable Class Server
         Touch(clientId)
         SyncLock _lock
             Dim sGroup As String = NameByID(GetType(Group), group.DBID)
-            Dim existing As List(Of DataRow) = Find("GroupPlayer", "Group", sGroup)
+            Dim existing As ArrayList = Find("GroupPlayer", "Group", sGroup)
             Dim list As New Collection
             For Each name As String In playerNames
-                Dim gp As New GroupPlayer With {.Group = sGroup, .Player = name}
+                Dim gp As New GroupPlayer
+                gp.Group = sGroup : gp.Player = name
                 For Each r As DataRow In existing
                     If String.Compare(r("Player") & "", name, True) = 0 Then gp.DBID = r("DBID").ToString
                 Next
@@ -742,13 +765,19 @@ Public NotInheritable Class Server
         Command(clientId, playerName, New tSynchronizeFolder)
     End Sub
     Public Overrides Sub PutFile(ByVal clientId As Object, ByVal playerName As String, ByVal fileName As String, ByVal file() As Byte)
-        Command(clientId, playerName, New tPutFile With {.FileName = fileName, .File = file})
+        Dim notice As New tPutFile
+        notice.FileName = fileName : notice.File = file
+        Command(clientId, playerName, notice)
     End Sub
 #End Region
 
 #Region "Called by players"
     Private Shared Function Info(ByVal fi As System.IO.FileInfo) As IOFileInfo
-        Return New IOFileInfo With {.Name = fi.Name, .FullName = fi.FullName, .CreationTimeUTC = fi.CreationTimeUtc, .LastAccessTimeUTC = fi.LastAccessTimeUtc, .LastWriteTimeUTC = fi.LastWriteTimeUtc, .Attributes = CInt(fi.Attributes)}
+        Info = New IOFileInfo
+        With Info
+            .Name = fi.Name : .FullName = fi.FullName : .Attributes = CInt(fi.Attributes)
+            .CreationTimeUTC = fi.CreationTimeUtc : .LastAccessTimeUTC = fi.LastAccessTimeUtc : .LastWriteTimeUTC = fi.LastWriteTimeUtc
+        End With
     End Function
 
     ''' <summary>Nothing when the file does not exist.</summary>
@@ -762,17 +791,22 @@ Public NotInheritable Class Server
     Public Overrides Function FolderInfo(ByVal clientId As Object, ByVal folder As String, ByVal includeSubFolders As Boolean) As IODirectoryInfo
         Touch(clientId)
         Dim di As New DirectoryInfo(folder)
-        FolderInfo = New IODirectoryInfo With {.Name = di.Name, .Exists = di.Exists}
+        FolderInfo = New IODirectoryInfo
+        FolderInfo.Name = di.Name : FolderInfo.Exists = di.Exists
         If Not di.Exists Then Exit Function
-        Dim files As New List(Of IOFileInfo)
-        For Each fi As System.IO.FileInfo In di.GetFiles("*", If(includeSubFolders, SearchOption.AllDirectories, SearchOption.TopDirectoryOnly))
+        Dim search As SearchOption = SearchOption.TopDirectoryOnly
+        If includeSubFolders Then search = SearchOption.AllDirectories
+        Dim files As New ArrayList
+        For Each fi As System.IO.FileInfo In di.GetFiles("*", search)
             files.Add(Info(fi))
         Next
-        Dim dirs As New List(Of IODirectoryInfo)
+        Dim dirs As New ArrayList
         For Each d As DirectoryInfo In di.GetDirectories
-            dirs.Add(New IODirectoryInfo With {.Name = d.Name, .Exists = True})
+            Dim subFolder As New IODirectoryInfo
+            subFolder.Name = d.Name : subFolder.Exists = True
+            dirs.Add(subFolder)
         Next
-        FolderInfo.SetContent(files.ToArray, dirs.ToArray)
+        FolderInfo.SetContent(files.ToArray(GetType(IOFileInfo)), dirs.ToArray(GetType(IODirectoryInfo)))
     End Function
 
     ''' <summary>The bytes from start, length of them where the file holds them; an empty array at or after the end.</summary>
@@ -793,17 +827,28 @@ Public NotInheritable Class Server
 
     Public Overrides Sub UpdatePlaylistInfo(ByVal clientId As Object, ByVal player As Player, ByVal currentPlaylist As String, ByVal currentFileName As String, ByVal currentSequence As String, ByVal reserved As Double, ByVal nextPlaylist As String, ByVal nextPlaylistAt As Date)
         Touch(clientId)
-        Send(New tPlayerPlaylistInfo With {.Player = player, .CurrentPlaylistName = currentPlaylist, .CurrentPlaylistFileName = currentFileName, .CurrentPlaylistSequence = currentSequence, .NextPlaylistName = nextPlaylist, .NextPlaylistAt = nextPlaylistAt}, False)
+        Dim notice As New tPlayerPlaylistInfo
+        With notice
+            .Player = player : .CurrentPlaylistName = currentPlaylist : .CurrentPlaylistFileName = currentFileName
+            .CurrentPlaylistSequence = currentSequence : .NextPlaylistName = nextPlaylist : .NextPlaylistAt = nextPlaylistAt
+        End With
+        Send(notice, False)
     End Sub
 
     Public Overrides Sub LogPlayerMessage(ByVal clientId As Object, ByVal eventType As EventLogEntryType, ByVal message As String)
-        Send(New tLogPlayerMessage With {.EventType = eventType, .Player = Touch(clientId).ComputerName, .Message = message}, False)
+        Dim notice As New tLogPlayerMessage
+        notice.EventType = eventType : notice.Player = Touch(clientId).ComputerName : notice.Message = message
+        Send(notice, False)
     End Sub
 
     ''' <summary>thumbnail is a BinaryFormatter-serialised Bitmap of the calling player's screen.</summary>
     Public Overrides Sub PlayerThumbnail(ByVal clientId As Object, ByVal thumbnail() As Byte)
         Dim p As Player = PlayerByName(Touch(clientId).ComputerName)
-        If p IsNot Nothing Then Send(New tPlayerThumbnail With {.Player = p, .Thumbnail = thumbnail}, False)
+        If p IsNot Nothing Then
+            Dim notice As New tPlayerThumbnail
+            notice.Player = p : notice.Thumbnail = thumbnail
+            Send(notice, False)
+        End If
     End Sub
 
     ''' <summary>
@@ -822,7 +867,7 @@ Public NotInheritable Class Server
 
     Private Function TextOf(ByVal t As Ticker) As String
         If t.Mode = TickerDisplayMode.Fixed Then
-            Return System.Text.RegularExpressions.Regex.Replace(t.Text & "", "=\{VAR NOW (.*?)\}=", Function(m) Now.ToString(m.Groups(1).Value))
+            Return System.Text.RegularExpressions.Regex.Replace(t.Text & "", "=\{VAR NOW (.*?)\}=", AddressOf NowAs)
         End If
         If t.Database & "" = "" Or t.DataObject & "" = "" Or t.DataField & "" = "" Then Return ""
         Dim dt As New DataTable
@@ -830,11 +875,16 @@ Public NotInheritable Class Server
             cmd.CommandType = CommandType.TableDirect
             oda.Fill(dt)
         End Using
-        Dim values As New List(Of String)
+        Dim values As New ArrayList
         For Each r As DataRow In dt.Rows
             values.Add(r(t.DataField) & "")
         Next
-        Return String.Join(t.RecordSeparator & "", values.ToArray)
+        Return String.Join(t.RecordSeparator & "", CType(values.ToArray(GetType(String)), String()))
+    End Function
+
+    ''' <summary>The time now in the format of a ={VAR NOW format}= placeholder.</summary>
+    Private Shared Function NowAs(ByVal m As System.Text.RegularExpressions.Match) As String
+        Return Now.ToString(m.Groups(1).Value)
     End Function
 #End Region
 
