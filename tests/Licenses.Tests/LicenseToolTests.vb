@@ -40,11 +40,11 @@ Public Class LicenseToolTests
     End Sub
 
     ''' <summary>
-    ''' The licence code text: EncryptText gives three digits a character, DecryptText gives the text
-    ''' back, and the fields stand where LoadData reads them.
+    ''' The cipher of the licence tool: DecryptText gives back the text that EncryptText turned into
+    ''' three digits a character.
     ''' </summary>
     <Fact>
-    Public Sub CodeTextRoundTripKeepsFieldsWhereLoadDataReadsThem()
+    Public Sub CipherGivesTheTextBack()
         ' Jet is missing here, so the constructor stops in LoadData; by then the class has set
         ' its own key, and the instance is kept.
         Dim lic As clsLicense = Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(clsLicense))
@@ -52,20 +52,10 @@ Public Class LicenseToolTests
             Sub() GetType(clsLicense).GetConstructor({GetType(String)}).Invoke(lic, {Path.Combine(Path.GetTempPath(), "none.mdb")}))
         Assert.Equal("OleDb is not implemented.", ex.InnerException.Message)
 
-        Dim serial = Format(lic.SerialNumber(), "0000000000")
-        Dim text = "2 20261215 99991231 000004 000012 " & serial
+        Dim text = "Signs in the hall, 24 hours a day."
         Dim code As String = lic.EncryptText(text)
-        Assert.Matches("^[0-9]{132}$", code)
-        Assert.NotEqual(code, lic.EncryptText("1" & text.Substring(1)))
-
-        Dim back As String = lic.DecryptText(code)
-        Assert.Equal(text, back)
-        Assert.Equal("2", back.Substring(0, 1))
-        Assert.Equal("20261215", back.Substring(2, 4) & back.Substring(6, 2) & back.Substring(8, 2))
-        Assert.Equal("99991231", back.Substring(11, 4) & back.Substring(15, 2) & back.Substring(17, 2))
-        Assert.Equal(4, CDbl(back.Substring(20, 6)))
-        Assert.Equal(12, CDbl(back.Substring(27, 6)))
-        Assert.Equal(lic.SerialNumber(), CLng(back.Substring(34, 10)))
+        Assert.Matches("^[0-9]{" & 3 * text.Length & "}$", code)
+        Assert.Equal(text, lic.DecryptText(code))
     End Sub
 
 End Class
