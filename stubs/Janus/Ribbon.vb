@@ -243,6 +243,8 @@ Namespace Janus.Windows.Ribbon
 
         Public Sub New()
             SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.ResizeRedraw Or ControlStyles.UserPaint, True)
+            ' a ribbon takes no focus when clicked, as a tool strip does
+            SetStyle(ControlStyles.Selectable, False)
             Dock = DockStyle.Top
             BackColor = Color.FromArgb(221, 226, 231)
             ControlBoxMenu.Host = Me

@@ -1,3 +1,4 @@
+Imports System.Collections.Generic
 Imports System.Linq
 Imports ValneRio.mileLio
 Imports ValneRio.MileLio.IServer
@@ -57,6 +58,26 @@ Public Class RuleTests
                 New ValneRio.MileLio.Notifications.tLogServerMessage With {.EventType = EventLogEntryType.Error, .Message = "disk full"}})
             Harness.Pump(Function() h.Lines(h.Form.OutputServerApplication).Count = 2)
             Assert.EndsWith("Server: disk full", h.Lines(h.Form.OutputWindowErrors).Single)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SaveOnTheRibbonSavesTheTabThatHasTheFocus()
+        Using h As New Harness(Sub(s, id) s.AddPlayer(id, New Player With {.Name = "PC1"}))
+            h.Form.OpenPlayerInfo("PC1")
+            Dim tab As PlayerTab = h.Form.TabControlMain.TabPages.OfType(Of PlayerTab).Single
+            _ShowWarningPlayerModified = False
+            tab._properties.Description = "lobby"
+            tab.SelectNextControl(Nothing, True, True, True, False)
+            Assert.True(tab.ContainsFocus)
+            ' a click on the quick-access Save: button down and up, as the display hands them
+            Dim ribbon As Control = h.Form.Ribbon1
+            Dim hits = CType(ribbon.GetType.GetField("_hits", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(ribbon), List(Of KeyValuePair(Of Drawing.Rectangle, Object)))
+            Dim at As Drawing.Point = hits.First(Function(kv) kv.Value Is h.Form.QATBSave).Key.Location
+            For Each msg As Integer In {&H201, &H202}
+                Harness.Call(ribbon, "WndProc", Message.Create(ribbon.Handle, msg, New IntPtr(If(msg = &H201, 1, 0)), New IntPtr((at.Y + 2) << 16 Or (at.X + 2))))
+            Next
+            Assert.Equal("lobby", CType(h.Other.Players(h.OtherId)("1"), Player).Description)
         End Using
     End Sub
 
