@@ -215,9 +215,9 @@ Public Class frmSoftwareDistribution
 
     Dim ctr As Integer
 
-    ' After a run, btnRun acts as the Close button, which only hides the form.
+    ' After a run, btnRun acts as the Close button, which ends the dialog as Cancel does.
     If btnRun.Text = ccCloseText Then
-      Me.Hide()
+      Me.DialogResult = DialogResult.Cancel
     Else
 
       btnRun.Enabled = False

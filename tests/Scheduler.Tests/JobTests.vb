@@ -509,6 +509,8 @@ Public Class JobTests
                         End Sub)
                     d.btnRun.PerformClick()
                 End Sub)
+            Harness.Pump()
+            Assert.True(f.Enabled)
             Assert.Equal(2, files)
             Assert.Equal("Distribution completed without errors.", report)
             Dim sent = h.Other.GetNotifications(pid).Cast(Of Object).ToList
