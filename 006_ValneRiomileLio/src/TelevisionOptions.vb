@@ -33,7 +33,7 @@ Public Class TelevisionOptions
             _MaximumChannel = Value
         End Set
     End Property
-    <Category("Channels"), Description("Give names to your channel numbers."), DesignOnly(False), _
+    <Category("Channel names"), Description("Give names to your channel numbers."), DesignOnly(False), _
        Browsable(True), Bindable(False), [ReadOnly](False), DefaultValue(""), _
        Editor(GetType(ChannelsEditor), GetType(System.Drawing.Design.UITypeEditor))> _
     Public Property Channels() As Collection
