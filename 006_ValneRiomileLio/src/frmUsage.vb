@@ -251,10 +251,6 @@ Public Class frmUsage
                             "# " & _
                             ""
 
-                        If dt.Rows(n).Item("Type") = 1 Then
-                            dt.Rows(n).Item("Type") = dt.Rows(n).Item("Type")
-                        End If
-
                         ' CurrentRows excludes deleted rows. Sorting on start makes the merge
                         ' below see the following plays in time order.
                         CurrentDataView = New DataView(dt, strExpression, "start", DataViewRowState.CurrentRows)

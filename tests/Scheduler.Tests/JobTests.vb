@@ -457,6 +457,8 @@ Public Class JobTests
             h.Other.UsageLog(h.OtherId, "PC1", "Clips", AssignmentType.Video, "a.jpg", start, start.AddMinutes(15))
             h.Other.UsageLog(h.OtherId, "PC1", "Clips", AssignmentType.Video, "a.jpg", start.AddMinutes(15), start.AddMinutes(30))
             h.Other.UsageLog(h.OtherId, "PC1", "Songs", AssignmentType.Audio, "b.mp3", start, start.AddMinutes(5))
+            ' a video row with nothing to merge
+            h.Other.UsageLog(h.OtherId, "PC1", "Clips", AssignmentType.Video, "c.jpg", start, start.AddMinutes(5))
             Dim file As String = Path.Combine(h.Folder, "usage.xml")
             Dim shown, consolidated As Integer
             Harness.WithDialog(Of frmUsage)(Sub() h.Run("ButtonCommandUsage_Click", Nothing, Nothing),
@@ -470,11 +472,11 @@ Public Class JobTests
                     Harness.WithDialog(Of Form)(Sub() d.ButtonExport.PerformClick(), Sub(x) ChooseFile(x, file))
                     d.OK_Button.PerformClick()
                 End Sub)
-            Assert.Equal(3, shown)
-            Assert.Equal(2, consolidated)
+            Assert.Equal(4, shown)
+            Assert.Equal(3, consolidated)
             Dim ds As New DataSet
             ds.ReadXml(file)
-            Assert.Equal(2, ds.Tables(0).Rows.Count)
+            Assert.Equal(3, ds.Tables(0).Rows.Count)
         End Using
     End Sub
 
