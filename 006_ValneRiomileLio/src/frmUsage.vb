@@ -178,7 +178,7 @@ Public Class frmUsage
             End If
 
             ' Computed column that maps type codes 1–5 to labels. Any other code shows as Unknown.
-            dc = New DataColumn("Playlist type", GetType(String), "IIf([Type]=1,'Video playlist',IIf([Type]=2,'Audio playlist',IIf([Type]=3,'Ticker',IIf([Type]=4,'Video signal',IIf([Type]=5,'Streaming video','Unknown')))))")
+            dc = New DataColumn("Playlist type", GetType(String), "IIf([Type]=1,'Video playlist',IIf([Type]=2,'Audio playlist',IIf([Type]=3,'Video signal',IIf([Type]=4,'Ticker',IIf([Type]=5,'Streaming video','Unknown')))))")
             dt.Columns.Add(dc)
 
             If Me.CheckBoxConsolidate.Checked Then

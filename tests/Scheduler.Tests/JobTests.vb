@@ -457,8 +457,10 @@ Public Class JobTests
             h.Other.UsageLog(h.OtherId, "PC1", "Clips", AssignmentType.Video, "a.jpg", start, start.AddMinutes(15))
             h.Other.UsageLog(h.OtherId, "PC1", "Clips", AssignmentType.Video, "a.jpg", start.AddMinutes(15), start.AddMinutes(30))
             h.Other.UsageLog(h.OtherId, "PC1", "Songs", AssignmentType.Audio, "b.mp3", start, start.AddMinutes(5))
-            ' a video row with nothing to merge
+            ' a video row with nothing to merge, a television and a ticker row
             h.Other.UsageLog(h.OtherId, "PC1", "Clips", AssignmentType.Video, "c.jpg", start, start.AddMinutes(5))
+            h.Other.UsageLog(h.OtherId, "PC1", "", AssignmentType.Television, "5", start, start.AddMinutes(5))
+            h.Other.UsageLog(h.OtherId, "PC1", "News", AssignmentType.Ticker, "hello", start, start.AddMinutes(5))
             Dim file As String = Path.Combine(h.Folder, "usage.xml")
             Dim shown, consolidated As Integer
             Harness.WithDialog(Of frmUsage)(Sub() h.Run("ButtonCommandUsage_Click", Nothing, Nothing),
@@ -472,11 +474,12 @@ Public Class JobTests
                     Harness.WithDialog(Of Form)(Sub() d.ButtonExport.PerformClick(), Sub(x) ChooseFile(x, file))
                     d.OK_Button.PerformClick()
                 End Sub)
-            Assert.Equal(4, shown)
-            Assert.Equal(3, consolidated)
+            Assert.Equal(6, shown)
+            Assert.Equal(5, consolidated)
             Dim ds As New DataSet
             ds.ReadXml(file)
-            Assert.Equal(3, ds.Tables(0).Rows.Count)
+            Assert.Equal({"5 Video signal", "a.jpg Video playlist", "b.mp3 Audio playlist", "c.jpg Video playlist", "hello Ticker"},
+                         ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("Item") & " " & r("Playlist type")).OrderBy(Function(x) x))
         End Using
     End Sub
 
