@@ -41,6 +41,7 @@ Public Class TickerTab
             .FontFamily = t.Font
             .FontSize = t.Size
             .Speed = t.Speed
+            .Direction = t.Direction
             .TickerLocation = t.Location
             .TickerText = s
             .Height = CInt(t.Size) + 10

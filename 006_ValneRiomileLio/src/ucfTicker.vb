@@ -1,6 +1,6 @@
 ''' <summary>
-''' The scheduler's ticker preview, hosted by TickerDetails: TickerText scrolls from right to
-''' left through the control in ForeGround on Background, Speed pixels per step. The player
+''' The scheduler's ticker preview, hosted by TickerDetails: TickerText scrolls through the
+''' control in Direction, in ForeGround on Background, at the player's pace. The player
 ''' has its own, WPF-based ucfTicker (part 004); this one draws with GDI+.
 ''' </summary>
 Public Class ucfTicker
@@ -9,6 +9,7 @@ Public Class ucfTicker
     Private WithEvents _timer As New Timer With {.Interval = 40}
     Private _text As String = ""
     Private _x As Single
+    Private _last As Date = Now
     Private _font As Font
     Private _fontFamily As String = "Arial"
     Private _fontSize As Double = 30
@@ -16,6 +17,7 @@ Public Class ucfTicker
     Private _da As Object
 
     Public Speed As Double = 1
+    Public Direction As Server.TickerDirection = Server.TickerDirection.RightLeft
     Public TickerLocation As Double
 
     Public Sub New()
@@ -92,8 +94,17 @@ Public Class ucfTicker
     End Sub
 
     Private Sub _timer_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles _timer.Tick
+        ' One pixel every (100 - Speed) / 5 ms, at least 1 ms, as on the player.
+        Dim duration As Double = (100 - Speed) / 5
+        If duration <= 0 Then duration = 1
+        Dim pixels As Single = CSng(Now.Subtract(_last).TotalMilliseconds / duration)
+        _last = Now
         If _text = "" Then Return
-        _x -= CSng(Math.Max(Speed, 1))
+        If Direction = Server.TickerDirection.LeftRight Then
+            _x += pixels
+        Else
+            _x -= pixels
+        End If
         Invalidate()
     End Sub
 
@@ -101,8 +112,9 @@ Public Class ucfTicker
         MyBase.OnPaint(e)
         If _text = "" Then Return
         Dim w As Single = e.Graphics.MeasureString(_text, _font).Width
-        ' Once the text has left on the left it comes in again from the right.
+        ' Once the text has left on one side it comes in again from the other.
         If _x < -w Then _x = Width
+        If _x > Width Then _x = -w
         Using b As New SolidBrush(ForeColor)
             e.Graphics.DrawString(_text, _font, b, _x, Math.Max(0, (Height - _font.Height) / 2.0F))
         End Using
