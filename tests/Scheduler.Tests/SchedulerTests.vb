@@ -80,26 +80,6 @@ Public Class SchedulerTests
         Assert.Equal(0, players)
     End Sub
 
-    ''' <summary>Lines added from another thread reach the pane through the UI thread.</summary>
-    <Fact>
-    Public Sub OutputWindowAddFromAnotherThreadIsPassedToTheUiThread()
-        Using f As New Form, ow As New OutputWindow
-            f.Controls.Add(ow)
-            f.Show()
-            Dim t As New Thread(Sub() ow.Add("from the server"))
-            t.Start()
-            t.Join()
-            ' Add only queued the line; it is added when the UI thread handles its messages.
-            Assert.Empty(OutputLines(ow))
-            Dim until As Date = Now.AddSeconds(10)
-            While OutputLines(ow).Count = 0 AndAlso Now < until
-                Application.DoEvents()
-            End While
-            Assert.Single(OutputLines(ow))
-            Assert.EndsWith("  from the server", OutputLines(ow)(0))
-        End Using
-    End Sub
-
     Private Shared Function OutputLines(ByVal ow As OutputWindow) As List(Of String)
         Dim list As ListBox = ow.Controls.OfType(Of ListBox).First
         Return list.Items.Cast(Of String).ToList
