@@ -16,7 +16,9 @@ Public Class NewNameDialog
         MaximizeBox = False : MinimizeBox = False : ShowInTaskbar = False
         StartPosition = FormStartPosition.CenterParent
         ClientSize = New Size(320, 90 + extraHeight)
-        Controls.Add(New Label With {.Text = prompt, .Location = New Point(12, 12), .AutoSize = True})
+        Dim lbl As New Label
+        lbl.Text = prompt : lbl.Location = New Point(12, 12) : lbl.AutoSize = True
+        Controls.Add(lbl)
         txtName.SetBounds(12, 32, 296, 22)
         btnOK.Text = "OK" : btnOK.DialogResult = DialogResult.OK : btnOK.Enabled = False
         btnCancel.Text = "Cancel" : btnCancel.DialogResult = DialogResult.Cancel

@@ -20,8 +20,9 @@ Public Class KeyValueGridEditor
         Grid.Columns.Add("Key", keyHeader) : Grid.Columns.Add("Value", valueHeader)
         Grid.Columns(0).ReadOnly = True : Grid.Columns(0).Width = 90
         Grid.Columns(1).AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill
-        Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
-        Dim cancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+        Dim ok As New Button, cancel As New Button
+        ok.Text = "OK" : ok.DialogResult = DialogResult.OK : ok.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
+        cancel.Text = "Cancel" : cancel.DialogResult = DialogResult.Cancel : cancel.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
         ok.SetBounds(252, 323, 75, 25) : cancel.SetBounds(333, 323, 75, 25)
         AcceptButton = ok : CancelButton = cancel
         Controls.AddRange(New Control() {Grid, ok, cancel})

@@ -20,7 +20,8 @@ Public Class TickerTab
                 _preview = _details.UcfTicker1
             Catch ex As Exception
                 ' TickerDetails' designer makes a WPF animation, which needs WPF's assemblies.
-                _preview = New ucfTicker With {.Dock = DockStyle.Top}
+                _preview = New ucfTicker
+                _preview.Dock = DockStyle.Top
                 Controls.Add(_preview)
             End Try
         End If

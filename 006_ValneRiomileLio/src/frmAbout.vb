@@ -13,17 +13,21 @@ Public Class frmAbout
         ClientSize = New Size(360, 170)
         Dim top As Integer = 12
         If ccOEMAboutImage <> "" AndAlso IO.File.Exists(ccOEMAboutImage) Then
-            Dim pb As New PictureBox With {.Image = Image.FromFile(ccOEMAboutImage), .SizeMode = PictureBoxSizeMode.Zoom}
+            Dim pb As New PictureBox
+            pb.Image = Image.FromFile(ccOEMAboutImage) : pb.SizeMode = PictureBoxSizeMode.Zoom
             pb.SetBounds(12, 12, 336, 80)
             Controls.Add(pb)
             top = 100
             ClientSize = New Size(360, 258)
         End If
-        Dim lbl As New Label With {.AutoSize = False, .Text = ccProgramName & vbCrLf & _
+        Dim lbl As New Label
+        lbl.AutoSize = False
+        lbl.Text = ccProgramName & vbCrLf & _
             "Version " & Application.ProductVersion & vbCrLf & vbCrLf & _
-            ccProgramGroupName & " by " & ccProgramCompany & vbCrLf & ccOEMWebsiteURL}
+            ccProgramGroupName & " by " & ccProgramCompany & vbCrLf & ccOEMWebsiteURL
         lbl.SetBounds(12, top, 336, 110)
-        Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
+        Dim ok As New Button
+        ok.Text = "OK" : ok.DialogResult = DialogResult.OK
         ok.SetBounds(273, ClientSize.Height - 37, 75, 25)
         Controls.AddRange(New Control() {lbl, ok})
         AcceptButton = ok : CancelButton = ok

@@ -32,7 +32,9 @@ Public Class frmConnection
                 New Object() {"Server computer name:", txtComputerName}, _
                 New Object() {"Port number:", nudPortNumber}, _
                 New Object() {"Authentication string:", txtAuthenticationString}}
-            Controls.Add(New Label With {.Text = CStr(item(0)), .Location = New Point(12, row + 3), .AutoSize = True})
+            Dim lbl As New Label
+            lbl.Text = CStr(item(0)) : lbl.Location = New Point(12, row + 3) : lbl.AutoSize = True
+            Controls.Add(lbl)
             Dim c As Control = CType(item(1), Control)
             c.SetBounds(150, row, 198, 22)
             Controls.Add(c)

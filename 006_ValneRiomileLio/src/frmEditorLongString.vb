@@ -16,8 +16,9 @@ Public Class frmEditorLongString
         txtValue.ScrollBars = ScrollBars.Vertical
         txtValue.SetBounds(12, 12, 456, 240)
         txtValue.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
-        Dim ok As New Button With {.Text = "OK", .DialogResult = DialogResult.OK, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
-        Dim cancel As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel, .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+        Dim ok As New Button, cancel As New Button
+        ok.Text = "OK" : ok.DialogResult = DialogResult.OK : ok.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
+        cancel.Text = "Cancel" : cancel.DialogResult = DialogResult.Cancel : cancel.Anchor = AnchorStyles.Bottom Or AnchorStyles.Right
         ok.SetBounds(312, 263, 75, 25) : cancel.SetBounds(393, 263, 75, 25)
         CancelButton = cancel
         Controls.AddRange(New Control() {txtValue, ok, cancel})

@@ -6,7 +6,7 @@
 Public Class ucfTicker
     Inherits System.Windows.Forms.UserControl
 
-    Private WithEvents _timer As New Timer With {.Interval = 40}
+    Private WithEvents _timer As New Timer
     Private _text As String = ""
     Private _x As Single
     Private _last As Date = Now
@@ -23,6 +23,7 @@ Public Class ucfTicker
     Public Sub New()
         SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint, True)
         MakeFont()
+        _timer.Interval = 40
         _timer.Start()
     End Sub
 
@@ -42,7 +43,7 @@ Public Class ucfTicker
         End Get
         Set(ByVal value As Color)
             ' A control cannot paint a transparent background of its own: Transparent shows black, as on the player.
-            BackColor = If(value.A = 255, value, Color.Black)
+            If value.A = 255 Then BackColor = value Else BackColor = Color.Black
         End Set
     End Property
 
@@ -89,7 +90,9 @@ Public Class ucfTicker
     Private Sub MakeFont()
         If _fontSize <= 0 Then Return
         ' An unknown family name gives GDI+'s default family.
-        _font = New Font(If(_fontFamily, "Arial"), CSng(_fontSize), GraphicsUnit.Pixel)
+        Dim family As String = _fontFamily
+        If family Is Nothing Then family = "Arial"
+        _font = New Font(family, CSng(_fontSize), GraphicsUnit.Pixel)
         Invalidate()
     End Sub
 
