@@ -20,7 +20,8 @@ Public Class TickerTab
                 _preview = _details.UcfTicker1
             Catch ex As Exception
                 ' TickerDetails' designer makes a WPF animation, which needs WPF's assemblies.
-                _preview = New ucfTicker With {.Dock = DockStyle.Top}
+                _preview = New ucfTicker
+                _preview.Dock = DockStyle.Top
                 Controls.Add(_preview)
             End Try
         End If
@@ -41,6 +42,7 @@ Public Class TickerTab
             .FontFamily = t.Font
             .FontSize = t.Size
             .Speed = t.Speed
+            .Direction = t.Direction
             .TickerLocation = t.Location
             .TickerText = s
             .Height = CInt(t.Size) + 10

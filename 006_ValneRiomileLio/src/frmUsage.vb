@@ -178,7 +178,7 @@ Public Class frmUsage
             End If
 
             ' Computed column that maps type codes 1–5 to labels. Any other code shows as Unknown.
-            dc = New DataColumn("Playlist type", GetType(String), "IIf([Type]=1,'Video playlist',IIf([Type]=2,'Audio playlist',IIf([Type]=3,'Ticker',IIf([Type]=4,'Video signal',IIf([Type]=5,'Streaming video','Unknown')))))")
+            dc = New DataColumn("Playlist type", GetType(String), "IIf([Type]=1,'Video playlist',IIf([Type]=2,'Audio playlist',IIf([Type]=3,'Video signal',IIf([Type]=4,'Ticker',IIf([Type]=5,'Streaming video','Unknown')))))")
             dt.Columns.Add(dc)
 
             If Me.CheckBoxConsolidate.Checked Then
@@ -250,10 +250,6 @@ Public Class frmUsage
                                 Format(CurrentStartTimeZoneAdjusted.Millisecond, "000") & _
                             "# " & _
                             ""
-
-                        If dt.Rows(n).Item("Type") = 1 Then
-                            dt.Rows(n).Item("Type") = dt.Rows(n).Item("Type")
-                        End If
 
                         ' CurrentRows excludes deleted rows. Sorting on start makes the merge
                         ' below see the following plays in time order.
