@@ -7,11 +7,15 @@ Partial Public Class frmViewer
     ''' <summary>
     ''' Starts a schedule on its layer, called by the layer's scheduler. For video and audio the
     ''' scheduler has already set CurrentPlaylist and CurrentPlaylistItems, and the first ready item
-    ''' plays. The ticker runs in its own dialog on its own STA thread; the video signal and the
-    ''' streaming video are started on the thread of their forms.
+    ''' plays. Every layer is started on the viewer's thread, where its forms live; the ticker
+    ''' then runs in its own dialog on its own STA thread.
     ''' </summary>
     Public Sub StartPlaylist(ByVal _AssignmentType As AssignmentType, ByVal Schedule As clsLocalDatabase.Schedule)
         Try
+            If InvokeRequired Then
+                Invoke(New StartPlaylistDel(AddressOf StartPlaylist), _AssignmentType, Schedule)
+                Exit Sub
+            End If
             If Stopping Then Exit Sub
             myLogging.LogEvent("Starting playlist " & Schedule.Name, EventLogEntryType.Information)
 

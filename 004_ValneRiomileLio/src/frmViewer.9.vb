@@ -338,6 +338,7 @@ Partial Public Class frmViewer
     Public Delegate Sub ImageOpacityCallback(ByVal id As Byte, ByVal value As Double)
     Public Delegate Sub ImageUpdateCallback(ByVal id As Byte, ByVal remotefilename As String, ByVal localfilename As String, ByVal animation As Server.PlaylistImageAnimation, ByVal animationspeed As Server.PlaylistImageAnimationSpeed)
     Public Delegate Sub MMSStartDel(ByVal value As clsLocalDatabase.Schedule)
+    Public Delegate Sub StartPlaylistDel(ByVal _AssignmentType As Server.AssignmentType, ByVal Schedule As clsLocalDatabase.Schedule)
     Public Delegate Sub StartPowerPointDel()
     Public Delegate Sub StopDel()
     Public Delegate Sub StopPowerPointDel()
