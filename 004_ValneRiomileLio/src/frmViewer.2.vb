@@ -736,8 +736,8 @@ Partial Public Class frmViewer
         'set size for powerpoint media slidehows (TV and MMS)
 
 
+        If _pptv Is Nothing Then
         _pptv = New frmTV
-        ' A new TV form is created on every call to SetFormSize.
         _pptv.Left = 0
         _pptv.Top = 0
         _pptv.Width = 0
@@ -754,8 +754,10 @@ Partial Public Class frmViewer
         ' then position itself before the TV command resizes it.
         _pptv.Show()
         _pptv.Visible = False
+        End If
 
 
+        If _ppmms Is Nothing Then
         _ppmms = New frmMMS
         _ppmms.Left = 0
         _ppmms.Top = 0
@@ -770,6 +772,7 @@ Partial Public Class frmViewer
         _ppmms.ContextMenuStrip = Me.ContextMenuStrip1
         _ppmms.Show()
         _ppmms.Visible = False
+        End If
 
         MoveMouse()
 
