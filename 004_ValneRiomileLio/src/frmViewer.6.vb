@@ -520,7 +520,6 @@ Partial Public Class frmViewer
             If Stopping = True Then Exit Sub
             If InTime = True Then Exit Sub
             InTime = True
-            _tmrFlashWatch.Interval = 25
             ' FlashStart sets Loop to False, so IsPlaying turns False at the end of the movie and
             ' the next item is requested.
             If Flash.IsPlaying = False Then

@@ -152,6 +152,27 @@ Public Class ViewerJobs
     End Sub
 
     ''' <summary>
+    ''' Flash movies: a movie plays to its end, then the item after it gets its whole time.
+    ''' </summary>
+    <Fact>
+    Public Sub TheItemAfterAFlashMoviePlays()
+        ' An uncompressed SWF: no stage, one frame a second, one frame.
+        Dim swf As String = Path.Combine(Media, "Movie.swf")
+        File.WriteAllBytes(swf, {70, 87, 83, 6, 13, 0, 0, 0, 0, 0, 1, 1, 0})
+        Try
+            Instance.AddPlaylist(SchedulerSession(), New Playlist With {.Name = "Movie", .Type = PlaylistType.Video, .CopyLocal = True, .AdvanceTime = 2})
+            Instance.SavePlaylistItems(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Movie"), New Collection From {New PlaylistItem With {.Sequence = 1, .FileName = Path.Combine(Media, "Blue.png")}, New PlaylistItem With {.Sequence = 2, .FileName = swf}, New PlaylistItem With {.Sequence = 3, .FileName = Path.Combine(Media, "Red.png")}})
+            Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = Environment.MachineName, .Playlist = "Movie", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P1}))
+            Assert.True(WaitFor(Function() myViewer.Flash.Movie.EndsWith(".swf"), 20), "movie not played")
+            Assert.True(Shows(Color.Red), "item after the movie not shown")
+            Thread.Sleep(1000)
+            Assert.Equal(Color.Red.ToArgb, Showing().ToArgb)
+        Finally
+            Instance.DeletePlaylist(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Movie"))
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Ticker, video signal and streaming video: their assignments start the layers. The ticker
     ''' takes its text from the server with the date fields filled in (the WPF strip itself cannot
     ''' load under Mono); the video signal opens in its window over the viewer on its channel; the
