@@ -214,9 +214,9 @@ Public Class clsSynchronization
             Set(ByVal value As String)
                 _from = value
 
-                ' The trailing backslash lets file and folder names be appended directly to _from.
-                If _from.EndsWith("\") = False Then
-                    _from = _from & "\"
+                ' The trailing separator lets file and folder names be appended directly to _from.
+                If _from.EndsWith(Path.DirectorySeparatorChar) = False Then
+                    _from = _from & Path.DirectorySeparatorChar
                 End If
             End Set
         End Property
@@ -228,10 +228,10 @@ Public Class clsSynchronization
             Set(ByVal value As String)
                 _to = value
 
-                ' The trailing backslash lets names be appended directly to _to, and
+                ' The trailing separator lets names be appended directly to _to, and
                 ' IsBelowLocalFolder relies on it.
-                If _to.EndsWith("\") = False Then
-                    _to = _to & "\"
+                If _to.EndsWith(Path.DirectorySeparatorChar) = False Then
+                    _to = _to & Path.DirectorySeparatorChar
                 End If
             End Set
         End Property
@@ -325,10 +325,10 @@ Public Class clsSynchronization
                                 ' entirely.
                                 If IsBelowLocalFolder(FolderToCheck & s.Name) = False Then Continue For
                             Else
-                                ' At the root, FolderToCheck is _to and already ends in "\". Below
+                                ' At the root, FolderToCheck is _to and already ends in a separator. Below
                                 ' it, _to & SubFolderName has no trailing separator, so one is
                                 ' inserted here and in every path built for a subfolder.
-                                If IsBelowLocalFolder(FolderToCheck & "\" & s.Name) = False Then Continue For
+                                If IsBelowLocalFolder(FolderToCheck & Path.DirectorySeparatorChar & s.Name) = False Then Continue For
                             End If
 
                             If SubFolderName = "" Then
@@ -353,17 +353,17 @@ Public Class clsSynchronization
                                     End Try
                                 End If
                             Else
-                                If Files.Contains(FolderToCheck & "\" & s.Name) = True Then Files.Remove(FolderToCheck & "\" & s.Name)
+                                If Files.Contains(FolderToCheck & Path.DirectorySeparatorChar & s.Name) = True Then Files.Remove(FolderToCheck & Path.DirectorySeparatorChar & s.Name)
 
                                 If IncludeSubFolders = True Then
                                     Try
-                                        SynchronizeFolder(FolderName, False, SubFolderName & "\" & s.Name)
+                                        SynchronizeFolder(FolderName, False, SubFolderName & Path.DirectorySeparatorChar & s.Name)
                                     Catch ex As Exception
 
                                     End Try
                                 Else
                                     Try
-                                        SynchronizeFolder(FolderName, True, SubFolderName & "\" & s.Name)
+                                        SynchronizeFolder(FolderName, True, SubFolderName & Path.DirectorySeparatorChar & s.Name)
                                     Catch ex As Exception
 
                                     End Try
@@ -431,7 +431,7 @@ Public Class clsSynchronization
                             If SubFolderName = "" Then
                                 FullFileName = _to & s.Name
                             Else
-                                FullFileName = _to & SubFolderName & "\" & s.Name
+                                FullFileName = _to & SubFolderName & Path.DirectorySeparatorChar & s.Name
                             End If
 
                             ' Whatever remains in Files exists locally but not on the server, and
@@ -457,7 +457,7 @@ Public Class clsSynchronization
                             If SubFolderName = "" Then
                                 FullFileName = _to & s.Name
                             Else
-                                FullFileName = _to & SubFolderName & "\" & s.Name
+                                FullFileName = _to & SubFolderName & Path.DirectorySeparatorChar & s.Name
                             End If
 
                             ' Thumbs.db is never copied. ToUpper makes the check case-insensitive.
@@ -620,7 +620,7 @@ Public Class clsSynchronization
                 Dim basePath As String = Path.GetFullPath(_to)
                 Dim fullPath As String = Path.GetFullPath(LocalPath)
 
-                ' The trailing backslash on _to stays in basePath, so "C:\Content2\x" does not
+                ' The trailing separator on _to stays in basePath, so "C:\Content2\x" does not
                 ' count as below "C:\Content\". The length test rejects the root itself. A name
                 ' like "..\Other" resolves outside the root and fails the test. Any path
                 ' GetFullPath cannot parse also returns False.

@@ -201,7 +201,8 @@ Public Class ViewerJobs
     ''' Folder synchronization: switched on for the player, the local folder, missing, is due at
     ''' once on the player's schedule and becomes a mirror of the server's folder, sub folders and
     ''' file times included; the scheduler's "synchronize now" mirrors it again and removes what the
-    ''' server no longer has. The next run is then due on the schedule (daily: at midnight).
+    ''' server no longer has. The next run is then due on the schedule (daily: at midnight). A pass
+    ''' with nothing changed copies and deletes nothing.
     ''' </summary>
     <Fact>
     Public Sub SynchronizesTheServerFolderOnDemand()
@@ -220,6 +221,17 @@ Public Class ViewerJobs
             File.WriteAllText(Path.Combine(local, "stale.txt"), "old")
             Instance.SynchronizeFolder(SchedulerSession(), player.Name)
             Assert.True(WaitFor(Function() Not File.Exists(Path.Combine(local, "stale.txt"))), "not mirrored on demand")
+            ' Once the pass is over and its notices are in, another pass with nothing changed copies and deletes nothing.
+            Assert.True(WaitFor(Function() Not mySynchronization.SynchronizationRunning()))
+            Thread.Sleep(1000)
+            SyncLock _viewer.Notices
+                _viewer.Notices.Clear()
+            End SyncLock
+            Instance.SynchronizeFolder(SchedulerSession(), player.Name)
+            Assert.True(_viewer.Seen(Of tLogPlayerMessage)(Function(n) n.Message = "File synchronization done."), "second pass not run")
+            SyncLock _viewer.Notices
+                Assert.DoesNotContain(_viewer.Notices.OfType(Of tLogPlayerMessage), Function(n) n.Message.StartsWith("Synchronizing file ") OrElse (n.Message.StartsWith("File ") AndAlso n.Message.EndsWith(" deleted.")))
+            End SyncLock
         Finally
             player.FolderSynchronization = False
             Instance.EditPlayer(SchedulerSession(), player)
