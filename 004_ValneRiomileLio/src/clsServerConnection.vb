@@ -212,7 +212,7 @@ Public Class clsServerConnection
         Try
             If _server Is Nothing Then Exit Sub
             Dim s As String = _server.GetSetting(_clientid, "Player Send Thumbnails Enabled")
-            If s IsNot Nothing Then myPlayer.ThumbnailsEnabled = (s = "1")
+            If s IsNot Nothing Then myPlayer.ThumbnailsEnabled = (s <> "0")
             s = _server.GetSetting(_clientid, "Player Send Thumbnails Interval")
             If IsNumeric(s) AndAlso CDbl(s) > 0 Then myPlayer.ThumbnailsInterval = CDbl(s)
             s = _server.GetSetting(_clientid, "Player Dead")

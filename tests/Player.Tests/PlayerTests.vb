@@ -157,6 +157,25 @@ Public Class PlayerTests
     End Sub
 
     ''' <summary>
+    ''' Thumbnails: the scheduler's server options save the switch as CInt of the check box, "0"
+    ''' or "-1"; the connected player follows each change.
+    ''' </summary>
+    <Fact>
+    Public Sub ThumbnailsFollowTheSchedulersSwitch()
+        Configure(True)
+        Try
+            myServer.Start()
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            Instance.SaveSetting(SchedulerSession(), "Player Send Thumbnails Enabled", CInt(False))
+            Assert.True(WaitFor(Function() Not myPlayer.ThumbnailsEnabled), "not turned off")
+            Instance.SaveSetting(SchedulerSession(), "Player Send Thumbnails Enabled", CInt(True))
+            Assert.True(WaitFor(Function() myPlayer.ThumbnailsEnabled), "not turned on")
+        Finally
+            myServer.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' A computer the server has no player record for is not connected: it keeps trying, and its
     ''' session is not left open on the server.
     ''' </summary>
