@@ -76,18 +76,19 @@ Public Class clsPlayer
 
         Try
 
-            Dim RATKey As String = "HKEY_CURRENT_USER\SOFTWARE\ValneRio\DataPoint RT 1.1"
+            Dim SubKey As String = "SOFTWARE\ValneRio\DataPoint RT 1.1"
+            Dim RATKey As String = "HKEY_CURRENT_USER\" & SubKey
 
             'Remote Folder Synchronisation
 
             Dim RemoteSyncDir As String = ""
             If Player.FolderSynchronization = True Then RemoteSyncDir = Player.RemoteFolder
 
-            If My.Computer.Registry.CurrentUser.OpenSubKey(RATKey) Is Nothing Then
-                My.Computer.Registry.CurrentUser.CreateSubKey(RATKey)
+            If My.Computer.Registry.CurrentUser.OpenSubKey(SubKey) Is Nothing Then
+                My.Computer.Registry.CurrentUser.CreateSubKey(SubKey)
             End If
 
-            My.Computer.Registry.CurrentUser.OpenSubKey(RATKey, True).CreateSubKey("RemoteSyncFolder")
+            My.Computer.Registry.CurrentUser.OpenSubKey(SubKey, True).CreateSubKey("RemoteSyncFolder")
             ' SetValue takes the full path including the hive name.
             My.Computer.Registry.SetValue(RATKey, "RemoteSyncFolder", RemoteSyncDir, RegistryValueKind.String)
 
@@ -96,11 +97,11 @@ Public Class clsPlayer
             Dim LocalSyncDir As String = ""
             If Player.FolderSynchronization = True Then LocalSyncDir = Player.LocalFolder
 
-            If My.Computer.Registry.CurrentUser.OpenSubKey(RATKey) Is Nothing Then
-                My.Computer.Registry.CurrentUser.CreateSubKey(RATKey)
+            If My.Computer.Registry.CurrentUser.OpenSubKey(SubKey) Is Nothing Then
+                My.Computer.Registry.CurrentUser.CreateSubKey(SubKey)
             End If
 
-            My.Computer.Registry.CurrentUser.OpenSubKey(RATKey, True).CreateSubKey("LocalSyncFolder")
+            My.Computer.Registry.CurrentUser.OpenSubKey(SubKey, True).CreateSubKey("LocalSyncFolder")
             My.Computer.Registry.SetValue(RATKey, "LocalSyncFolder", LocalSyncDir, RegistryValueKind.String)
 
         Catch ex As Exception
