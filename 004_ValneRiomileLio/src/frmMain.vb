@@ -386,7 +386,7 @@ Public Class frmMain
 
         If myText <> "" Then
             'screen saver mode
-            Dim bStartedBefore As Boolean = Not (myViewer Is Nothing)
+            Dim bStartedBefore As Boolean = Not (myViewer Is Nothing) Or (_threadfrm IsNot Nothing AndAlso _threadfrm.IsAlive)
 
             'the screen saver is disabled, trigger by filechanged
             If myText = "0" Then

@@ -85,8 +85,9 @@ Public Module modVars
         Catch ex As Exception
             myLogging.LogEvent("Failed to run viewer: " & ex.Message, EventLogEntryType.Error)
         Finally
-            If myViewer Is viewer Then myViewer = Nothing
+            ' Cleared last: while this thread lives, a viewer is either in myViewer or not yet made.
             If viewer IsNot Nothing Then viewer.Dispose()
+            If myViewer Is viewer Then myViewer = Nothing
         End Try
     End Sub
 
