@@ -3,7 +3,7 @@ Imports System.Diagnostics
 Public Class LauncherTests
 
     ''' <summary>
-    ''' Player.exe, started as its users start it, moves its Upgrade folder's files and subfolders
+    ''' Player.EXE, started as its users start it, moves its Upgrade folder's files and subfolders
     ''' into its own folder and starts the PlayerKernel.EXE beside it with its first argument.
     ''' </summary>
     <Fact>
@@ -14,14 +14,14 @@ Public Class LauncherTests
         Dim upgrade = Path.Combine(home, ".config", "ValneRio", "mileLio Enterprise Edition", "mileLio Player", "Upgrade")
         Directory.CreateDirectory(prog)
         Directory.CreateDirectory(Path.Combine(upgrade, "sub"))
-        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Player.exe"), Path.Combine(prog, "Player.exe"))
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Player.EXE"), Path.Combine(prog, "Player.EXE"))
         File.WriteAllText(Path.Combine(upgrade, "new.txt"), "new")
         File.WriteAllText(Path.Combine(upgrade, "sub", "x.txt"), "x")
         Dim kernel = Path.Combine(prog, "PlayerKernel.EXE")
         File.WriteAllText(kernel, "#!/bin/sh" & vbLf & "echo ""started $*"" > """ & Path.Combine(prog, "kernel.out") & """" & vbLf)
         Process.Start("chmod", "+x """ & kernel & """").WaitForExit()
 
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(prog, "Player.exe") & """ /screensaver")
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(prog, "Player.EXE") & """ /screensaver")
         psi.UseShellExecute = False
         psi.EnvironmentVariables("HOME") = home
         psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(home, ".config")
