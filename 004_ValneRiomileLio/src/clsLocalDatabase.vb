@@ -412,8 +412,7 @@ Public Class clsLocalDatabase
             ' Only the window from 75 minutes before now to 15 minutes after now is kept. For
             ' example, at 12:00 an item running 08:00 to 18:00 is stored as 10:45 to 12:15.
             ' Now is taken at the whole minute, so clamped items fall on the same minute slots as
-            ' each other and as items starting on the minute (with the seconds of Now, two
-            ' overlapping items took turns every few seconds, and the winner's end came at once).
+            ' each other and as items starting on the minute.
             Dim NowMinute As Date = Now
             NowMinute = NowMinute.AddTicks(-(NowMinute.Ticks Mod TimeSpan.TicksPerMinute))
             If TimeFrom < NowMinute.AddMinutes(-75) Then

@@ -206,8 +206,8 @@ Public Class clsLogging
 
             ' Write Debug information to file
             ' Opened, appended and closed for each line with shared access, so the date rollover
-            ' takes effect on the next line. One logging thread at a time: two threads could get
-            ' the same free file number, and the second line would be lost.
+            ' takes effect on the next line. One logging thread at a time, each with its own free
+            ' file number.
             SyncLock GetType(clsLogging)
                 Dim intFile As Integer = FreeFile()
                 FileOpen(intFile, LogFile(), OpenMode.Append, , OpenShare.Shared)

@@ -543,7 +543,7 @@ Partial Public Class frmViewer
                 Return False
             End If
             ' Without CopyLocal the item plays from the server's file itself: there is no copy to
-            ' renew (CopyFile copies nothing then, and the item would be marked missing).
+            ' renew.
             If Not CurrentPlaylist.CopyLocal Then Return False
             ' Presetting the known timestamp means a SocketException below leaves f equal to the
             ' item, so nothing is copied.
