@@ -221,17 +221,19 @@ Public Class ViewerJobs
             File.WriteAllText(Path.Combine(local, "stale.txt"), "old")
             Instance.SynchronizeFolder(SchedulerSession(), player.Name)
             Assert.True(WaitFor(Function() Not File.Exists(Path.Combine(local, "stale.txt"))), "not mirrored on demand")
-            ' Once the pass is over and its notices are in, another pass with nothing changed copies and deletes nothing.
+            ' Once the pass is over, another pass with nothing changed copies and deletes nothing.
             Assert.True(WaitFor(Function() Not mySynchronization.SynchronizationRunning()))
             Thread.Sleep(1000)
-            SyncLock _viewer.Notices
-                _viewer.Notices.Clear()
-            End SyncLock
+            Dim before As Integer = _viewer.Notices.Count
+            Dim pass As List(Of String) = Nothing
             Instance.SynchronizeFolder(SchedulerSession(), player.Name)
-            Assert.True(_viewer.Seen(Of tLogPlayerMessage)(Function(n) n.Message = "File synchronization done."), "second pass not run")
-            SyncLock _viewer.Notices
-                Assert.DoesNotContain(_viewer.Notices.OfType(Of tLogPlayerMessage), Function(n) n.Message.StartsWith("Synchronizing file ") OrElse (n.Message.StartsWith("File ") AndAlso n.Message.EndsWith(" deleted.")))
-            End SyncLock
+            Assert.True(WaitFor(Function()
+                                    SyncLock _viewer.Notices
+                                        pass = _viewer.Notices.Skip(before).OfType(Of tLogPlayerMessage).Select(Function(n) n.Message).ToList
+                                    End SyncLock
+                                    Return pass.Contains("File synchronization done.")
+                                End Function), "second pass not run")
+            Assert.DoesNotContain(pass, Function(m) m.StartsWith("Synchronizing file ") OrElse (m.StartsWith("File ") AndAlso m.EndsWith(" deleted.")))
         Finally
             player.FolderSynchronization = False
             Instance.EditPlayer(SchedulerSession(), player)
