@@ -1509,7 +1509,10 @@ NextRecord:
         NextPlaylist(type) = GetNextPlaylist(type)
         ' The server is told the viewer's current and next playlist when they change.
         If type = Server.AssignmentType.Playlist And Not myViewer Is Nothing Then
-            Dim info As String = If(CurrentPlaylist(type) Is Nothing, "", CurrentPlaylist(type).Name) & vbLf & If(NextPlaylist(type) Is Nothing, "", NextPlaylist(type).Name & " " & NextPlaylist(type).TimeFrom)
+            Dim info As String = ""
+            If Not CurrentPlaylist(type) Is Nothing Then info = CurrentPlaylist(type).Name
+            info &= vbLf
+            If Not NextPlaylist(type) Is Nothing Then info &= NextPlaylist(type).Name & " " & NextPlaylist(type).TimeFrom
             If info <> _PlaylistInfoSent Then
                 _PlaylistInfoSent = info
                 UpdateServerPlaylistInfo()

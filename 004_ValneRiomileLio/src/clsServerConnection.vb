@@ -236,15 +236,30 @@ Public Class clsServerConnection
     ''' can time the next one.
     ''' </summary>
     Public Sub ScreenCapture(ByVal clientid As Object, ByVal hwnd As IntPtr)
-        Dim t As New Thread(Sub() SendThumbnail(clientid, hwnd))
+        Dim c As New ScreenCaptureThread
+        c.Parent = Me
+        c.ClientID = clientid
+        c.Hwnd = hwnd
+        Dim t As New Thread(AddressOf c.StartThread)
         t.IsBackground = True
         t.Start()
     End Sub
 
+    Private Class ScreenCaptureThread
+        Public Parent As clsServerConnection
+        Public ClientID As Object
+        Public Hwnd As IntPtr
+
+        Public Sub StartThread()
+            Parent.SendThumbnail(ClientID, Hwnd)
+        End Sub
+    End Class
+
     Private Sub SendThumbnail(ByVal clientid As Object, ByVal hwnd As IntPtr)
         Try
             Dim f As Control = Control.FromHandle(hwnd)
-            Dim r As Rectangle = If(f Is Nothing, Screen.PrimaryScreen.Bounds, f.Bounds)
+            Dim r As Rectangle = Screen.PrimaryScreen.Bounds
+            If f IsNot Nothing Then r = f.Bounds
             Using shot As New Bitmap(r.Width, r.Height)
                 Using g As Graphics = Graphics.FromImage(shot)
                     g.CopyFromScreen(r.Location, Point.Empty, r.Size)

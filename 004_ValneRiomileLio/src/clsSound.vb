@@ -27,7 +27,8 @@ Public Class clsSound
     ''' word, each 0 to &amp;HFFFF. Muted means level 0; the volume is kept for unmuting.
     ''' </summary>
     Private Sub Apply()
-        Dim level As UInteger = If(_mute, 0UI, CUInt(_volume * &HFFFF / 100))
+        Dim level As UInteger = 0
+        If Not _mute Then level = CUInt(_volume * &HFFFF / 100)
         waveOutSetVolume(IntPtr.Zero, (level << 16) Or level)
     End Sub
 

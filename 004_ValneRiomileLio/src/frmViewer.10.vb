@@ -34,15 +34,8 @@ Partial Public Class frmViewer
                     ticker.Parent = Me
                     ticker.Schedule = Schedule
                     _ppTicker = ticker
-                    ' Start blocks in ShowDialog until the ticker is stopped. An exception on the
-                    ' thread is logged, as one there would end the process.
-                    _tTickerThread = New Thread(Sub()
-                                                    Try
-                                                        ticker.Start()
-                                                    Catch ex As Exception
-                                                        myLogging.LogEvent("Failed to show ticker " & Schedule.Name & ": " & ex.Message, EventLogEntryType.Error)
-                                                    End Try
-                                                End Sub)
+                    ' Start blocks in ShowDialog until the ticker is stopped.
+                    _tTickerThread = New Thread(AddressOf ticker.StartThread)
                     _tTickerThread.SetApartmentState(ApartmentState.STA)
                     _tTickerThread.IsBackground = True
                     _tTickerThread.Start()
@@ -71,12 +64,16 @@ Partial Public Class frmViewer
         End Get
         Set(ByVal value As DialogResult)
             If InvokeRequired Then
-                Invoke(New MethodInvoker(Sub() MyBase.DialogResult = value))
+                Invoke(New DialogResultDel(AddressOf SetDialogResult), value)
             Else
                 MyBase.DialogResult = value
             End If
         End Set
     End Property
+
+    Private Sub SetDialogResult(ByVal value As DialogResult)
+        DialogResult = value
+    End Sub
 
     ''' <summary>
     ''' Puts the mouse pointer in the bottom right corner of the viewer, out of the content, and
@@ -141,6 +138,22 @@ Partial Public Class frmViewer
     Private Function MonitorsVertical() As Double
         Return SystemInformation.VirtualScreen.Height / Screen.PrimaryScreen.Bounds.Height
     End Function
+
+    Partial Public Class clsTicker
+
+        ''' <summary>
+        ''' Start on the ticker's own thread. An exception there is logged, as one on a thread
+        ''' would end the process.
+        ''' </summary>
+        Public Sub StartThread()
+            Try
+                Start()
+            Catch ex As Exception
+                myLogging.LogEvent("Failed to show ticker " & Schedule.Name & ": " & ex.Message, EventLogEntryType.Error)
+            End Try
+        End Sub
+
+    End Class
 
     Partial Public Class clsScheduler
 

@@ -409,7 +409,7 @@ Partial Public Class frmViewer
 
         Running = False
 
-        Invoke(New MethodInvoker(Sub() Me.Visible = False))
+        Invoke(New MethodInvoker(AddressOf Hide))
 
         ResetCursor()
 

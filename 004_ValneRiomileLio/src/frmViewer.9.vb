@@ -334,6 +334,7 @@ Partial Public Class frmViewer
     End Class
 
     Public Delegate Sub ImageAnimationCallback(ByVal id As Byte, ByVal from As Double, ByVal [to] As Double, ByVal duration As System.Windows.Duration)
+    Public Delegate Sub DialogResultDel(ByVal value As DialogResult)
     Public Delegate Sub ImageClearCallback()
     Public Delegate Sub ImageOpacityCallback(ByVal id As Byte, ByVal value As Double)
     Public Delegate Sub ImageUpdateCallback(ByVal id As Byte, ByVal remotefilename As String, ByVal localfilename As String, ByVal animation As Server.PlaylistImageAnimation, ByVal animationspeed As Server.PlaylistImageAnimationSpeed)

@@ -16,7 +16,11 @@ Public Module modFunctions
         If _AdvancedLogging = -1 Then
             If _configfile Is Nothing Then Return False
             Try
-                _AdvancedLogging = If(myLogging.GetConfigFileSetting(_configfile, "AdvancedLogging") = "1", 1, 0)
+                If myLogging.GetConfigFileSetting(_configfile, "AdvancedLogging") = "1" Then
+                    _AdvancedLogging = 1
+                Else
+                    _AdvancedLogging = 0
+                End If
             Catch ex As Exception
                 _AdvancedLogging = 0
             End Try
@@ -85,7 +89,8 @@ Public Module modFunctions
                 g.InterpolationMode = InterpolationMode.HighQualityBicubic
                 g.DrawImage(img, 0, 0, shrunk.Width, shrunk.Height)
             End Using
-            format = If(img.RawFormat.Equals(ImageFormat.MemoryBmp), ImageFormat.Png, img.RawFormat)
+            format = img.RawFormat
+            If format.Equals(ImageFormat.MemoryBmp) Then format = ImageFormat.Png
         End Using
         Using shrunk
             shrunk.Save(FileName, format)

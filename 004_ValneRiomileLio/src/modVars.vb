@@ -80,7 +80,7 @@ Public Module modVars
         Try
             viewer = New frmViewer
             myViewer = viewer
-            AddHandler viewer.Shown, Sub() viewer.Start()
+            AddHandler viewer.Shown, AddressOf Viewer_Shown
             viewer.ShowDialog()
         Catch ex As Exception
             myLogging.LogEvent("Failed to run viewer: " & ex.Message, EventLogEntryType.Error)
@@ -89,6 +89,10 @@ Public Module modVars
             If viewer IsNot Nothing Then viewer.Dispose()
             If myViewer Is viewer Then myViewer = Nothing
         End Try
+    End Sub
+
+    Private Sub Viewer_Shown(ByVal sender As Object, ByVal e As EventArgs)
+        CType(sender, frmViewer).Start()
     End Sub
 
 End Module
