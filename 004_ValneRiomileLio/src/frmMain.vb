@@ -377,7 +377,7 @@ Public Class frmMain
     ''' <summary>
     ''' An empty ScreenSaverActive changes nothing. "0" stops the viewer only when triggered by a
     ''' file change. Any other value turns on screen-saver mode and starts the viewer unless it is
-    ''' already running.
+    ''' already running or starting.
     ''' </summary>
     Sub CheckStartScreenSaver(ByVal ByFileChanged As Boolean)
         Dim myText As String
@@ -403,7 +403,7 @@ Public Class frmMain
                     StartToolStripMenuItem_Click(Nothing, Nothing)
                 Else
                     If Not (myViewer Is Nothing) Then
-                        If myViewer.Running = False Then
+                        If myViewer.Running = False And myViewer.Stopping = True Then
                             myLogging.LogDebug("CheckStartScreenSaver a5 ")
                             StartToolStripMenuItem_Click(Nothing, Nothing)
                         End If
