@@ -377,7 +377,7 @@ Public Class frmMain
     ''' <summary>
     ''' An empty ScreenSaverActive changes nothing. "0" stops the viewer only when triggered by a
     ''' file change. Any other value turns on screen-saver mode and starts the viewer unless it is
-    ''' already running.
+    ''' already running or starting.
     ''' </summary>
     Sub CheckStartScreenSaver(ByVal ByFileChanged As Boolean)
         Dim myText As String
@@ -386,7 +386,7 @@ Public Class frmMain
 
         If myText <> "" Then
             'screen saver mode
-            Dim bStartedBefore As Boolean = Not (myViewer Is Nothing)
+            Dim bStartedBefore As Boolean = Not (myViewer Is Nothing) Or (_threadfrm IsNot Nothing AndAlso _threadfrm.IsAlive)
 
             'the screen saver is disabled, trigger by filechanged
             If myText = "0" Then
@@ -403,7 +403,7 @@ Public Class frmMain
                     StartToolStripMenuItem_Click(Nothing, Nothing)
                 Else
                     If Not (myViewer Is Nothing) Then
-                        If myViewer.Running = False Then
+                        If myViewer.Running = False And myViewer.Stopping = True Then
                             myLogging.LogDebug("CheckStartScreenSaver a5 ")
                             StartToolStripMenuItem_Click(Nothing, Nothing)
                         End If

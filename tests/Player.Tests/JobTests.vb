@@ -152,6 +152,27 @@ Public Class ViewerJobs
     End Sub
 
     ''' <summary>
+    ''' Flash movies: a movie plays to its end, then the item after it gets its whole time.
+    ''' </summary>
+    <Fact>
+    Public Sub TheItemAfterAFlashMoviePlays()
+        ' An uncompressed SWF: no stage, one frame a second, one frame.
+        Dim swf As String = Path.Combine(Media, "Movie.swf")
+        File.WriteAllBytes(swf, {70, 87, 83, 6, 13, 0, 0, 0, 0, 0, 1, 1, 0})
+        Try
+            Instance.AddPlaylist(SchedulerSession(), New Playlist With {.Name = "Movie", .Type = PlaylistType.Video, .CopyLocal = True, .AdvanceTime = 2})
+            Instance.SavePlaylistItems(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Movie"), New Collection From {New PlaylistItem With {.Sequence = 1, .FileName = Path.Combine(Media, "Blue.png")}, New PlaylistItem With {.Sequence = 2, .FileName = swf}, New PlaylistItem With {.Sequence = 3, .FileName = Path.Combine(Media, "Red.png")}})
+            Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = Environment.MachineName, .Playlist = "Movie", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P1}))
+            Assert.True(WaitFor(Function() myViewer.Flash.Movie.EndsWith(".swf"), 20), "movie not played")
+            Assert.True(Shows(Color.Red), "item after the movie not shown")
+            Thread.Sleep(1000)
+            Assert.Equal(Color.Red.ToArgb, Showing().ToArgb)
+        Finally
+            Instance.DeletePlaylist(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Movie"))
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Ticker, video signal and streaming video: their assignments start the layers. The ticker
     ''' takes its text from the server with the date fields filled in (the WPF strip itself cannot
     ''' load under Mono), and new texts as its refresh rate passes; the video signal opens in its
@@ -194,7 +215,8 @@ Public Class ViewerJobs
     ''' Folder synchronization: switched on for the player, the local folder, missing, is due at
     ''' once on the player's schedule and becomes a mirror of the server's folder, sub folders and
     ''' file times included; the scheduler's "synchronize now" mirrors it again and removes what the
-    ''' server no longer has. The next run is then due on the schedule (daily: at midnight).
+    ''' server no longer has. The next run is then due on the schedule (daily: at midnight). A pass
+    ''' with nothing changed copies and deletes nothing.
     ''' </summary>
     <Fact>
     Public Sub SynchronizesTheServerFolderOnDemand()
@@ -213,6 +235,19 @@ Public Class ViewerJobs
             File.WriteAllText(Path.Combine(local, "stale.txt"), "old")
             Instance.SynchronizeFolder(SchedulerSession(), player.Name)
             Assert.True(WaitFor(Function() Not File.Exists(Path.Combine(local, "stale.txt"))), "not mirrored on demand")
+            ' Once the pass is over, another pass with nothing changed copies and deletes nothing.
+            Assert.True(WaitFor(Function() Not mySynchronization.SynchronizationRunning()))
+            Thread.Sleep(1000)
+            Dim before As Integer = _viewer.Notices.Count
+            Dim pass As List(Of String) = Nothing
+            Instance.SynchronizeFolder(SchedulerSession(), player.Name)
+            Assert.True(WaitFor(Function()
+                                    SyncLock _viewer.Notices
+                                        pass = _viewer.Notices.Skip(before).OfType(Of tLogPlayerMessage).Select(Function(n) n.Message).ToList
+                                    End SyncLock
+                                    Return pass.Contains("File synchronization done.")
+                                End Function), "second pass not run")
+            Assert.DoesNotContain(pass, Function(m) m.StartsWith("Synchronizing file ") OrElse (m.StartsWith("File ") AndAlso m.EndsWith(" deleted.")))
         Finally
             player.FolderSynchronization = False
             Instance.EditPlayer(SchedulerSession(), player)
