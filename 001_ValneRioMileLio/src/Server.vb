@@ -160,12 +160,7 @@ Public NotInheritable Class Server
             Dim time As New tSetSystemTime
             time.Time = DateTime.UtcNow
             Enqueue(s, time)
-            Dim p As Player = PlayerByName(computerName)
-            If s.IsPlayer And p IsNot Nothing Then
-                Dim connected As New tPlayerConnected
-                connected.ID = CDbl(p.DBID)
-                Send(connected, False)
-            End If
+            If s.IsPlayer Then SendPlayerState(New tPlayerConnected, computerName)
         End SyncLock
         Return s.ID
     End Function
@@ -179,12 +174,7 @@ Public NotInheritable Class Server
     Public Overrides Sub IsAlive(ByVal clientId As Object)
         SyncLock _lock
             Dim s As Session = Touch(clientId)
-            Dim p As Player = PlayerByName(s.ComputerName)
-            If s.IsPlayer And p IsNot Nothing Then
-                Dim alive As New tIsAlive
-                alive.ID = CDbl(p.DBID)
-                Send(alive, False)
-            End If
+            If s.IsPlayer Then SendPlayerState(New tIsAlive, s.ComputerName)
         End SyncLock
     End Sub
 
@@ -224,13 +214,16 @@ Public NotInheritable Class Server
             s.Closed = True
             _sessions.Remove(s.ID.ToString)
             s.Signal.Set()
-            Dim p As Player = PlayerByName(s.ComputerName)
-            If s.IsPlayer And p IsNot Nothing Then
-                Dim disconnected As New tPlayerDisconnected
-                disconnected.ID = CDbl(p.DBID)
-                Send(disconnected, False)
-            End If
+            If s.IsPlayer Then SendPlayerState(New tPlayerDisconnected, s.ComputerName)
         End SyncLock
+    End Sub
+
+    ''' <summary>Sends the schedulers notice with the ID of the player record named playerName, if there is one.</summary>
+    Private Sub SendPlayerState(ByVal notice As Object, ByVal playerName As String)
+        Dim p As Player = PlayerByName(playerName)
+        If p Is Nothing Then Exit Sub
+        notice.ID = CDbl(p.DBID)
+        Send(notice, False)
     End Sub
 
     ''' <summary>Drops the sessions silent for longer than the alive interval (5 s) plus "Player Dead" (10 s when unset).</summary>

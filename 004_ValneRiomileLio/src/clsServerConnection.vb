@@ -236,26 +236,15 @@ Public Class clsServerConnection
     ''' can time the next one.
     ''' </summary>
     Public Sub ScreenCapture(ByVal clientid As Object, ByVal hwnd As IntPtr)
-        Dim c As New ScreenCaptureThread
-        c.Parent = Me
-        c.ClientID = clientid
-        c.Hwnd = hwnd
-        Dim t As New Thread(AddressOf c.StartThread)
+        Dim t As New Thread(AddressOf SendThumbnail)
         t.IsBackground = True
-        t.Start()
+        t.Start(New Object() {clientid, hwnd})
     End Sub
 
-    Private Class ScreenCaptureThread
-        Public Parent As clsServerConnection
-        Public ClientID As Object
-        Public Hwnd As IntPtr
-
-        Public Sub StartThread()
-            Parent.SendThumbnail(ClientID, Hwnd)
-        End Sub
-    End Class
-
-    Private Sub SendThumbnail(ByVal clientid As Object, ByVal hwnd As IntPtr)
+    ''' <summary>state holds the client id and the window handle.</summary>
+    Private Sub SendThumbnail(ByVal state As Object)
+        Dim clientid As Object = state(0)
+        Dim hwnd As IntPtr = state(1)
         Try
             Dim f As Control = Control.FromHandle(hwnd)
             Dim r As Rectangle = Screen.PrimaryScreen.Bounds

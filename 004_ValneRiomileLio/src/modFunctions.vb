@@ -16,11 +16,8 @@ Public Module modFunctions
         If _AdvancedLogging = -1 Then
             If _configfile Is Nothing Then Return False
             Try
-                If myLogging.GetConfigFileSetting(_configfile, "AdvancedLogging") = "1" Then
-                    _AdvancedLogging = 1
-                Else
-                    _AdvancedLogging = 0
-                End If
+                _AdvancedLogging = 0
+                If myLogging.GetConfigFileSetting(_configfile, "AdvancedLogging") = "1" Then _AdvancedLogging = 1
             Catch ex As Exception
                 _AdvancedLogging = 0
             End Try

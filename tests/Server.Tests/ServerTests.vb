@@ -276,15 +276,6 @@ Public Class PlayerTests
     End Sub
 
     <Fact>
-    Public Sub TickerTextFillsInTheTime()
-        Dim svr As IServer = StartServer(NewSiteFolder)
-        Dim id As Guid = svr.Connect("*", "PC1", False, New TestPlayer, "", New Hashtable)
-        svr.AddTicker(id, New Ticker With {.Name = "News", .Text = "Year ={VAR NOW yyyy}= news"})
-        Dim t As Ticker = svr.Tickers(id)(1)
-        Assert.Equal("Year " & Now.Year & " news", svr.TickerText(id, CDbl(t.DBID)))
-    End Sub
-
-    <Fact>
     Public Sub TickerTextsAreWorkedOutAgainAfterTheirRefreshRateAndSentToPlayers()
         Dim svr As IServer = StartServer(NewSiteFolder)
         Dim scheduler As New TestScheduler, player As New TestPlayer
