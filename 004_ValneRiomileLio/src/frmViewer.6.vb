@@ -458,7 +458,7 @@ Partial Public Class frmViewer
     End Sub
     Public Sub ImageStop()
         Try
-
+            If _tmrImageSwitch IsNot Nothing Then _tmrImageSwitch.Stop()
             SyncLock PictureBox1
                 PictureBox1.Image = Nothing
                 PictureBox2.Image = Nothing

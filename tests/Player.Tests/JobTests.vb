@@ -152,19 +152,22 @@ Public Class ViewerJobs
     End Sub
 
     ''' <summary>
-    ''' Flash movies: a movie plays to its end, then the item after it gets its whole time.
+    ''' Flash movies: a movie, first in a playlist that takes over from one of images, plays to its
+    ''' end, then the item after it gets its whole time.
     ''' </summary>
     <Fact>
     Public Sub TheItemAfterAFlashMoviePlays()
-        ' An uncompressed SWF: no stage, one frame a second, one frame.
+        ' An uncompressed SWF: no stage, one frame a second, three frames.
         Dim swf As String = Path.Combine(Media, "Movie.swf")
-        File.WriteAllBytes(swf, {70, 87, 83, 6, 13, 0, 0, 0, 0, 0, 1, 1, 0})
+        File.WriteAllBytes(swf, {70, 87, 83, 6, 13, 0, 0, 0, 0, 0, 1, 3, 0})
         Try
             Instance.AddPlaylist(SchedulerSession(), New Playlist With {.Name = "Movie", .Type = PlaylistType.Video, .CopyLocal = True, .AdvanceTime = 2})
-            Instance.SavePlaylistItems(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Movie"), New Collection From {New PlaylistItem With {.Sequence = 1, .FileName = Path.Combine(Media, "Blue.png")}, New PlaylistItem With {.Sequence = 2, .FileName = swf}, New PlaylistItem With {.Sequence = 3, .FileName = Path.Combine(Media, "Red.png")}})
+            Instance.SavePlaylistItems(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Movie"), New Collection From {New PlaylistItem With {.Sequence = 1, .FileName = swf}, New PlaylistItem With {.Sequence = 2, .FileName = Path.Combine(Media, "Red.png")}})
             Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = Environment.MachineName, .Playlist = "Movie", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P1}))
             Assert.True(WaitFor(Function() myViewer.Flash.Movie.EndsWith(".swf"), 20), "movie not played")
+            Dim started As Date = Now
             Assert.True(Shows(Color.Red), "item after the movie not shown")
+            Assert.True(Now > started.AddSeconds(2.5), "movie cut short")
             Thread.Sleep(1000)
             Assert.Equal(Color.Red.ToArgb, Showing().ToArgb)
         Finally
