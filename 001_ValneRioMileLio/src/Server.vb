@@ -252,23 +252,29 @@ Public NotInheritable Class Server
     ''' worked out, and sends it to the players (tTickerTextChanged) when it changed.
     ''' </summary>
     Private Sub RefreshTickerTexts()
-        For Each t As Ticker In Items(GetType(Ticker))
-            If t.RefreshRate > 0 AndAlso Now >= CDate(_tickerRefreshed(t.DBID)).AddSeconds(t.RefreshRate) Then
-                _tickerRefreshed(t.DBID) = Now
-                Try
-                    Dim sText As String = TextOf(t)
-                    If sText <> _tickerTexts(t.DBID) & "" Then
-                        _tickerTexts(t.DBID) = sText
-                        Dim notice As New tTickerTextChanged
-                        notice.ID = CDbl(t.DBID)
-                        notice.Text = sText
-                        Send(notice, True, False)
-                    End If
-                Catch ex As Exception
-                    Log("Ticker " & t.Name & ": " & ex.Message, EventLogEntryType.Warning)
-                End Try
-            End If
-        Next
+        ' A tick that comes while a slow (database) ticker is still being read leaves the work to that one.
+        If Not Monitor.TryEnter(_tickerTexts) Then Exit Sub
+        Try
+            For Each t As Ticker In Items(GetType(Ticker))
+                If t.RefreshRate > 0 AndAlso Now >= CDate(_tickerRefreshed(t.DBID)).AddSeconds(t.RefreshRate) Then
+                    _tickerRefreshed(t.DBID) = Now
+                    Try
+                        Dim sText As String = TextOf(t)
+                        If sText <> _tickerTexts(t.DBID) & "" Then
+                            _tickerTexts(t.DBID) = sText
+                            Dim notice As New tTickerTextChanged
+                            notice.ID = CDbl(t.DBID)
+                            notice.Text = sText
+                            Send(notice, True, False)
+                        End If
+                    Catch ex As Exception
+                        Log("Ticker " & t.Name & ": " & ex.Message, EventLogEntryType.Warning)
+                    End Try
+                End If
+            Next
+        Finally
+            Monitor.Exit(_tickerTexts)
+        End Try
     End Sub
 
     ''' <summary>Writes the line to the event log and sends it to every client (tLogServerMessage).</summary>
