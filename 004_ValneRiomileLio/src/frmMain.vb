@@ -412,12 +412,16 @@ Public Class frmMain
             End If
         End If
 
-        myText = myLogging.GetConfigFileSetting(_configfile, "ServerSettings") & ""
+        ' The ServerSettings flag is reset to "0" before the settings dialog opens, so the saves of
+        ' the dialog do not open it again. It is read and reset under a lock: Mono raises Changed
+        ' twice for one write, on two threads at once, and only one of them may open the dialog.
+        SyncLock fswSettings
+            myText = myLogging.GetConfigFileSetting(_configfile, "ServerSettings") & ""
+            If myText = "1" Then myLogging.SaveConfigFileSetting(_configfile, "ServerSettings", "0")
+        End SyncLock
         If myText = "" Then Exit Sub
-        ' The ServerSettings flag is reset to "0" only after the settings dialog closes.
         If myText = "1" Then
             SettingsToolStripMenuItem_Click(Nothing, Nothing)
-            myLogging.SaveConfigFileSetting(_configfile, "ServerSettings", "0")
         End If
 
     End Sub

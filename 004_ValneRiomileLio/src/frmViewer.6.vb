@@ -244,6 +244,7 @@ Partial Public Class frmViewer
             ' Marks that slideshows are being closed on purpose. The Finally resets it even when
             ' an error or the restart path leaves early.
             PowerPointManualOperation = True
+            If PowerPointSpecific IsNot Nothing Then PowerPointSpecific.PowerPointSlideShowStopped()
             If myPowerPoint IsNot Nothing Then
                 Dim PresentationCount As Integer
                 ' Up to 600 attempts 100 ms apart, about 60 seconds, before PowerPoint is treated

@@ -103,10 +103,17 @@ End Class
 
 Public Class TrayTests
 
+    Private Shared Function SettingsDialogs() As Form()
+        SyncLock Application.OpenForms
+            Return Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType.Name = "frmSettings").ToArray
+        End SyncLock
+    End Function
+
     ''' <summary>
     ''' The tray program: its menu starts and stops the viewer; the settings file is watched, and
     ''' ScreenSaverActive set there starts the viewer as a screen saver, which ends, and says so in
-    ''' the file, when the mouse is moved.
+    ''' the file, when the mouse is moved. ServerSettings set there opens the settings dialog once:
+    ''' its OK saves the connection and connects again.
     ''' </summary>
     <Fact>
     Public Sub TrayMenuAndWatchedSettingsRunTheViewer()
@@ -134,6 +141,17 @@ Public Class TrayTests
             Cursor.Position = New Point(myViewer.Left + 5, myViewer.Top + 5)
             Assert.True(WaitFor(Function() myViewer Is Nothing), "screen saver not ended")
             Assert.Equal("0", myLogging.GetConfigFileSetting(_configfile, "ScreenSaverActive"))
+
+            myLogging.SaveConfigFileSetting(_configfile, "ServerSettings", "1")
+            Assert.True(WaitFor(Function() SettingsDialogs.Length = 1), "settings not opened")
+            Dim ok As Button = SettingsDialogs(0).Controls.Find("btnOK", True)(0)
+            ok.Invoke(New MethodInvoker(AddressOf ok.PerformClick))
+            Assert.True(WaitFor(Function() SettingsDialogs.Length = 0), "settings not closed")
+            Thread.Sleep(2000)
+            Assert.Empty(SettingsDialogs)
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected again")
+            Assert.Equal("0", myLogging.GetConfigFileSetting(_configfile, "ServerSettings"))
+            Assert.Equal(CStr(Port), myLogging.GetConfigFileSetting(_configfile, "ServerPortNumber"))
         Finally
             main.Close()
             main.Dispose()

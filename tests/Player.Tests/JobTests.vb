@@ -129,6 +129,7 @@ Public Class ViewerJobs
     ''' <summary>
     ''' Presentations: a playlist of a presentation assigned on the server is fetched and played as a
     ''' slide show through PowerPoint, every slide set to advance on time (5 seconds where none set).
+    ''' The playlist that takes over from it gets its first item's whole time.
     ''' </summary>
     <Fact>
     Public Sub PlaysAPresentationAsASlideShow()
@@ -148,7 +149,11 @@ Public Class ViewerJobs
         Finally
             Instance.DeletePlaylist(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Talk"))
         End Try
-        Assert.True(Shows(Color.Lime) AndAlso myViewer.myPowerPoint.SlideShowWindows.Count = 0, "group playlist did not come back")
+        Assert.True(WaitFor(Function() Showing() <> Color.Empty, 20), "group playlist did not come back")
+        Assert.Equal(Color.Red.ToArgb, Showing().ToArgb)
+        Thread.Sleep(500)
+        Assert.Equal(Color.Red.ToArgb, Showing().ToArgb)
+        Assert.True(Shows(Color.Lime) AndAlso myViewer.myPowerPoint.SlideShowWindows.Count = 0, "group playlist did not go on")
     End Sub
 
     ''' <summary>
