@@ -103,10 +103,14 @@ End Class
 
 Public Class TrayTests
 
+    ''' <summary>The open settings dialogs; one of another thread may change the list meanwhile, then it is read again.</summary>
     Private Shared Function SettingsDialogs() As Form()
-        SyncLock Application.OpenForms
-            Return Application.OpenForms.OfType(Of Form).Where(Function(f) f.GetType.Name = "frmSettings").ToArray
-        End SyncLock
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType.Name = "frmSettings").ToArray
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
     End Function
 
     ''' <summary>
