@@ -56,7 +56,8 @@ namespace ValneRio.MileLio
 				CreateConfigFile(ConfigurationFile);
 			}
 			// Up to 10 load attempts, 100 ms apart, so a busy file waits about one second at most;
-			// if every attempt fails the loop ends quietly and the empty document is searched.
+			// if every attempt fails the last load error is raised.
+			Exception loadError = null;
 			int i = 1;
 			do
 			{
@@ -65,8 +66,9 @@ namespace ValneRio.MileLio
 					xmlDoc.Load(ConfigurationFile);
 					break;
 				}
-				catch (Exception)
+				catch (Exception ex)
 				{
+					loadError = ex;
 					//sleep 100 milliseconds
 					System.Threading.Thread.Sleep(100);
 				}
@@ -74,6 +76,10 @@ namespace ValneRio.MileLio
 				i = checked(i + 1);
 			}
 			while (i <= 10);
+			if (xmlDoc.DocumentElement == null)
+			{
+				throw new Exception("Could not read value", loadError);
+			}
 			XmlNode node = FindSetting(xmlDoc, key);
 			if (node != null)
 			{
@@ -98,6 +104,7 @@ namespace ValneRio.MileLio
 			{
 				CreateConfigFile(ConfigurationFile);
 			}
+			Exception loadError = null;
 			int i = 1;
 			do
 			{
@@ -106,14 +113,19 @@ namespace ValneRio.MileLio
 					xmlDoc.Load(ConfigurationFile);
 					break;
 				}
-				catch (Exception)
+				catch (Exception ex)
 				{
+					loadError = ex;
 					//sleep 100 milliseconds
 					System.Threading.Thread.Sleep(100);
 				}
 				i = checked(i + 1);
 			}
 			while (i <= 10);
+			if (xmlDoc.DocumentElement == null)
+			{
+				throw new Exception("Could not set value", loadError);
+			}
 			elem = FindSetting(xmlDoc, key);
 			if (elem != null)
 			{
