@@ -18,4 +18,19 @@ Public Class ConfigFunctionsTests
         Directory.Delete(folder, True)
     End Sub
 
+    <Fact>
+    Public Sub AFileThatIsNotXmlRaisesItsLoadErrorOnReadAndSave()
+        Dim folder = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(folder)
+        Dim file = Path.Combine(folder, "mileLio Server.xml")
+        IO.File.WriteAllText(file, "ServerPortNumber=8123")
+
+        Dim readError = Assert.Throws(Of Exception)(Function() Functions.GetConfigFileSetting(file, "ServerPortNumber"))
+        Assert.IsAssignableFrom(Of Xml.XmlException)(readError.InnerException)
+        Dim saveError = Assert.Throws(Of Exception)(Sub() Functions.SaveConfigFileSetting(file, "ServerPortNumber", "8124"))
+        Assert.IsAssignableFrom(Of Xml.XmlException)(saveError.InnerException)
+        Assert.Equal("ServerPortNumber=8123", IO.File.ReadAllText(file))
+        Directory.Delete(folder, True)
+    End Sub
+
 End Class
