@@ -83,12 +83,9 @@ namespace ValneRio.MileLio
 			XmlNode node = FindSetting(xmlDoc, key);
 			if (node != null)
 			{
-				{
-					var withBlock = node.Attributes;
-					// A matching add element with no value attribute makes GetNamedItem return
-					// null, and reading Value then throws.
-					return withBlock.GetNamedItem("value").Value;
-				}
+				// A matching add element with no value attribute makes GetNamedItem return
+				// null, and reading Value then throws.
+				return node.Attributes.GetNamedItem("value").Value;
 			}
 			else
 			{
