@@ -72,8 +72,7 @@ namespace ValneRio.MileLio
 					//sleep 100 milliseconds
 					System.Threading.Thread.Sleep(100);
 				}
-				// The counter runs 1 to 10, so checked arithmetic can never overflow here.
-				i = checked(i + 1);
+				i++;
 			}
 			while (i <= 10);
 			if (xmlDoc.DocumentElement == null)
@@ -116,7 +115,7 @@ namespace ValneRio.MileLio
 					//sleep 100 milliseconds
 					System.Threading.Thread.Sleep(100);
 				}
-				i = checked(i + 1);
+				i++;
 			}
 			while (i <= 10);
 			if (xmlDoc.DocumentElement == null)
@@ -172,7 +171,7 @@ namespace ValneRio.MileLio
 					//sleep 100 milliseconds
 					System.Threading.Thread.Sleep(100);
 				}
-				i = checked(i + 1);
+				i++;
 			}
 			while (i <= 10);
 		}
