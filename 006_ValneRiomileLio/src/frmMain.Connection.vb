@@ -226,7 +226,7 @@ Partial Public Class frmMain
 
 
         Try
-            If ServerPortNumber = Nothing Then ServerPortNumber = 8000
+            If ServerPortNumber = Nothing Then ServerPortNumber = ccDefaultServerPortNumber
             If ServerComputerName = Nothing OrElse ServerComputerName.Length = 0 Then
                 Dim obj As New frmConnection
                 obj.ComputerName = ServerComputerName
