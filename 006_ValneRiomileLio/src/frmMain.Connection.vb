@@ -71,7 +71,7 @@ Partial Public Class frmMain
                 End If
 
                 If _modified = True Then
-                    Select Case MsgBox("Do you want to save the changes?", CType(MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, MsgBoxStyle), ccProgramName)
+                    Select Case MsgBox("Do you want to save the changes?", MsgBoxStyle.YesNoCancel Or MsgBoxStyle.Question, ccProgramName)
                         Case MsgBoxResult.Yes 'Save first
 
                             If TypeOf _TabPage Is PlayerTab Then
