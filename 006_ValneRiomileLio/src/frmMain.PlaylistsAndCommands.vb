@@ -545,8 +545,8 @@ Partial Public Class frmMain
                 ' Each thumbnail is 80x60 times (size + 1), so the 4:3 shape always holds. Size 1
                 ' gives 160x120, size 3 gives 320x240 and size 5 gives 480x360. No range check is
                 ' made: 0 gives 80x60.
-                thumbnail.Width = 80 * (_ToolStripMenuItemSize + 1)
-                thumbnail.Height = 60 * (_ToolStripMenuItemSize + 1)
+                thumbnail.Width = ccMainThumbnailSizeWidth * (_ToolStripMenuItemSize + 1)
+                thumbnail.Height = ccMainThumbnailSizeHeight * (_ToolStripMenuItemSize + 1)
             Next
         End With
         ToolStripMenuItemSize1x.Checked = False

@@ -459,8 +459,8 @@ Partial Public Class frmMain
                 parPlayerThumbnail.ParentObject = Me
 
                 ' Size
-                parPlayerThumbnail.Width = 80 * (_ToolStripMenuItemSize + 1)
-                parPlayerThumbnail.Height = 60 * (_ToolStripMenuItemSize + 1)
+                parPlayerThumbnail.Width = ccMainThumbnailSizeWidth * (_ToolStripMenuItemSize + 1)
+                parPlayerThumbnail.Height = ccMainThumbnailSizeHeight * (_ToolStripMenuItemSize + 1)
 
                 ' Load
                 parPlayerThumbnail.Loaded = True
@@ -613,8 +613,8 @@ Partial Public Class frmMain
                     parNewPlayerThumbnail.ParentObject = Me
 
                     ' Size
-                    parNewPlayerThumbnail.Width = 80 * (_ToolStripMenuItemSize + 1)
-                    parNewPlayerThumbnail.Height = 60 * (_ToolStripMenuItemSize + 1)
+                    parNewPlayerThumbnail.Width = ccMainThumbnailSizeWidth * (_ToolStripMenuItemSize + 1)
+                    parNewPlayerThumbnail.Height = ccMainThumbnailSizeHeight * (_ToolStripMenuItemSize + 1)
 
                     ' Add player to the control
                     FlowLayoutPanel1.Controls.Add(parNewPlayerThumbnail)
@@ -700,8 +700,8 @@ Partial Public Class frmMain
                 parNewPlayerThumbnail.ParentObject = Me
 
                 ' Size
-                parNewPlayerThumbnail.Width = 80 * (_ToolStripMenuItemSize + 1)
-                parNewPlayerThumbnail.Height = 60 * (_ToolStripMenuItemSize + 1)
+                parNewPlayerThumbnail.Width = ccMainThumbnailSizeWidth * (_ToolStripMenuItemSize + 1)
+                parNewPlayerThumbnail.Height = ccMainThumbnailSizeHeight * (_ToolStripMenuItemSize + 1)
 
                 ' Update alive status
                 If parPlayerThumbnailEventArgs.IsAlive Then parNewPlayerThumbnail.Alive()

@@ -135,8 +135,8 @@ Partial Public Class frmMain
                             .ParentObject = Me
                             ' Keeps a 4:3 ratio that scales with the size option. For example,
                             ' size 0 gives 80x60, and size 2 gives 240x180.
-                            .Width = 80 * (_ToolStripMenuItemSize + 1)
-                            .Height = 60 * (_ToolStripMenuItemSize + 1)
+                            .Width = ccMainThumbnailSizeWidth * (_ToolStripMenuItemSize + 1)
+                            .Height = ccMainThumbnailSizeHeight * (_ToolStripMenuItemSize + 1)
                             FlowLayoutPanel1.Controls.Add(newptn)
                         End With
                     End If
