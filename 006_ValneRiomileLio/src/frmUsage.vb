@@ -215,7 +215,7 @@ Public Class frmUsage
                     If Not dt.Rows(n).RowState = DataRowState.Deleted Then
 
                         Dim strExpression As String
-                        Dim PlaylistName As String
+                        Dim PlayerName As String
                         Dim ItemName As String
                         Dim CurrentStartTimeZoneAdjusted As Date
                         Dim NextStartTimeZoneAdjusted As Date
@@ -226,11 +226,11 @@ Public Class frmUsage
                         NextStartTimeZoneAdjusted = CurrentStartTimeZoneAdjusted.AddHours(6)
                         strExpression = ""
 
-                        PlaylistName = dt.Rows(n).Item("Player")
+                        PlayerName = dt.Rows(n).Item("Player")
                         ItemName = dt.Rows(n).Item("Item")
 
                         ' Fix apostrophes
-                        PlaylistName = PlaylistName.Replace("'", "''")
+                        PlayerName = PlayerName.Replace("'", "''")
                         ItemName = ItemName.Replace("'", "''")
 
                         ' Match rows of the same type, player and item that start strictly later.
@@ -238,7 +238,7 @@ Public Class frmUsage
                         ' with milliseconds padded to three digits (7 becomes 007), so the filter
                         ' does not depend on the current culture's date format.
                         strExpression = "" & _
-                            "Type=" & (dt.Rows(n).Item("Type")) & " AND Player='" & modMain.QuoteSafe(PlaylistName) & "'" & _
+                            "Type=" & (dt.Rows(n).Item("Type")) & " AND Player='" & modMain.QuoteSafe(PlayerName) & "'" & _
                             " AND Item='" & modMain.QuoteSafe(ItemName) & "'" & _
                             " AND Start > #" & _
                                 CurrentStartTimeZoneAdjusted.Month & "/" & _
