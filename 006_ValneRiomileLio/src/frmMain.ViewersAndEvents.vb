@@ -79,11 +79,11 @@ Partial Public Class frmMain
         Try
             If Not _playerThumbnails Is Nothing Then
                 For Each _tmbInfo As clsThumbnailInfo In _playerThumbnails
-                    Dim controlLocked As DateTime = _tmbInfo.LastUpdated
+                    Dim thumbnailExpires As DateTime = _tmbInfo.LastUpdated
                     ' LastUpdated is stamped in UTC by clsThumbnailInfo, so this must be compared
                     ' with UtcNow, not Now.
-                    controlLocked = _tmbInfo.LastUpdated.AddSeconds(_PlayerSendThumbnailsInterval + _PlayerDeadAfter)
-                    If DateTime.UtcNow >= controlLocked Then
+                    thumbnailExpires = _tmbInfo.LastUpdated.AddSeconds(_PlayerSendThumbnailsInterval + _PlayerDeadAfter)
+                    If DateTime.UtcNow >= thumbnailExpires Then
                         ' The collection is keyed by the DBID's string form, hence the CStr on
                         ' Remove.
                         If _playerThumbnails.Contains(_tmbInfo.DBID) Then
