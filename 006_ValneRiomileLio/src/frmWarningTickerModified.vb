@@ -1,6 +1,6 @@
 Public Class frmWarningTickerModified
 
-    Private Sub frmTipPlayerModified_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmTipTickerModified_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' On error, execution continues, so a bad icon file still leaves the title and labels set.
         On Error Resume Next
         'set form icon
