@@ -82,8 +82,7 @@ Public Class TickerAssignment
             If _assignment Is Nothing Then
                 _assignment = New Server.Assignment
             End If
-            Dim a_ As Server.Assignment = _assignment
-            With a_
+            With _assignment
                 ' Exactly one of Group and Player gets the selected name; the other is set empty.
                 If _PorG = "P" Then
                     .Group = ""
