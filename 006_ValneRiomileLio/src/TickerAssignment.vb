@@ -101,10 +101,10 @@ Public Class TickerAssignment
                     .TimeFrom = New TimeSpan(0, 0, 0)
                     .TimeTo = New TimeSpan(0, 0, 0)
                 Else
-                    Dim [dim] As Date = CDate(MaskedTextBoxTimeFrom.Text)
-                    .TimeFrom = New TimeSpan([dim].Hour, [dim].Minute, 0)
-                    [dim] = CDate(MaskedTextBoxTimeTo.Text)
-                    .TimeTo = New TimeSpan([dim].Hour, [dim].Minute, [dim].Second)
+                    Dim time As Date = CDate(MaskedTextBoxTimeFrom.Text)
+                    .TimeFrom = New TimeSpan(time.Hour, time.Minute, 0)
+                    time = CDate(MaskedTextBoxTimeTo.Text)
+                    .TimeTo = New TimeSpan(time.Hour, time.Minute, time.Second)
                 End If
                 ' Day1 is the culture's first weekday, so the checkbox-to-day mapping follows the
                 ' same rule as the WeekdayName labels set in New. The else branch treats Day1 as
@@ -211,10 +211,10 @@ Public Class TickerAssignment
                     Dim tsTimeTo As TimeSpan
                     ' Both time boxes are parsed even when All day is checked. The disabled boxes
                     ' keep their text, which is 08:00 and 18:00 unless changed.
-                    Dim [dim] As Date = CDate(MaskedTextBoxTimeFrom.Text)
-                    tsTimeFrom = New TimeSpan([dim].Hour, [dim].Minute, [dim].Second)
-                    [dim] = CDate(MaskedTextBoxTimeTo.Text)
-                    tsTimeTo = New TimeSpan([dim].Hour, [dim].Minute, [dim].Second)
+                    Dim time As Date = CDate(MaskedTextBoxTimeFrom.Text)
+                    tsTimeFrom = New TimeSpan(time.Hour, time.Minute, time.Second)
+                    time = CDate(MaskedTextBoxTimeTo.Text)
+                    tsTimeTo = New TimeSpan(time.Hour, time.Minute, time.Second)
 
                     ' An end before the start is rejected, for example 18:00 to 08:00. An end
                     ' equal to the start passes.
@@ -295,7 +295,7 @@ Public Class TickerAssignment
     ''' </summary>
     Private Sub MaskedTextBoxTimeFrom_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MaskedTextBoxTimeFrom.Validating
         Try
-            Dim [dim] As Date = CDate(MaskedTextBoxTimeFrom.Text)
+            Dim time As Date = CDate(MaskedTextBoxTimeFrom.Text)
         Catch ex As Exception
             MsgBox("Start time is invalid.", MsgBoxStyle.Exclamation, ccProgramName)
         End Try
@@ -307,7 +307,7 @@ Public Class TickerAssignment
 
     Private Sub MaskedTextBoxTimeTo_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MaskedTextBoxTimeTo.Validating
         Try
-            Dim [dim] As Date = CDate(MaskedTextBoxTimeTo.Text)
+            Dim time As Date = CDate(MaskedTextBoxTimeTo.Text)
         Catch ex As Exception
             MsgBox("End time is invalid.", MsgBoxStyle.Exclamation, ccProgramName)
         End Try
