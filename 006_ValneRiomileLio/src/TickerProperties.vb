@@ -565,7 +565,7 @@ Public Class TickerProperties
             fontfamilies = fonts.Families
 
             ' One slot per installed family. With none, the bounds 0 To -1 give an empty array.
-            ReDim _fonts(0 To CType(fontfamilies.Length, Integer) - 1)
+            ReDim _fonts(0 To fontfamilies.Length - 1)
 
             index = 0
             For Each family As FontFamily In fontfamilies
@@ -624,7 +624,7 @@ Public Class TickerProperties
                 Dim i As Integer
                 ' Sized to the distinct names found. With none, the bounds 0 To -1 give an empty
                 ' array.
-                ReDim _dataobjects(0 To CType(myDataObjects.Count, Integer) - 1)
+                ReDim _dataobjects(0 To myDataObjects.Count - 1)
                 ' Values come back in key order, so the array keeps the alphabetical order.
                 For Each dataobject As String In myDataObjects.Values
                     _dataobjects(i) = dataobject
@@ -690,7 +690,7 @@ Public Class TickerProperties
 
 
             Dim i As Integer
-            ReDim _datafields(0 To CType(dt.Columns.Count, Integer) - 1)
+            ReDim _datafields(0 To dt.Columns.Count - 1)
 
             For Each column As DataColumn In dt.Columns
                 ' Caption returns the column name unless a caption was set, so this lists the
