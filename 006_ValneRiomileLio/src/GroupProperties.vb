@@ -172,8 +172,8 @@ Public Class GroupProperties
         End Property
 
 
-        Public Sub Add(ByVal street_address As PlaylistAssignment)
-            List.Add(street_address)
+        Public Sub Add(ByVal value As PlaylistAssignment)
+            List.Add(value)
         End Sub
 
         Public Function IndexOf(ByVal value As PlaylistAssignment) As Integer
