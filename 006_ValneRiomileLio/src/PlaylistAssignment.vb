@@ -302,12 +302,12 @@ Public Class PlaylistAssignment
 
         ' Items are 100 to 104 in order, so index = priority - 100. The Assignment setter relies
         ' on this.
-        Me.ComboBoxPriority.Items.Add(CType(100, PlaylistPriority))
-        Me.ComboBoxPriority.Items.Add(CType(101, PlaylistPriority))
-        Me.ComboBoxPriority.Items.Add(CType(102, PlaylistPriority))
-        Me.ComboBoxPriority.Items.Add(CType(103, PlaylistPriority))
-        Me.ComboBoxPriority.Items.Add(CType(104, PlaylistPriority))
-        Me.ComboBoxPriority.SelectedItem = CType(102, PlaylistPriority)
+        Me.ComboBoxPriority.Items.Add(PlaylistPriority.VeryHigh)
+        Me.ComboBoxPriority.Items.Add(PlaylistPriority.High)
+        Me.ComboBoxPriority.Items.Add(PlaylistPriority.AboveNormal)
+        Me.ComboBoxPriority.Items.Add(PlaylistPriority.Normal)
+        Me.ComboBoxPriority.Items.Add(PlaylistPriority.Low)
+        Me.ComboBoxPriority.SelectedItem = PlaylistPriority.AboveNormal
 
         ' WeekdayName counts from the system's first day, so the labels follow the culture.
         Me.CheckBoxDay1.Text = WeekdayName(1, , FirstDayOfWeek.System)

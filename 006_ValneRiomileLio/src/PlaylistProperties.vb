@@ -168,8 +168,8 @@ Public Class PlaylistProperties
     Private _copylocal As Boolean = True
     Private _randomize As Boolean = False
     Private _advancetime As Double = 10
-    Private _animation As ValneRio.MileLio.Server.PlaylistImageAnimation = 1
-    Private _animationspeed As ValneRio.MileLio.Server.PlaylistImageAnimationSpeed = 3
+    Private _animation As ValneRio.MileLio.Server.PlaylistImageAnimation = ValneRio.MileLio.Server.PlaylistImageAnimation.Fade
+    Private _animationspeed As ValneRio.MileLio.Server.PlaylistImageAnimationSpeed = ValneRio.MileLio.Server.PlaylistImageAnimationSpeed.Normal
 
     Public Event Changed()
     Public Event ClearItemList()

@@ -92,7 +92,7 @@ Public Class TickerAssignment
                     .Player() = ""
                 End If
                 ' These fixed values replace whatever the assigned instance held.
-                .Priority = 300
+                .Priority = PlaylistPriority.Ticker
                 .Type = 4
                 .Ticker = CStr(ComboboxTicker.SelectedItem)
                 .DateFrom = DateTimePickerDateFrom.Value

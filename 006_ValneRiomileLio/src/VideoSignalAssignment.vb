@@ -80,7 +80,7 @@ Public Class VideoSignalAssignment
                     .Group = ComboBoxPlayer.SelectedItem
                     .Player = ""
                 End If
-                .Priority = 200
+                .Priority = PlaylistPriority.Television
                 .Type = 3
 
                 ' With no channel selected, getTVChannel receives Nothing and the channel becomes
