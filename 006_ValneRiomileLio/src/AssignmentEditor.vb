@@ -232,9 +232,9 @@ Public Class AssignmentEditor
     Public Property Assignments() As Collection
         Get
             For Each a As Server.Assignment In _Assignments
-                If a.Type = 2 Then
+                If a.Type = AssignmentType.Audio Then
                     a.Priority = a.Priority - 50
-                ElseIf a.Type = 5 Then
+                ElseIf a.Type = AssignmentType.MMS Then
                     a.Priority = a.Priority - 75
                 End If
             Next
@@ -246,9 +246,9 @@ Public Class AssignmentEditor
             ' Nothing replaces the collection with an empty one.
             If Not Value Is Nothing Then
                 For Each a As Server.Assignment In Value
-                    If a.Type = 2 Then
+                    If a.Type = AssignmentType.Audio Then
                         a.Priority = a.Priority + 50
-                    ElseIf a.Type = 5 Then
+                    ElseIf a.Type = AssignmentType.MMS Then
                         a.Priority = a.Priority + 75
                     End If
                     ' The shift above must come first, because TimeLineRedraw picks the label and
@@ -328,15 +328,15 @@ Public Class AssignmentEditor
                 ' how the filter buttons hide them.
                 Dim included As Boolean
                 Select Case ass.Type
-                    Case 1
+                    Case AssignmentType.Video
                         included = ToolStripButtonVideoIncluded.Checked
-                    Case 2
+                    Case AssignmentType.Audio
                         included = ToolStripButtonAudioIncluded.Checked
-                    Case 5
+                    Case AssignmentType.MMS
                         included = ToolStripButtonMMSIncluded.Checked
-                    Case 3
+                    Case AssignmentType.Television
                         included = ToolStripButtonVideoSignalIncluded.Checked
-                    Case 4
+                    Case AssignmentType.Ticker
                         included = ToolStripButtonTickersIncluded.Checked
                 End Select
                 If included Then _dt.Rows.Add(dr)
@@ -399,15 +399,15 @@ Public Class AssignmentEditor
                         dr("ToolTip") = SetToolTip(ass)
                         Dim included As Boolean
                         Select Case ass.Type
-                            Case 1
+                            Case AssignmentType.Video
                                 included = ToolStripButtonVideoIncluded.Checked
-                            Case 2
+                            Case AssignmentType.Audio
                                 included = ToolStripButtonAudioIncluded.Checked
-                            Case 5
+                            Case AssignmentType.MMS
                                 included = ToolStripButtonMMSIncluded.Checked
-                            Case 3
+                            Case AssignmentType.Television
                                 included = ToolStripButtonVideoSignalIncluded.Checked
-                            Case 4
+                            Case AssignmentType.Ticker
                                 included = ToolStripButtonTickersIncluded.Checked
                         End Select
                         If included Then _dt.Rows.Add(dr)
@@ -588,14 +588,14 @@ Public Class AssignmentEditor
         Dim c As Collection
         c = New Collection
         For Each p As Server.Playlist In ip
-            If (p.Type) = 1 Then
+            If (p.Type) = PlaylistType.Video Then
                 c.Add(p)
             End If
         Next
         f.Playlists = c
         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim a As Server.Assignment = f.Assignment
-            a.Type = 1
+            a.Type = AssignmentType.Video
             minID -= 1
             a.DBID = minID
             _Assignments.Add(a, a.DBID)
@@ -620,14 +620,14 @@ Public Class AssignmentEditor
         Dim c As Collection
         c = New Collection
         For Each p As Server.Playlist In ip
-            If (p.Type) = 2 Then
+            If (p.Type) = PlaylistType.Audio Then
                 c.Add(p)
             End If
         Next
         f.Playlists = c
         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
             Dim a As Server.Assignment = f.Assignment
-            a.Type = 2
+            a.Type = AssignmentType.Audio
             a.Priority = a.Priority + 50
             minID -= 1
             a.DBID = minID
@@ -692,7 +692,7 @@ Public Class AssignmentEditor
                 dr = dv.Row
                 Dim i As Server.Assignment = _Assignments.Item(CStr(dr("dbid")))
                 Select Case i.Type
-                    Case 1, 2 'Videoteksten
+                    Case AssignmentType.Video, AssignmentType.Audio 'Videoteksten
                         Dim f As PlaylistAssignment = New PlaylistAssignment()
                         If _PorG = "P" Then
                             f.Player = _Player
@@ -704,12 +704,12 @@ Public Class AssignmentEditor
                         c = New Collection
                         For Each p As Server.Playlist In ip
                             Select Case i.Type
-                                Case 1
-                                    If (p.Type) = 1 Then
+                                Case AssignmentType.Video
+                                    If (p.Type) = PlaylistType.Video Then
                                         c.Add(p)
                                     End If
-                                Case 2
-                                    If (p.Type) = 2 Then
+                                Case AssignmentType.Audio
+                                    If (p.Type) = PlaylistType.Audio Then
                                         c.Add(p)
                                     End If
                             End Select
@@ -718,7 +718,7 @@ Public Class AssignmentEditor
                         f.Assignment = i
                         If f.ShowDialog = Windows.Forms.DialogResult.OK Then
                             Dim a As Server.Assignment = f.Assignment
-                            If a.Type = 2 Then
+                            If a.Type = AssignmentType.Audio Then
                                 a.Priority = a.Priority + 50
                             End If
 
@@ -729,7 +729,7 @@ Public Class AssignmentEditor
                             TimeLineRedraw(a, False)
                             Changed = True
                         End If
-                    Case 5
+                    Case AssignmentType.MMS
                         Dim f As MMSAssignment = New MMSAssignment()
                         If _PorG = "P" Then
                             f.Player = _Player
@@ -745,7 +745,7 @@ Public Class AssignmentEditor
                             TimeLineRedraw(a, False)
                             Changed = True
                         End If
-                    Case 3 'Televisie
+                    Case AssignmentType.Television 'Televisie
                         Dim f As VideoSignalAssignment = New VideoSignalAssignment()
                         If _PorG = "P" Then
                             f.Player = _Player
@@ -760,7 +760,7 @@ Public Class AssignmentEditor
                             TimeLineRedraw(a, False)
                             Changed = True
                         End If
-                    Case 4 'Ticker
+                    Case AssignmentType.Ticker 'Ticker
                         Dim f As TickerAssignment = New TickerAssignment()
                         If _PorG = "P" Then
                             f.Player = _Player
@@ -799,19 +799,19 @@ Public Class AssignmentEditor
                     If a.DBID = dr("dbid") Then
                         Dim s As String = "Are you sure to delete %1 %2?"
                         Select Case a.Type
-                            Case 1, 2
+                            Case AssignmentType.Video, AssignmentType.Audio
                                 s = s.Replace("%1", "playlist")
                                 s = s.Replace("%2", a.Playlist)
-                            Case 3 'Televisie
+                            Case AssignmentType.Television 'Televisie
                                 s = s.Replace("%1", "video signal")
                                 s = s.Replace("%2", TVChannelName(a.TVChannel))
-                            Case 5 'MMS
+                            Case AssignmentType.MMS 'MMS
                                 s = s.Replace("%1", "streaming video")
                                 s = s.Replace("%2", a.MMSChannel)
-                            Case 3
+                            Case AssignmentType.Television
                                 s = s.Replace("%1", "video signal")
                                 s = s.Replace("%2", a.TVChannel)
-                            Case 4
+                            Case AssignmentType.Ticker
                                 s = s.Replace("%1", "ticker")
                                 s = s.Replace("%2", a.Ticker)
                         End Select

@@ -85,16 +85,16 @@ Public Class MMSAssignment
                 End If
                 ' The selected item is a PlaylistPriority value, and CDbl takes its numeric value.
                 .Priority = CDbl(ComboBoxPriority.SelectedItem)
-                .Type = 5
+                .Type = AssignmentType.MMS
                 .MMSChannel = TextBoxMMSChannel.Text
 
                 ' 1 is full screen and 2 is manual position. The setter uses the same codes. In
                 ' full screen mode the stored position and size are left as they were.
                 If RadioButtonFullScreen.Checked Then
-                    .MMSMode = 1
+                    .MMSMode = MMSMode.mFull
                 Else
                     If RadioButtonManualSize.Checked Then
-                        .MMSMode = 2
+                        .MMSMode = MMSMode.mView
                         .MMSLeft = CDbl(NumericUpDownLeft.Value)
                         .MMSTop = CDbl(NumericUpDownTop.Value)
                         .MMSWidth = CDbl(NumericUpDownWidth.Value)
@@ -156,10 +156,10 @@ Public Class MMSAssignment
                 DateTimePickerDateFrom.Value = value.DateFrom
                 DateTimePickerDateTo.Value = value.DateTo
 
-                If value.MMSMode = 1 Then
+                If value.MMSMode = MMSMode.mFull Then
                     RadioButtonFullScreen.Checked = True
                 Else
-                    If value.MMSMode = 2 Then
+                    If value.MMSMode = MMSMode.mView Then
                         RadioButtonManualSize.Checked = True
                         NumericUpDownLeft.Value = CDec(value.MMSLeft)
                         NumericUpDownTop.Value = CDec(value.MMSTop)

@@ -93,7 +93,7 @@ Public Class TickerAssignment
                 End If
                 ' These fixed values replace whatever the assigned instance held.
                 .Priority = PlaylistPriority.Ticker
-                .Type = 4
+                .Type = AssignmentType.Ticker
                 .Ticker = CStr(ComboboxTicker.SelectedItem)
                 .DateFrom = DateTimePickerDateFrom.Value
                 .DateTo = DateTimePickerDateTo.Value

@@ -81,17 +81,17 @@ Public Class VideoSignalAssignment
                     .Player = ""
                 End If
                 .Priority = PlaylistPriority.Television
-                .Type = 3
+                .Type = AssignmentType.Television
 
                 ' With no channel selected, getTVChannel receives Nothing and the channel becomes
                 ' 0.
                 .TVChannel = getTVChannel(ComboboxTVChannel.SelectedItem)
                 If RadioButtonFullScreen.Checked = True Then
-                    .TVMode = 1 'Full screen
+                    .TVMode = TVMode.FullScreen 'Full screen
                 ElseIf RadioButtonManualSize.Checked = True Then
                     ' Position and size are written only in manual mode. Full screen leaves the
                     ' record's earlier values.
-                    .TVMode = 2 'Manual size
+                    .TVMode = TVMode.Window 'Manual size
                     .TVLeft = NumericUpDownLeft.Value
                     .TVTop = NumericUpDownTop.Value
                     .TVWidth = NumericUpDownWidth.Value
@@ -172,9 +172,9 @@ Public Class VideoSignalAssignment
                 DateTimePickerDateFrom.Value = Value.DateFrom
                 DateTimePickerDateTo.Value = Value.DateTo
 
-                If Value.TVMode = 1 Then
+                If Value.TVMode = TVMode.FullScreen Then
                     RadioButtonFullScreen.Checked = True
-                ElseIf Value.TVMode = 2 Then
+                ElseIf Value.TVMode = TVMode.Window Then
                     RadioButtonManualSize.Checked = True
                     NumericUpDownLeft.Value = Value.TVLeft
                     NumericUpDownTop.Value = Value.TVTop
