@@ -912,17 +912,17 @@ Public Class AssignmentEditor
     Private Sub TimeLine_SelectedItemsChanged(ByVal sender As Object, ByVal e As EventArgs) Handles TimeLine.SelectedItemsChanged
         If Not TimeLine.SelectedItems Is Nothing Then
             If TimeLine.SelectedItems.Count = 1 Then
-                Dim deval As Double
-                Dim devaluete As Double
+                Dim selectedDBID As Double
+                Dim selectedItemDBID As Double
                 Dim ti As Janus.Windows.TimeLine.TimeLineItem
                 If TypeOf TimeLine.SelectedItems(0) Is Janus.Windows.TimeLine.TimeLineItem Then
-                    deval = TimeLine.SelectedItems(0).Item.Tag
+                    selectedDBID = TimeLine.SelectedItems(0).Item.Tag
                     TimeLine.SelectedItems(0).Item.Selected = True
                 ElseIf TimeLine.SelectedItems.Count > 0 AndAlso TypeOf TimeLine.SelectedItems(0) Is Janus.Windows.TimeLine.TimeLineItem Then
-                    devaluete = TimeLine.SelectedItems(0).Item.Tag
+                    selectedItemDBID = TimeLine.SelectedItems(0).Item.Tag
                     For Each ti In TimeLine.Items
                         If ti.Tag IsNot Nothing Then
-                            If ti.Tag = devaluete Then
+                            If ti.Tag = selectedItemDBID Then
                                 ti.Selected = True
                             End If
                         End If
