@@ -346,7 +346,7 @@ Partial Public Class frmViewer
 
 End Class
 
-Public Module m1
+Public Module TimeSyncronise
 
     ''' <summary>
     ''' SetSystemTime expects UTC. A local value shifts the clock by the zone offset: 14:00
