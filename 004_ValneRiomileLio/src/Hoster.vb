@@ -949,7 +949,7 @@ Public Class Hoster
                 If myLocalDatabase.Assignments.Contains(value.DBID) Then myLocalDatabase.Assignments.Remove(value.DBID)
                 myLocalDatabase.Assignments.Add(value, value.DBID)
                 'reload assignemnt lists in all assignments (for easy access)
-                myLocalDatabase.RefreshPlaylists(CType(value.Type, AssignmentType))
+                myLocalDatabase.RefreshPlaylists(value.Type)
                 Select Case value.Type
                     Case AssignmentType.Document : myLogging.LogEvent("Playlist assignment (presentation) " & value.Playlist & " added", EventLogEntryType.Information)
                     Case AssignmentType.Audio : myLogging.LogEvent("Playlist assignment (audio) " & value.Playlist & " added", EventLogEntryType.Information)
@@ -971,7 +971,7 @@ Public Class Hoster
                     If myLocalDatabase.Assignments.Contains(value.DBID) Then myLocalDatabase.Assignments.Remove(value.DBID)
                     myLocalDatabase.Assignments.Add(value, value.DBID)
                     'reload playlist in all assignmentlists (for easy access)
-                    myLocalDatabase.RefreshPlaylists(CType(value.Type, AssignmentType))
+                    myLocalDatabase.RefreshPlaylists(value.Type)
                     'hot update playlist assignment took out, causes more problems
                     Select Case value.Type
                         Case AssignmentType.Document : myLogging.LogEvent("Playlist assignment (presentation) " & value.Playlist & " updated", EventLogEntryType.Information)
@@ -998,7 +998,7 @@ Public Class Hoster
                 If Not myLocalDatabase.Assignments Is Nothing Then
                     If myLocalDatabase.Assignments.Contains(value.DBID) Then myLocalDatabase.Assignments.Remove(value.DBID)
                     'reload playlist in all assignmentlists (for easy access)
-                    myLocalDatabase.RefreshPlaylists(CType(value.Type, AssignmentType))
+                    myLocalDatabase.RefreshPlaylists(value.Type)
                     Select Case value.Type
                         Case AssignmentType.Document : myLogging.LogEvent("Playlist assignment (presentation) " & value.Playlist & " deleted", EventLogEntryType.Information)
                         Case AssignmentType.Audio : myLogging.LogEvent("Playlist assignment (audio) " & value.Playlist & " deleted", EventLogEntryType.Information)

@@ -385,7 +385,7 @@ Public Class clsLocalDatabase
         End Sub
 
         Public Overrides Function ToString() As String
-            Return Name & " " & CType(Priority, Server.PlaylistPriority).ToString & " " & TimeFrom.ToString & " " & TimeTo.ToString
+            Return Name & " " & Priority.ToString & " " & TimeFrom.ToString & " " & TimeTo.ToString
         End Function
     End Class
 

@@ -676,7 +676,7 @@ Partial Public Class frmViewer
     Private Sub frmViewer_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
             If myLogging IsNot Nothing Then
-                myLogging.LogDebug("Resize event viewer " & CStr(Me.Width & " " & Me.Height))
+                myLogging.LogDebug("Resize event viewer " & Me.Width & " " & Me.Height)
                 If _ppTicker IsNot Nothing Then
                     myLogging.LogEvent("Folder content changed. Restarting playlist. ", EventLogEntryType.Information)
                     StopPlaylist(Server.AssignmentType.asTicker, True)
