@@ -224,10 +224,10 @@ Public Class Hoster
 
                 ' The viewer is only restarted when the program type changes to 1 from some
                 ' other value; a player that was already type 1 keeps its running viewer.
-                If value.ProgramType = 1 Then 'player
+                If value.ProgramType = ProgramType.ValneRioViewer Then 'player
                     If Not myPlayer Is Nothing Then
                         If Not myPlayer.Player Is Nothing Then
-                            If orig.ProgramType <> 1 Then
+                            If orig.ProgramType <> ProgramType.ValneRioViewer Then
                                 If Not myViewer Is Nothing Then
                                     myLogging.LogDebug("Stopping viewer Playerchanged event")
                                     ' The running viewer is stopped first, and StartViewer

@@ -170,7 +170,7 @@ Public Class clsServerConnection
         End If
 
         ' Program type 1 is a player that shows content: its viewer runs whenever it is connected.
-        If player.ProgramType = 1 AndAlso myViewer Is Nothing Then _client.StartViewer()
+        If player.ProgramType = Server.ProgramType.ValneRioViewer AndAlso myViewer Is Nothing Then _client.StartViewer()
     End Sub
 
     ''' <summary>

@@ -223,7 +223,7 @@ Partial Public Class frmViewer
             Try
                 If myPlayer.Player Is Nothing Then Exit Sub
                 ' Only ProgramType 1 is handled; for any other value nothing is killed.
-                If myPlayer.Player.ProgramType = 1 Then
+                If myPlayer.Player.ProgramType = Server.ProgramType.ValneRioViewer Then
                     Dim Running As Boolean
                     ' Only when a DW20 process exists are all POWERPNT and DW20 processes on the
                     ' machine killed, including ones this program did not start. Errors are

@@ -207,7 +207,7 @@ Partial Public Class frmViewer
     Public Sub KillPowerPoint()
         Try
             If myPlayer.Player Is Nothing Then Exit Sub
-            If myPlayer.Player.ProgramType = 1 Then
+            If myPlayer.Player.ProgramType = Server.ProgramType.ValneRioViewer Then
                 Dim dw20running As Boolean = False
                 Dim p As Diagnostics.Process
                 For Each p In System.Diagnostics.Process.GetProcesses
