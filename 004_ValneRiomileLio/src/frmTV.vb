@@ -48,7 +48,7 @@ Partial Public Class frmTV
         ' TVMode 1 fills the screen and 2 uses the scheduled window. Any other value keeps the
         ' current bounds.
         Select Case value.TVMode
-            Case 1 'Fullscreen
+            Case Server.TVMode.FullScreen 'Fullscreen
                 ' Each bound is assigned only when it differs, which avoids needless moves and
                 ' resizes.
                 If Me.Left <> ScreenXmin Then
@@ -63,7 +63,7 @@ Partial Public Class frmTV
                 If Me.Height <> ScreenYmax Then
                     Me.Height = ScreenYmax
                 End If
-            Case 2 'Window
+            Case Server.TVMode.Window 'Window
                 ' TVLeft and TVTop are offsets from the viewer's top-left, so myViewer must be set
                 ' in mode 2.
                 If Me.Left <> myViewer.Left + value.TVLeft Then

@@ -507,7 +507,7 @@ Partial Public Class frmViewer
                         ' StartPlaylist then logs the playlist as having nothing playable.
                         If myServer.Connected Then
                             Select Case _Playlist.Selection
-                                Case 1 'Files
+                                Case PlaylistSelection.Files 'Files
                                     For Each _item As PlaylistItem In myLocalDatabase.PlaylistItems
                                         If _item.PlaylistID = _Playlist.DBID Then
                                             Try
@@ -547,7 +547,7 @@ Partial Public Class frmViewer
                                         End If
                                     Next
 
-                                Case 2 'Folder
+                                Case PlaylistSelection.Folder 'Folder
                                     ' The 1900 start date lets any real file win the first
                                     ' comparison. This date is shared across all folder rows of
                                     ' the playlist, so mode 3 keeps the newest file over all
@@ -557,7 +557,7 @@ Partial Public Class frmViewer
                                     For Each _item As PlaylistItem In myLocalDatabase.PlaylistItems
                                         If _item.PlaylistID = _Playlist.DBID Then
                                             Dim di As IODirectoryInfo
-                                            If _Playlist.FolderFiles = 2 Then ' alle bestanden inc subfolders
+                                            If _Playlist.FolderFiles = PlaylistFolderFiles.AllFolderFiles Then ' alle bestanden inc subfolders
                                                 di = _server.FolderInfo(myServer._clientid, _item.Folder, True)
                                             Else
                                                 di = _server.FolderInfo(myServer._clientid, _item.Folder, False)
@@ -571,7 +571,7 @@ Partial Public Class frmViewer
                                                     ' folder rows. With three files where the second has
                                                     ' an unknown extension, the sequences are 1 and 3.
                                                     seq += 1
-                                                    If _Playlist.FolderFiles = 1 Or _Playlist.FolderFiles = 2 Then ' bestanden inc subfolders
+                                                    If _Playlist.FolderFiles = PlaylistFolderFiles.CurrentFolderFiles Or _Playlist.FolderFiles = PlaylistFolderFiles.AllFolderFiles Then ' bestanden inc subfolders
                                                         Try
                                                             Item = New clsLocalDatabase.PlaylistItemDetail
                                                             Item.AssignmentType = AssignmentType
@@ -598,7 +598,7 @@ Partial Public Class frmViewer
                                                             myLogging.LogEvent("Failed to copy file " & Item.RemoteFilename & ": " & ex.Message, EventLogEntryType.Error)
                                                         End Try
                                                     End If
-                                                    If _Playlist.FolderFiles = 3 Then ' nieuwste bestand
+                                                    If _Playlist.FolderFiles = PlaylistFolderFiles.NewestFile Then ' nieuwste bestand
                                                         Try
                                                             If newestModified < fi.LastWriteTimeUTC Then
                                                                 ' Each strictly newer file clears the collection, so
@@ -636,7 +636,7 @@ Partial Public Class frmViewer
                                                 Next
                                                 ' This runs once per folder row inside the loop, not
                                                 ' once per playlist.
-                                                If _Playlist.FolderFiles = 3 Then
+                                                If _Playlist.FolderFiles = PlaylistFolderFiles.NewestFile Then
                                                     If Items.Count > 0 Then
                                                         Item = Items(1)
                                                         ' Altijd LOKAAL overschrijven bij deze optie
