@@ -49,9 +49,9 @@ Public Class Hoster
                         Select Case True
                             Case TypeOf al(i) Is tAssignment
                                 With CType(al(i), tAssignment) : Select Case .Action
-                                    Case 0 : AssignmentAdded(.Assignment)
-                                    Case 1 : AssignmentChanged(.Assignment)
-                                    Case 2 : AssignmentDeleted(.Assignment)
+                                    Case EventAction.eaAdd : AssignmentAdded(.Assignment)
+                                    Case EventAction.eaChange : AssignmentChanged(.Assignment)
+                                    Case EventAction.eaDelete : AssignmentDeleted(.Assignment)
                                 End Select : End With
                             Case TypeOf al(i) Is tLogServerMessage
                                 With CType(al(i), tLogServerMessage) : LogServerMessage(.Message) : End With
@@ -63,63 +63,63 @@ Public Class Hoster
                             Case TypeOf al(i) Is tIsAlive 'server only
                             Case TypeOf al(i) Is tPlayer
                                 With CType(al(i), tPlayer) : Select Case .Action
-                                    Case 0 : PlayerAdded(.Player)
-                                    Case 1 : PlayerChanged(.Player)
-                                    Case 2 : PlayerChanged(.Player)
+                                    Case EventAction.eaAdd : PlayerAdded(.Player)
+                                    Case EventAction.eaChange : PlayerChanged(.Player)
+                                    Case EventAction.eaDelete : PlayerChanged(.Player)
                                 End Select : End With
                             Case TypeOf al(i) Is tGroup
                                 With CType(al(i), tGroup) : Select Case .Action
-                                    Case 0 : GroupAdded(.Group)
-                                    Case 1 : GroupChanged(.Group)
-                                    Case 2 : GroupDeleted(.Group)
+                                    Case EventAction.eaAdd : GroupAdded(.Group)
+                                    Case EventAction.eaChange : GroupChanged(.Group)
+                                    Case EventAction.eaDelete : GroupDeleted(.Group)
                                 End Select : End With
                             Case TypeOf al(i) Is tGroupPlayer
                                 With CType(al(i), tGroupPlayer) : Select Case .Action
-                                    Case 0 : GroupPlayerAdded(.GroupPlayer)
+                                    Case EventAction.eaAdd : GroupPlayerAdded(.GroupPlayer)
                                     ' A changed group-player link triggers nothing; only add
                                     ' and delete touch the local copy.
-                                    Case 1 :
-                                    Case 2 : GroupPlayerDeleted(.GroupPlayer)
+                                    Case EventAction.eaChange :
+                                    Case EventAction.eaDelete : GroupPlayerDeleted(.GroupPlayer)
                                 End Select : End With
                             Case TypeOf al(i) Is tPlaylist
                                 With CType(al(i), tPlaylist) : Select Case .Action
-                                    Case 0 : PlaylistAdded(.Playlist)
-                                    Case 1 : PlaylistChanged(.Playlist)
-                                    Case 2 : PlaylistDeleted(.Playlist)
+                                    Case EventAction.eaAdd : PlaylistAdded(.Playlist)
+                                    Case EventAction.eaChange : PlaylistChanged(.Playlist)
+                                    Case EventAction.eaDelete : PlaylistDeleted(.Playlist)
                                 End Select : End With
                             Case TypeOf al(i) Is tPlaylistItem
                                 With CType(al(i), tPlaylistItem) : Select Case .Action
-                                    Case 0 : PlaylistItemAdded(.PlaylistItem)
-                                    Case 1 : PlaylistItemChanged(.PlaylistItem)
-                                    Case 2 : PlaylistItemDeleted(.PlaylistItem)
+                                    Case EventAction.eaAdd : PlaylistItemAdded(.PlaylistItem)
+                                    Case EventAction.eaChange : PlaylistItemChanged(.PlaylistItem)
+                                    Case EventAction.eaDelete : PlaylistItemDeleted(.PlaylistItem)
                                 End Select : End With
                             Case TypeOf al(i) Is tPlayerPlaylistInfo 'server only
                             Case TypeOf al(i) Is tTicker
                                 With CType(al(i), tTicker) : Select Case .Action
-                                    Case 0 : TickerAdded(.Ticker)
-                                    Case 1 : TickerChanged(.Ticker)
-                                    Case 2 : TickerDeleted(.Ticker)
+                                    Case EventAction.eaAdd : TickerAdded(.Ticker)
+                                    Case EventAction.eaChange : TickerChanged(.Ticker)
+                                    Case EventAction.eaDelete : TickerDeleted(.Ticker)
                                 End Select : End With
                             Case TypeOf al(i) Is tTickerTextChanged
                                 With CType(al(i), tTickerTextChanged) : TickerTextChanged(.ID, .text) : End With
                             Case TypeOf al(i) Is tTextMessage
                                 With CType(al(i), tTextMessage) : Select Case .Action
-                                    Case 0 : TextMessageAdded(.TextMessage)
-                                    Case 1 : TextMessageChanged(.TextMessage)
-                                    Case 2 : TextMessageDeleted(.TextMessage)
+                                    Case EventAction.eaAdd : TextMessageAdded(.TextMessage)
+                                    Case EventAction.eaChange : TextMessageChanged(.TextMessage)
+                                    Case EventAction.eaDelete : TextMessageDeleted(.TextMessage)
                                 End Select : End With
                             Case TypeOf al(i) Is tTextMessageAssignment
                                 With CType(al(i), tTextMessageAssignment) : Select Case .Action
-                                    Case 0 : TextMessageAssignmentAdded(.TextMessageAssignment)
-                                    Case 1 : TextMessageAssignmentChanged(.TextMessageAssignment)
-                                    Case 2 : TextMessageAssignmentDeleted(.TextMessageAssignment)
+                                    Case EventAction.eaAdd : TextMessageAssignmentAdded(.TextMessageAssignment)
+                                    Case EventAction.eaChange : TextMessageAssignmentChanged(.TextMessageAssignment)
+                                    Case EventAction.eaDelete : TextMessageAssignmentDeleted(.TextMessageAssignment)
                                 End Select : End With
                             Case TypeOf al(i) Is tPlayerThumbnail 'server only
                             Case TypeOf al(i) Is tAssignment
                                 With CType(al(i), tAssignment) : Select Case .Action
-                                    Case 0 : AssignmentAdded(.Assignment)
-                                    Case 1 : AssignmentChanged(.Assignment)
-                                    Case 2 : AssignmentDeleted(.Assignment)
+                                    Case EventAction.eaAdd : AssignmentAdded(.Assignment)
+                                    Case EventAction.eaChange : AssignmentChanged(.Assignment)
+                                    Case EventAction.eaDelete : AssignmentDeleted(.Assignment)
                                 End Select : End With
 
                             ' Each command only starts a worker thread and returns, so the
