@@ -1218,10 +1218,9 @@ Public Class clsLocalDatabase
 
         For Each a In c
 
-            Dim DateDiff As System.TimeSpan = a.TimeFrom
             ' TimeFrom and TimeTo are time-of-day spans. When both are zero and all seven weekdays
             ' are set, the assignment is treated as running all day.
-            If DateDiff.Hours = 0 And a.TimeFrom.Minutes = 0 And a.TimeFrom.Seconds = 0 And a.TimeTo.Hours = 0 And a.TimeTo.Minutes = 0 And a.TimeTo.Seconds = 0 And a.Mondays And a.Tuesdays And a.Wednesdays And a.Thursdays And a.Fridays And a.Saturdays And a.Sundays Then
+            If a.TimeFrom.Hours = 0 And a.TimeFrom.Minutes = 0 And a.TimeFrom.Seconds = 0 And a.TimeTo.Hours = 0 And a.TimeTo.Minutes = 0 And a.TimeTo.Seconds = 0 And a.Mondays And a.Tuesdays And a.Wednesdays And a.Thursdays And a.Fridays And a.Saturdays And a.Sundays Then
 
                 nr = dt.NewRow
                 nr("AssignmentID") = a.DBID
