@@ -396,7 +396,7 @@ Partial Public Class frmViewer
     ''' stretch, and any error means Zoom.
     ''' </summary>
     Private Function CanStretchImage(ByVal bm As Image) As Boolean
-        Dim drl As Boolean = False
+        Dim canStretch As Boolean = False
         Dim distributionRangeVariance As Double = 0.15
         Try
             Dim landscape As Boolean
@@ -410,18 +410,18 @@ Partial Public Class frmViewer
             End If
             If landscape = True Then
                 If bm.Width > bm.Height Then
-                    drl = True
+                    canStretch = True
                 End If
             ElseIf portrait = True Then
                 If bm.Height > bm.Width Then
-                    drl = True
+                    canStretch = True
                 End If
             End If
             ' check if the image is too small to stretch
             If bm.Width * (1 + distributionRangeVariance) < My.Computer.Screen.Bounds.Width Or bm.Height * (1 + distributionRangeVariance) < My.Computer.Screen.Bounds.Height Then
-                drl = False
+                canStretch = False
             End If
-            Return drl
+            Return canStretch
         Catch ex As Exception
             Return False
         End Try
