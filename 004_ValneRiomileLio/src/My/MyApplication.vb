@@ -9,10 +9,12 @@ Partial Class MyApplication
         Try
             Dim res = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency")
             If (Not res Is Nothing) Then
+                res.Close()
                 ' This checks that the subkey exists first, because DeleteSubKeyTree throws if it
                 ' is missing.
                 res = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency\DisabledItems")
                 If (Not res Is Nothing) Then
+                    res.Close()
                     ' The earlier keys were opened read-only. DeleteSubKeyTree needs write access
                     ' on the parent key, so it is opened again with write access.
                     Using rk As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency", True)
@@ -34,8 +36,10 @@ Partial Class MyApplication
         Try
             Dim res = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency")
             If (Not res Is Nothing) Then
+                res.Close()
                 res = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency\DocumentRecovery")
                 If (Not res Is Nothing) Then
+                    res.Close()
                     Using rk As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency", True)
                         If (Not rk Is Nothing) Then
                             rk.DeleteSubKeyTree("DocumentRecovery")
@@ -128,6 +132,7 @@ Partial Class MyApplication
         ' Err.Number.
         objT = CreateObject(progid)
         If Err.Number = 0 Then IsComponentInstalled = True
+        If (Not objT Is Nothing) Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(objT)
         objT = Nothing
     End Function
 End Class
