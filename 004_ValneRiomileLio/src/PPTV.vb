@@ -65,12 +65,13 @@ Public Class PPTV
             ltmmCapture.TVTuner.SetChannel(CInt(value.TVChannel), -1, -1)
         End If
 ChannelSet:
+        ' GoTo -1 ends the error a jump here left active, which would otherwise pass every later
+        ' error to the caller. From here on, every failing device call is skipped, so Start always
+        ' reaches LeaveEdit and reenables control events.
+        On Error GoTo -1
+        On Error Resume Next
         DisplayChannel()
 
-
-        ' From here on, every failing device call is skipped, so Start always reaches LeaveEdit
-        ' and reenables control events.
-        On Error Resume Next
 
         'Video size, view and zoom
         ltmmCapture.CloseCaptioning = False
