@@ -35,21 +35,25 @@ Public Class clsIO
 
             myLogging.LogEvent(crmsg & RemoteFile.FullName & " to " & LocalFilename, EventLogEntryType.Information)
 
-            Dim f As New System.IO.FileStream(LocalFilename, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-            Do
-                If _server Is Nothing Then Exit Sub
-                data = _server.GetFile(myServer._clientid, RemoteFile.FullName, start, totalsize)
-                If data.Length = 0 Then
-                    f.Write(data, 0, 0)
-                Else
-                    f.Write(data, 0, data.Length)
-                    ' The offset advances by the requested chunk size, not by the bytes received,
-                    ' so every chunk except the last must come back full; the third request starts
-                    ' at 65536.
-                    start += totalsize
-                End If
-            Loop Until data.Length = 0 Or myViewer.Stopping
-            f.Close()
+            Using f As New System.IO.FileStream(LocalFilename, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                Do
+                    If _server Is Nothing Then Exit Sub
+                    data = _server.GetFile(myServer._clientid, RemoteFile.FullName, start, totalsize)
+                    If data.Length = 0 Then
+                        f.Write(data, 0, 0)
+                    Else
+                        f.Write(data, 0, data.Length)
+                        ' The offset advances by the requested chunk size, not by the bytes received,
+                        ' so every chunk except the last must come back full; the third request starts
+                        ' at 65536.
+                        start += totalsize
+                    End If
+                Loop Until data.Length = 0 Or myViewer.Stopping
+            End Using
+            If data.Length <> 0 Then
+                System.IO.File.Delete(LocalFilename)
+                Exit Sub
+            End If
             ' The timestamps are set after the stream is closed, because writing and flushing
             ' would otherwise change the last write time.
             System.IO.File.SetCreationTimeUtc(LocalFilename, cDateCreated)
@@ -171,8 +175,9 @@ Public Class clsIO
                 Dim crtn As String = ""
 
                 ' The prefix match ignores case. With remote "\\srv\media" and local "C:\cache",
-                ' "\\srv\media\a\b.mp4" maps to "C:\cache\a\b.mp4".
-                If myPlayer.Player.FolderSynchronization AndAlso cRemoteFolder <> "" AndAlso filename.ToUpper.StartsWith(cRemoteFolder.ToUpper) Then
+                ' "\\srv\media\a\b.mp4" maps to "C:\cache\a\b.mp4". The remote folder must end at a
+                ' separator ("\" or, under Mono, "/"), so "\\srv\media2\c.mp4" is not one of its files.
+                If myPlayer.Player.FolderSynchronization AndAlso cRemoteFolder <> "" AndAlso filename.ToUpper.StartsWith(cRemoteFolder.ToUpper) AndAlso (cRemoteFolder.EndsWith("\") OrElse cRemoteFolder.EndsWith("/") OrElse filename.Length = cRemoteFolder.Length OrElse "\/".Contains(filename.Substring(cRemoteFolder.Length, 1))) Then
                     If Not (cLocalFolder.EndsWith("\")) Then cLocalFolder = cLocalFolder & "\"
                     crtn = filename.Substring(Len(cRemoteFolder))
                     If crtn.StartsWith("\") Then crtn = crtn.Substring(1)
