@@ -54,6 +54,7 @@ Public Class clsLocalDatabase
                 If IO.File.Exists(_localfile) Then
                     IO.File.Delete(_localfile)
                 End If
+                _localdb = New DataSet
 
                 Call CreateLocalDb()
                 _localdb.ReadXml(_localfile)
@@ -933,7 +934,7 @@ Public Class clsLocalDatabase
         If dt.Rows.Count > 0 Then
 
             ' DataTable.Select needs date literals enclosed in # characters.
-            format = Now.ToString("#MM/dd/yy HH:mm:ss#")
+            format = Now.ToString("#MM/dd/yy HH:mm:ss#", System.Globalization.CultureInfo.InvariantCulture)
 
 
             Dim rows() As DataRow
