@@ -71,6 +71,7 @@ Public Class clsPowerPointSpecific
                     Threading.Thread.Sleep(100)
                 Else
                     myLogging.LogDebug("Error PowerPointSlideShowStarted: " & ex.Message)
+                    Threading.Thread.Sleep(100)
                 End If
             End Try
         Next
@@ -119,8 +120,10 @@ Public Class clsPowerPointSpecific
                                     Threading.Thread.Sleep(100)
                                 ElseIf ex.Message.Contains("HRESULT: 0x800706BA") Then
                                     'their powerpoint has disappeared
-                                    x -= 1
-                                    Threading.Thread.Sleep(100)
+                                    myLogging.LogDebug("powerpoint events raise slideshowended")
+                                    PowerPointSlideShowStopped()
+                                    RaiseEvent SlideShowEnded()
+                                    Exit Sub
                                 Else
                                     myLogging.LogDebug("Error _tmrPowerPointEvents_Elapsed: " & ex.Message)
                                 End If
