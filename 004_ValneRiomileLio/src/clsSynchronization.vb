@@ -137,6 +137,8 @@ Public Class clsSynchronization
     Public Sub StopTimer()
         On Error Resume Next
 
+        _tmrRun.Stop()
+        _tmrRun.Dispose()
         _tmrRun = Nothing
 
         If SynchronizationRunning() = True Then
@@ -153,11 +155,17 @@ Public Class clsSynchronization
             _tmrRun.Stop()
 
             If Now >= NextSynchronization Then
-                SynchronizeFolder()
-                ' The sentinel is set right after starting so the run is not started again every
+                ' The sentinel is set right before starting so the run is not started again every
                 ' second. It stays until CalculateNextSynchronization runs again, which
-                ' FolderSyncEnd triggers.
+                ' FolderSyncEnd triggers, or which runs here at once when no run is active.
                 NextSynchronization = #12/31/9999#
+                SynchronizeFolder()
+                If SynchronizationRunning() = False Then
+                    CalculateNextSynchronization()
+                    ' A missing local folder makes the run due at once. With no run possible that
+                    ' would repeat every second, so it waits an hour, as a past time does.
+                    If NextSynchronization <= Now Then NextSynchronization = Now.AddMinutes(60)
+                End If
             End If
         Catch ex As Exception
 
@@ -313,6 +321,7 @@ Public Class clsSynchronization
                         dirClient = New DirectoryInfo(FolderToCheck)
 
                         ' // Fill arraylist with directories
+                        Files.Clear()
                         For Each d In dirClient.GetDirectories
                             ' Every local subfolder is listed. Those still listed after matching
                             ' against the server are deleted below.
@@ -538,7 +547,7 @@ Public Class clsSynchronization
                 For retry = 0 To MaxRetries - 1
                     Try
                         If _aborted = True Then
-                            RaiseEvent FolderSyncEnd()
+                            Exit Sub
                         End If
 
                         If LogOne = False Then
@@ -552,21 +561,24 @@ Public Class clsSynchronization
                             File.Delete(ClientFileName)
                         End If
 
-                        Dim f1 As New IO.FileStream(ClientFileName, FileMode.Create, FileAccess.Write)
-                        Do
-                            ' Start advances by nrBytes, not by the bytes received, so every chunk
-                            ' except the last must come back full. The loop ends on the first
-                            ' empty chunk. Example: a 70000-byte file is read at offsets 0, 32768
-                            ' and 65536 (4464 bytes), then offset 98304 returns nothing.
-                            buff = ShareServer.GetFile(myServer._clientid, f.FullName, Start, nrBytes)
-                            If buff.Length = 0 Then
-                                f1.Write(buff, 0, 0)
-                            Else
-                                f1.Write(buff, 0, buff.Length)
-                                Start = Start + nrBytes
-                            End If
-                        Loop Until buff.Length = 0
-                        f1.Close()
+                        ' Each attempt writes the whole file again, from offset 0.
+                        Start = 0
+                        Using f1 As New IO.FileStream(ClientFileName, FileMode.Create, FileAccess.Write)
+                            Do
+                                ' Start advances by nrBytes, not by the bytes received, so every chunk
+                                ' except the last must come back full. The loop ends on the first
+                                ' empty chunk. Example: a 70000-byte file is read at offsets 0, 32768
+                                ' and 65536 (4464 bytes), then offset 98304 returns nothing.
+                                buff = ShareServer.GetFile(myServer._clientid, f.FullName, Start, nrBytes)
+                                If buff.Length = 0 Then
+                                    f1.Write(buff, 0, 0)
+                                Else
+                                    f1.Write(buff, 0, buff.Length)
+                                    Start = Start + nrBytes
+                                End If
+                            Loop Until buff.Length = 0
+                            f1.Close()
+                        End Using
 
                         Dim clientFile As New FileInfo(ClientFileName)
 
