@@ -9,7 +9,7 @@ Public Class clsUI
 
 
     Private Declare Function FindWindowEx Lib "user32" Alias "FindWindowExA" (ByVal hWnd1 As Long, ByVal hWnd2 As Long, ByVal lpsz1 As String, ByVal lpsz2 As String) As Long
-    Private Declare Function ShowWindow Lib "user32.dll" (ByVal hWnd As Long, ByVal nCmdShow As Long) As Long
+    Private Declare Function ShowWindow Lib "user32.dll" (ByVal hWnd As Integer, ByVal nCmdShow As Integer) As Integer
 
     Private Const HKEY_LOCAL_MACHINE = &H80000002
     Private Const HKEY_CURRENT_USER = &H80000001
@@ -119,8 +119,10 @@ Public Class clsUI
                 Key = myreg.SetExpandedStringValue(strRootKey, strKey, strValueName, strValue)
         End Select
 
-        If Not Key = 0 Then
+        If Key = 0 Then
             Debug.Print("Key Created Successfully")
+        Else
+            myLogging.LogEvent("Failed to write into registry: " & strKey & " " & strValueName & " returned " & Key, EventLogEntryType.Error)
         End If
 
 
@@ -344,7 +346,7 @@ Public Class clsUI
             showUI = "1"
         End If
         Try
-            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\ Microsoft\Windows\Windows Error Reporting\Dont Show UI", "Dont Show UI", "1", Microsoft.Win32.RegistryValueKind.DWord)
+            My.Computer.Registry.SetValue("HKEY_CURRENT_USER\Software\Microsoft\Windows\Windows Error Reporting", "Dont Show UI", showUI, Microsoft.Win32.RegistryValueKind.DWord)
         Catch exc As UnauthorizedAccessException
             myLogging.LogEvent("No permission to write ErrorReporting information into the registry. " & exc.Message(), EventLogEntryType.Warning)
         Catch ex As Exception
