@@ -12,6 +12,7 @@ Public Class frmSettings
         End Get
     End Property
     Private _lasterror As String = ""
+    Private Shared _exHandler As ThreadExceptionHandler
     Public Property ActiveConnection() As Boolean
         Get
             ActiveConnection = RadioButton1.Checked
@@ -130,8 +131,10 @@ Public Class frmSettings
         On Error Resume Next
         Control.CheckForIllegalCrossThreadCalls = False
 
-        Dim exHandler As New ThreadExceptionHandler()
-        AddHandler Application.ThreadException, AddressOf exHandler.Application_ThreadException
+        If _exHandler Is Nothing Then
+            _exHandler = New ThreadExceptionHandler()
+            AddHandler Application.ThreadException, AddressOf _exHandler.Application_ThreadException
+        End If
 
         Dim sIconname As String
 
