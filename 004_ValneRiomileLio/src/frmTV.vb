@@ -85,8 +85,9 @@ Partial Public Class frmTV
                 Me.Volume = myPlayer.Player.SoundVolume
             End If
         Else
-            If Not Pptv1.Volume = 0 Then
-                Pptv1.Volume = 0
+            ' The capture control's volume is an attenuation: -10000 is silence, 0 full volume.
+            If Not Pptv1.Volume = -10000 Then
+                Pptv1.Volume = -10000
             End If
         End If
 
