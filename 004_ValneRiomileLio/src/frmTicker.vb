@@ -24,8 +24,9 @@ Public Class frmTicker
     Private Sub PrepareTicker()
         Me.TopMost = True
         Ticker1.Animate(False, Me)
+        Dim iBottom As Integer = Me.Bottom
         Me.Height = Ticker1.Height
-        Me.Top = Me.Bottom - Me.Height
+        Me.Top = iBottom - Me.Height
 
         ' Keeps the ticker as wide as the form.
         Ticker1.Width = Me.Width
@@ -73,7 +74,7 @@ Public Class frmTicker
         sFamily = Nothing
         For Each family In FontFamily
             If sFamily Is Nothing Then sFamily = family.Name ' First font
-            If family.Name.ToUpper = "Arial" Then sFamily = family.Name
+            If family.Name.ToUpper = "ARIAL" Then sFamily = family.Name
         Next
 
 
