@@ -79,12 +79,12 @@ Public Class frmMMS
             Me.Top = ScreenYmin
             i = True
           End If
-          If Me.Width <> ScreenXmax Then
-            Me.Width = ScreenXmax
+          If Me.Width <> myViewer.Width Then
+            Me.Width = myViewer.Width
             i = True
           End If
-          If Me.Height <> ScreenYmax Then
-            Me.Height = ScreenYmax
+          If Me.Height <> myViewer.Height Then
+            Me.Height = myViewer.Height
             i = True
           End If
         Case Server.MMSMode.mView

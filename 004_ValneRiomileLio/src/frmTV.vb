@@ -57,11 +57,11 @@ Partial Public Class frmTV
                 If Me.Top <> ScreenYmin Then
                     Me.Top = ScreenYmin
                 End If
-                If Me.Width <> ScreenXmax Then
-                    Me.Width = ScreenXmax
+                If Me.Width <> myViewer.Width Then
+                    Me.Width = myViewer.Width
                 End If
-                If Me.Height <> ScreenYmax Then
-                    Me.Height = ScreenYmax
+                If Me.Height <> myViewer.Height Then
+                    Me.Height = myViewer.Height
                 End If
             Case Server.TVMode.Window 'Window
                 ' TVLeft and TVTop are offsets from the viewer's top-left, so myViewer must be set

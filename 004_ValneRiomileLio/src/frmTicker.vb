@@ -78,8 +78,8 @@ Public Class frmTicker
         Next
 
 
-        ' The form spans ScreenXmax, and the ticker is matched to it below.
-        Me.Width = ScreenXmax
+        ' The form spans the viewer's width, and the ticker is matched to it below.
+        Me.Width = myViewer.Width
 
         Ticker1.Width = Me.Width
         ' Stays zero until PrepareTicker sets the height.

@@ -532,12 +532,12 @@ Partial Public Class frmViewer
     End Sub
 
     ''' <summary>
-    ''' For example, ScreenXmax 1920 and ScreenYmax 1080 put the cursor at (960, 540). Odd sizes are
+    ''' For example, a form at (0, 0) sized 1920 by 1080 puts the cursor at (960, 540). Odd sizes are
     ''' halved to a Double and converted on assignment to the Point.
     ''' </summary>
     Private Sub ResetCursor()
         'reset the cursor position to the middle of the screen
-        Dim targetPoint As New Point(ScreenXmax / 2, ScreenYmax / 2)
+        Dim targetPoint As New Point(Me.Left + Me.Width / 2, Me.Top + Me.Height / 2)
         Cursor.Position = targetPoint
     End Sub
 
@@ -632,7 +632,8 @@ Partial Public Class frmViewer
         For Each FormScreen In System.Windows.Forms.Screen.AllScreens
             With FormScreen
                 ' This builds the union of all screen bounds. ScreenXmax and ScreenYmax end as the
-                ' right and bottom edges, and the Width and Height below take them as they are.
+                ' right and bottom edges, and the form Width and Height below subtract the left and
+                ' top edges from them when no monitor is chosen.
                 If .Bounds.Left < ScreenXmin Then ScreenXmin = .Bounds.Left
                 If .Bounds.Top < ScreenYmin Then ScreenYmin = .Bounds.Top
                 If .Bounds.Right > ScreenXmax Then ScreenXmax = .Bounds.Right
@@ -702,29 +703,33 @@ Partial Public Class frmViewer
         Me.Top = ScreenYmin
         Me.Width = ScreenXmax
         Me.Height = ScreenYmax
+        If myPlayer.Player Is Nothing OrElse (myPlayer.Player.DisplayMonitor <> 1 And myPlayer.Player.DisplayMonitor <> 2) Then
+            Me.Width = ScreenXmax - ScreenXmin
+            Me.Height = ScreenYmax - ScreenYmin
+        End If
 
         'Set video layer size
         wmvideo.Left = 0
         wmvideo.Top = 0
-        wmvideo.Width = ScreenXmax
-        wmvideo.Height = ScreenYmax
+        wmvideo.Width = Me.Width
+        wmvideo.Height = Me.Height
         wmvideo.Visible = False
 
         'Set flash layer size
         Flash.Left = 0
         Flash.Top = 0
-        Flash.Width = ScreenXmax
-        Flash.Height = ScreenYmax
+        Flash.Width = Me.Width
+        Flash.Height = Me.Height
 
         PictureBox1.Left = 0
         PictureBox1.Top = 0
-        PictureBox1.Width = ScreenXmax
-        PictureBox1.Height = ScreenYmax
+        PictureBox1.Width = Me.Width
+        PictureBox1.Height = Me.Height
 
         PictureBox2.Left = 0
         PictureBox2.Top = 0
-        PictureBox2.Width = ScreenXmax
-        PictureBox2.Height = ScreenYmax
+        PictureBox2.Width = Me.Width
+        PictureBox2.Height = Me.Height
 
 
         'set the size and position of the logo
@@ -798,7 +803,9 @@ Partial Public Class frmViewer
             ' Without WPF the image goes straight into PictureBox1. Image.FromFile keeps the file
             ' open until that image is disposed.
             If Not WithWPF Then
+                Dim oldImage As Image = PictureBox1.Image
                 PictureBox1.Image = Image.FromFile(localfilename)
+                If oldImage IsNot Nothing Then oldImage.Dispose()
             Else
 
                 'refresh before animating the new image
