@@ -42,7 +42,7 @@ Partial Public Class frmViewer
         ' System.Timers.Timer raises Elapsed on pool threads, so ticks can overlap. This static
         ' flag drops a tick while the previous one is still checking input.
         Static _tmrScreenSaver_Elapsed_busy As Boolean = False
-        Dim _Closing As Boolean
+        Static _Closing As Boolean = False
         myLogging.LogDebug("_tmrScreenSaver_Elapsed 1 ")
         Try
             myLogging.LogDebug("_tmrScreenSaver_Elapsed 2 ")
@@ -79,7 +79,7 @@ Partial Public Class frmViewer
                 End If
             End If
 
-            If KeyStroke() Then
+            If _Closing = False AndAlso KeyStroke() Then
                 myLogging.LogDebug("Screen saver ended by keyboard stroke")
                 _Closing = True
                 myLogging.SaveConfigFileSetting(_configfile, "ScreenSaverActive", "0")
@@ -609,8 +609,13 @@ Partial Public Class frmViewer
 
                     Dim localfilename As String = plin.NewFilename(CurrentPlaylist.PlaylistID, IO.Path.GetExtension(NextItemObject.RemoteFilename))
 
-                    NextItemObject.LocalFilename = localfilename
-                    Return True
+                    File.Copy(myIO.CachedFile(NextItemObject.RemoteFilename), localfilename, True)
+                    NextItemObject.Present = File.Exists(localfilename)
+                    If NextItemObject.Present Then
+                        NextItemObject.LocalFilename = localfilename
+                        NextItemObject.LastModified = f.LastWriteTimeUTC
+                        Return True
+                    End If
                 End If
             End If
 
