@@ -294,7 +294,7 @@ Partial Public Class frmViewer
     ''' end or TimeTo has passed. The layer's playlist is also cleared when NextItemObject returns
     ''' Nothing, so that it is loaded again.
     ''' </summary>
-    Public Sub NextItem(ByVal _AssignmentType As AssignmentType)
+    Public Sub NextItem(ByVal _AssignmentType As AssignmentType, Optional ByVal Retrying As Boolean = False)
         Dim CurrentItem As PlaylistItemDetail 'next item to be played
         Try
             If Me.Stopping = True Then : Exit Sub : End If
@@ -355,9 +355,9 @@ Partial Public Class frmViewer
             End If
         Catch ex As Exception
             myLogging.LogDebug("NextItem error: " & ex.Message)
-            ' Any error retries the same layer by calling NextItem again. Each failure in a row
-            ' adds a nested call until Stopping is set.
-            If Not Me.Stopping = True Then : NextItem(_AssignmentType) : End If
+            ' Any error retries the same layer by calling NextItem again. A failure during that
+            ' retry is only logged.
+            If Not Me.Stopping = True And Not Retrying Then : NextItem(_AssignmentType, True) : End If
         End Try
 
     End Sub
@@ -483,6 +483,7 @@ Partial Public Class frmViewer
                                                         ' pick up the new folder content soon after the
                                                         ' stop.
                                                         VideoLayer.Scheduler.TimerInterval = 10
+                                                        If Not myPresentation Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myPresentation) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
                                                         Exit Sub
 
                                                     End If
