@@ -10,28 +10,30 @@ Partial Public Class frmViewer
     ''' </summary>
     Private Sub SetiPointPPTFilename(ByVal p As PowerPoint.Presentation, ByVal filename As String)
         Dim loopcount As Integer
-        Try
-            loopcount = 1
-            For i1 As Integer = 1 To p.Tags.Count
-                If p.Tags.Name(i1) = "MILELIO FILENAME" Then
-                    p.Tags.Delete("MILELIO FILENAME")
-                    Exit Sub
+        For loopcount = 1 To 50
+            Try
+                For i1 As Integer = 1 To p.Tags.Count
+                    If p.Tags.Name(i1) = "MILELIO FILENAME" Then
+                        p.Tags.Delete("MILELIO FILENAME")
+                        Exit Sub
+                    End If
+                Next
+                p.Tags.Add("MILELIO FILENAME", filename)
+                ' Marking the presentation as saved keeps the tag change from counting as an
+                ' unsaved edit.
+                p.Saved = Microsoft.Office.Core.MsoTriState.msoTrue
+                Exit For
+            Catch ex As Exception
+                If ex.Message.Contains("(RPC_E_SERVERCALL_RETRYLATER)") Then
+                    loopcount -= 1
                 End If
-            Next
-            p.Tags.Add("MILELIO FILENAME", filename)
-            ' Marking the presentation as saved keeps the tag change from counting as an unsaved
-            ' edit.
-            p.Saved = Microsoft.Office.Core.MsoTriState.msoTrue
-        Catch ex As Exception
-            If ex.Message.Contains("(RPC_E_SERVERCALL_RETRYLATER)") Then
-                loopcount -= 1
-            End If
-            myLogging.LogDebug("(warning) SetiPointPPTFilename error " & ex.Message)
-            If loopcount = 50 Then
-                Throw New Exception(ex.Message)
-            End If
-            System.Threading.Thread.Sleep(10)
-        End Try
+                myLogging.LogDebug("(warning) SetiPointPPTFilename error " & ex.Message)
+                If loopcount = 50 Then
+                    Throw New Exception(ex.Message)
+                End If
+                System.Threading.Thread.Sleep(10)
+            End Try
+        Next
     End Sub
 
 
@@ -83,7 +85,7 @@ Partial Public Class frmViewer
                         sh = p.TitleMaster.Shapes.Item(i2)
                         ' Only pictures, charts, media and OLE objects are rescaled. Text and
                         ' autoshapes keep their size.
-                        If sh.Type = Microsoft.Office.Core.MsoShapeType.msoChart Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedOLEObject Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoMedia Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoOLEControlObject Then
+                        If sh.Type = Microsoft.Office.Core.MsoShapeType.msoChart Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedOLEObject Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoMedia Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoEmbeddedOLEObject Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoOLEControlObject Then
                             SetAspectRatio(p, sh)
                         End If
                     Next
@@ -92,7 +94,7 @@ Partial Public Class frmViewer
                 For i1 As Integer = 1 To p.Slides.Count
                     For i2 As Integer = 1 To p.Slides(i1).Shapes.Count
                         sh = p.Slides(i1).Shapes.Item(i2)
-                        If sh.Type = Microsoft.Office.Core.MsoShapeType.msoChart Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedOLEObject Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoMedia Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoOLEControlObject Then
+                        If sh.Type = Microsoft.Office.Core.MsoShapeType.msoChart Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedPicture Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedOLEObject Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoMedia Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoEmbeddedOLEObject Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoOLEControlObject Then
                             SetAspectRatio(p, sh)
                         End If
                     Next
@@ -196,7 +198,7 @@ Partial Public Class frmViewer
                                 End If
                                 Application.DoEvents()
                                 System.Threading.Thread.Sleep(100)
-                                If retrycounter = 50 Then
+                                If retry = 50 Then
                                     myLogging.LogDebug("StartPowerPointSlideShow catch 1b " & ex.Message)
                                     Throw New Exception(ex.Message)
                                 End If
@@ -237,7 +239,7 @@ Partial Public Class frmViewer
                                 End If
                                 Application.DoEvents()
                                 System.Threading.Thread.Sleep(100)
-                                If retrycounter = 50 Then
+                                If RetryToSetPointer = 50 Then
                                     myLogging.LogDebug("StartPowerPointSlideShow catch 2b " & ex.Message)
                                     Throw New Exception(ex.Message)
                                 End If
@@ -308,6 +310,7 @@ Partial Public Class frmViewer
                         myLogging.LogDebug("BringPowerPointToFront. PowerPoint process found. ")
                         Dim filenamenoext As String = IO.Path.GetFileNameWithoutExtension(filename)
                         myLogging.LogDebug(Proc.MainWindowTitle & " *** " & filename & "***" & filenamenoext)
+                        isrunning = False
                         ' A match is "[" followed by the file name, with or without its extension.
                         If Proc.MainWindowTitle.Contains("[" & filename) Then
                             isrunning = True

@@ -9,6 +9,7 @@ Namespace Microsoft.Office.Core
 
     Public Enum MsoShapeType
         msoChart = 3
+        msoEmbeddedOLEObject = 7
         msoLinkedOLEObject = 10
         msoLinkedPicture = 11
         msoOLEControlObject = 12
