@@ -133,13 +133,18 @@ Partial Public Class frmViewer
             Thread.Sleep(100)
         Loop
     End Sub
+    Private Function CurrentUserKeyExists(ByVal path As String) As Boolean
+        Using key As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(path)
+            Return key IsNot Nothing
+        End Using
+    End Function
     Private Sub DeletePowerPointDisabledSettings(ByVal version As String)
         Try
             ' Both keys are checked read-only first, and the key is opened writable only when
             ' there is something to delete. DeleteSubKeyTree removes the subkey together with all
             ' its children. Failures only get a debug log.
-            If My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency") IsNot Nothing Then
-                If My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency\DisabledItems") IsNot Nothing Then
+            If CurrentUserKeyExists("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency") Then
+                If CurrentUserKeyExists("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency\DisabledItems") Then
                     Using regkey As RegistryKey = _
                        My.Computer.Registry.CurrentUser.OpenSubKey( _
                        "Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency", True)
@@ -157,8 +162,8 @@ Partial Public Class frmViewer
     End Sub
     Private Sub DeletePowerPointDocumentRecoverySettings(ByVal version As String)
         Try
-            If My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency") IsNot Nothing Then
-                If My.Computer.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency\DocumentRecovery") IsNot Nothing Then
+            If CurrentUserKeyExists("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency") Then
+                If CurrentUserKeyExists("Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency\DocumentRecovery") Then
                     Using regkey As RegistryKey = _
                        My.Computer.Registry.CurrentUser.OpenSubKey( _
                        "Software\Microsoft\Office\" & version & "\PowerPoint\Resiliency", True)
@@ -448,7 +453,11 @@ Partial Public Class frmViewer
                     ' path resizes the box to the form.
                     PictureBox1.SizeMode = PictureBoxSizeMode.Zoom
                 End If
+                Dim oldImg As Image = PictureBox1.Image
                 PictureBox1.Image = img
+                ' The previous image is disposed on the form's thread, so never while a paint still
+                ' draws it.
+                If oldImg IsNot Nothing AndAlso oldImg IsNot img Then BeginInvoke(New MethodInvoker(AddressOf oldImg.Dispose))
                 PictureBox1.BringToFront()
             End SyncLock
 
@@ -461,7 +470,9 @@ Partial Public Class frmViewer
         Try
             If _tmrImageSwitch IsNot Nothing Then _tmrImageSwitch.Stop()
             SyncLock PictureBox1
+                Dim oldImg As Image = PictureBox1.Image
                 PictureBox1.Image = Nothing
+                If oldImg IsNot Nothing Then BeginInvoke(New MethodInvoker(AddressOf oldImg.Dispose))
                 PictureBox2.Image = Nothing
             End SyncLock
         Catch ex As Exception
@@ -627,8 +638,9 @@ Partial Public Class frmViewer
         wmAudio.currentPlaylist.appendItem(wmAudio.newMedia(LocalFilename))
         myLogging.LogDebug("Audio playlist holds " & wmAudio.currentPlaylist.count & " files")
 #Disable Warning BC42016 ' Conversion from 'Double' to 'Integer' is implicit.
-        ' The same volume is applied to _pptv. Mute is applied to wmAudio and also to _ppmms when
+        ' The volume is applied to wmAudio and also to _pptv. Mute is applied to wmAudio and also to _ppmms when
         ' it is present.
+        myViewer.wmAudio.settings.volume = myPlayer.Player.SoundVolume
         myViewer._pptv.Volume = myPlayer.Player.SoundVolume
 #Enable Warning BC42016 ' Conversion from 'Double' to 'Integer' is implicit.
         myViewer.wmAudio.settings.mute = Not myPlayer.Player.SoundEnabled
