@@ -550,8 +550,8 @@ Partial Public Class frmViewer
             ' trace are lost.
             Throw New Exception(myException.Message)
         Finally
-            dt.Dispose()
-            da.Dispose()
+            If dt IsNot Nothing Then dt.Dispose()
+            If da IsNot Nothing Then da.Dispose()
             cnn.Dispose()
         End Try
 
@@ -577,51 +577,52 @@ Partial Public Class frmViewer
             If File.Exists(sFileName) Then
                 Dim sConnString As String = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & sFileName & ";"
 
-                Dim cConn As New OleDbConnection(sConnString)
-                cConn.Open()
-                Dim dt As New DataTable
-                Dim cOleCmd As New OleDbCommand
-                cOleCmd.CommandType = CommandType.Text
-                ' Each tick handles at most 100 rows, and a larger backlog drains over later
-                ' ticks.
-                cOleCmd.CommandText = "select top 100 * from tblmessages"
+                Using cConn As New OleDbConnection(sConnString)
+                    cConn.Open()
+                    Dim dt As New DataTable
+                    Dim cOleCmd As New OleDbCommand
+                    cOleCmd.CommandType = CommandType.Text
+                    ' Each tick handles at most 100 rows, and a larger backlog drains over later
+                    ' ticks.
+                    cOleCmd.CommandText = "select top 100 * from tblmessages"
 
-                cOleCmd.Connection = cConn
+                    cOleCmd.Connection = cConn
 
-                Dim da As New OleDbDataAdapter(cOleCmd)
+                    Dim da As New OleDbDataAdapter(cOleCmd)
 
-                ' The command builder generates the DELETE that Update runs from the select. That
-                ' requires tblmessages to have a primary key or unique column. The brackets quote
-                ' names for Jet.
-                Dim dcb As New OleDbCommandBuilder(da)
-                dcb.QuotePrefix = "["
-                dcb.QuoteSuffix = "]"
+                    ' The command builder generates the DELETE that Update runs from the select. That
+                    ' requires tblmessages to have a primary key or unique column. The brackets quote
+                    ' names for Jet.
+                    Dim dcb As New OleDbCommandBuilder(da)
+                    dcb.QuotePrefix = "["
+                    dcb.QuoteSuffix = "]"
 
-                da.Fill(dt)
+                    da.Fill(dt)
 
-                Dim r As DataRow
+                    Dim r As DataRow
 
-                For Each r In dt.Rows
-                    ' The program group name changes only the message prefix. Any value other than
-                    ' PRESENTATIONCHANNEL is logged as a DataPoint error.
-                    Select Case modProductInfo.ccProgramGroupName.ToUpper()
-                        Case "VALNERIO"
-                            myLogging.LogEvent(CStr("DataPoint error: " & r.Item("Message") & " at presentation " & r.Item("Presentation")), EventLogEntryType.Error)
-                        Case "PRESENTATIONCHANNEL"
-                            myLogging.LogEvent(CStr("Presentation database error: " & r.Item("Message") & " at presentation " & r.Item("Presentation")), EventLogEntryType.Error)
-                        Case Else
-                            myLogging.LogEvent(CStr("DataPoint error: " & r.Item("Message") & " at presentation " & r.Item("Presentation")), EventLogEntryType.Error)
+                    For Each r In dt.Rows
+                        ' The program group name changes only the message prefix. Any value other than
+                        ' PRESENTATIONCHANNEL is logged as a DataPoint error.
+                        Select Case modProductInfo.ccProgramGroupName.ToUpper()
+                            Case "VALNERIO"
+                                myLogging.LogEvent(CStr("DataPoint error: " & r.Item("Message") & " at presentation " & r.Item("Presentation")), EventLogEntryType.Error)
+                            Case "PRESENTATIONCHANNEL"
+                                myLogging.LogEvent(CStr("Presentation database error: " & r.Item("Message") & " at presentation " & r.Item("Presentation")), EventLogEntryType.Error)
+                            Case Else
+                                myLogging.LogEvent(CStr("DataPoint error: " & r.Item("Message") & " at presentation " & r.Item("Presentation")), EventLogEntryType.Error)
 
-                    End Select
+                        End Select
 
-                    ' Rows loaded by Fill are only marked Deleted, not removed from the
-                    ' collection, so calling Delete inside For Each does not disturb the loop.
-                    r.Delete()
-                Next
-                ' Rows leave the database only here, after all of them have been logged. If Update
-                ' throws, the rows stay in the file and are logged again on a later tick.
-                da.Update(dt)
-                cConn.Close()
+                        ' Rows loaded by Fill are only marked Deleted, not removed from the
+                        ' collection, so calling Delete inside For Each does not disturb the loop.
+                        r.Delete()
+                    Next
+                    ' Rows leave the database only here, after all of them have been logged. If Update
+                    ' throws, the rows stay in the file and are logged again on a later tick.
+                    da.Update(dt)
+                    cConn.Close()
+                End Using
             End If
             tmrSleeping = False
 
