@@ -176,7 +176,6 @@ Public Class Hoster
     Public Overrides Sub SetsystemTime(ByVal value As DateTime)
         Try
             ServerSystemTime(value)
-            If Not myLogging Is Nothing Then myLogging.LogDebug("System time updated to " & value & " (UTC time).")
         Catch ex As Exception
             If Not myLogging Is Nothing Then myLogging.LogEvent("Failed to update system time: " & ex.Message, EventLogEntryType.Error)
         End Try

@@ -112,10 +112,10 @@ Partial Public Class frmViewer
                                             End Try
 
                                         Catch ex As Net.Sockets.SocketException
-                                            ' A socket failure skips the resize and goes
-                                            ' straight to the presence check. The item is
-                                            ' reported ready only if a local file exists anyway.
-                                            Exit Try
+                                            ' A socket failure skips the resize and is passed
+                                            ' on to the item handler, which logs it and counts
+                                            ' it as an error.
+                                            Throw
                                         End Try
 
                                     End If
@@ -390,7 +390,9 @@ Public Module TimeSyncronise
             _SYSTEMTIME.wSecond = value.Second
             _SYSTEMTIME.wMilliseconds = value.Millisecond
 
-            SetSystemTime(_SYSTEMTIME)
+            If SetSystemTime(_SYSTEMTIME) = 0 Then
+                Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())
+            End If
 
             myLogging.LogDebug("New time " & value.ToString & " set")
 
