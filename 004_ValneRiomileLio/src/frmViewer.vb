@@ -75,7 +75,7 @@ Partial Public Class frmViewer
     Public stopclosedoitrunnning As Boolean
     Public startpowerpointdoitrunnning As Boolean
 
-    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Long) As Integer
+    Private Declare Function GetAsyncKeyState Lib "user32" (ByVal vKey As Integer) As Integer
     Private Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Integer) As Integer
 
     Public Sub New()
