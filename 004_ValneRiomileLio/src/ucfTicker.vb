@@ -87,11 +87,15 @@ Partial Public Class ucfTicker
             Return _fontfamily.ToString
         End Get
         Set(ByVal Value As String)
-            ' If construction throws, the exception is swallowed and the previous font family is
-            ' kept.
+            ' A name that is not an installed font is logged. If construction throws, the exception
+            ' is swallowed. Either way the previous font family is kept.
             Try
                 Dim a As New System.Windows.Media.FontFamily(Value)
-                If a Is Nothing = True Then
+                Dim installed As Boolean = False
+                Using ifc As New InstalledFontCollection()
+                    installed = Array.Exists(ifc.Families, Function(f) String.Equals(f.Name, Value, StringComparison.OrdinalIgnoreCase))
+                End Using
+                If Not installed Then
                     myLogging.LogEvent("Font " & Value & " not found.", EventLogEntryType.Error)
                 Else
                     _fontfamily = a
