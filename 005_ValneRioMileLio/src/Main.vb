@@ -127,6 +127,11 @@ Module Main
             End If
         Catch exp1 As Exception
             Try
+                WriteToEventLog("Could not locate and start file " & sFileName & ". " & exp1.Message,
+                                modProductInfo.ccProgramName,
+                                EventLogEntryType.Error,
+                                modProductInfo.ccEventLogName)
+                MsgBox("Could not locate and start file " & sFileName & ".")
             Catch exp2 As Exception
                 WriteToEventLog("Could not locate and start file " & sFileName & ". " & exp2.Message,
                                 modProductInfo.ccProgramName,
