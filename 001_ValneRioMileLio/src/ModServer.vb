@@ -6,9 +6,10 @@ Public Module ModServer
     Public Function WriteToEventLog(ByVal Entry As String, ByVal AppName As String, ByVal EventType As EventLogEntryType, ByVal LogName As String) As Boolean
         Try
             If Not EventLog.SourceExists(AppName) Then EventLog.CreateEventSource(AppName, LogName)
-            Dim objEventLog As New EventLog(LogName)
-            objEventLog.Source = AppName
-            objEventLog.WriteEntry(Entry, EventType)
+            Using objEventLog As New EventLog(LogName)
+                objEventLog.Source = AppName
+                objEventLog.WriteEntry(Entry, EventType)
+            End Using
             Return True
         Catch ex As Exception
             Return False

@@ -172,6 +172,8 @@ Module modLogging
          Return True
       Catch ex As Exception
          Return False
+      Finally
+         objEventLog.Dispose()
       End Try
    End Function
 

@@ -166,6 +166,8 @@ Public Class clsLogging
         Catch ex As Exception
             ' Any failure, including a missing source, ends as False instead of an exception.
             WriteToEventLog = False
+        Finally
+            Log.Dispose()
         End Try
 
     End Function

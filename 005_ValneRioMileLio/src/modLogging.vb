@@ -149,6 +149,8 @@ Module modLogging
             ' Any failure is reported as False and never thrown to the caller.
             Return False
 
+        Finally
+            objEventLog.Dispose()
         End Try
     End Function
 
