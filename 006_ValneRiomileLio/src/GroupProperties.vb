@@ -266,7 +266,7 @@ Public Class GroupProperties
         Public Overloads Overrides Function ConvertFrom(ByVal context As ITypeDescriptorContext, ByVal culture As System.Globalization.CultureInfo, ByVal value As Object) As Object
             If TypeOf (value) Is String Then
                 Dim s As String = CType(value, String)
-                Return New PlaylistAssignment
+                Return New AssignmentCollection(s)
             End If
             Return MyBase.ConvertFrom(context, culture, value)
         End Function
