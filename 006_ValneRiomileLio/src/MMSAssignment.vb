@@ -119,9 +119,8 @@ Public Class MMSAssignment
                     .TimeTo = New TimeSpan(dtTo.Hour, dtTo.Minute, dtTo.Second)
                 End If
 
-                ' CheckBoxDay1 shows the culture's first weekday (see WeekdayName in New). When
-                ' that is not Monday, this branch treats Day1 as Sunday. The setter mirrors the
-                ' same mapping.
+                ' CheckBoxDay1 shows Monday on a Monday-first system and Sunday otherwise (see
+                ' WeekdayName in New). The setter mirrors the same mapping.
                 If System.Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = DayOfWeek.Monday Then
                     .Mondays = CheckBoxDay1.Checked
                     .Tuesdays = CheckBoxDay2.Checked
@@ -301,10 +300,14 @@ Public Class MMSAssignment
 
                 Else
                     'timings must be ok
-                    Dim dtFrom As DateTime = CDate(MaskedTextBoxTimeFrom.Text)
-                    Dim tldFrom As New TimeSpan(dtFrom.Hour, dtFrom.Minute, dtFrom.Second)
-                    Dim dtTo As DateTime = CDate(MaskedTextBoxTimeTo.Text)
-                    Dim tldTo As New TimeSpan(dtTo.Hour, dtTo.Minute, dtTo.Second)
+                    Dim tldFrom As New TimeSpan(0, 0, 0)
+                    Dim tldTo As New TimeSpan(0, 0, 0)
+                    If Not CheckBoxAllDay.Checked Then
+                        Dim dtFrom As DateTime = CDate(MaskedTextBoxTimeFrom.Text)
+                        tldFrom = New TimeSpan(dtFrom.Hour, dtFrom.Minute, dtFrom.Second)
+                        Dim dtTo As DateTime = CDate(MaskedTextBoxTimeTo.Text)
+                        tldTo = New TimeSpan(dtTo.Hour, dtTo.Minute, dtTo.Second)
+                    End If
                     ' End before start is rejected, except when both times are 00:00, which is the
                     ' All day encoding.
                     If tldTo < tldFrom And Not (tldFrom = New TimeSpan(0, 0, 0) And tldFrom = tldTo) Then
@@ -324,9 +327,10 @@ Public Class MMSAssignment
             End If
         Catch ex As Exception
             If Not ex Is Nothing Then
-                ' Any exception, for example from CDate, is rethrown as a plain Exception that
-                ' carries only the message.
-                Throw New Exception("Error occured: " & ex.Message)
+                ' Any exception, for example from CDate, is shown as a message and the dialog
+                ' stays open.
+                MsgBox("Error occured: " & ex.Message, MsgBoxStyle.Exclamation, modProductInfo.ccProgramName)
+                Me.DialogResult = Windows.Forms.DialogResult.None
             End If
         End Try
 
@@ -367,13 +371,14 @@ Public Class MMSAssignment
         ComboBoxPriority.SelectedItem = PlaylistPriority.AboveNormal
 
         'fill the day checkboxes
-        CheckBoxDay1.Text = WeekdayName(1)
-        CheckBoxDay2.Text = WeekdayName(2)
-        CheckBoxDay3.Text = WeekdayName(3)
-        CheckBoxDay4.Text = WeekdayName(4)
-        CheckBoxDay5.Text = WeekdayName(5)
-        CheckBoxDay6.Text = WeekdayName(6)
-        CheckBoxDay7.Text = WeekdayName(7)
+        Dim firstDay As FirstDayOfWeek = If(System.Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = DayOfWeek.Monday, FirstDayOfWeek.Monday, FirstDayOfWeek.Sunday)
+        CheckBoxDay1.Text = WeekdayName(1, , firstDay)
+        CheckBoxDay2.Text = WeekdayName(2, , firstDay)
+        CheckBoxDay3.Text = WeekdayName(3, , firstDay)
+        CheckBoxDay4.Text = WeekdayName(4, , firstDay)
+        CheckBoxDay5.Text = WeekdayName(5, , firstDay)
+        CheckBoxDay6.Text = WeekdayName(6, , firstDay)
+        CheckBoxDay7.Text = WeekdayName(7, , firstDay)
 
         ' All days start checked, so the at-least-one-day rule passes by default.
         CheckBoxDay1.Checked = True
