@@ -62,21 +62,22 @@ Public Class GroupDetails
         ' Any failure, including an unset ParentTab, is shown in a message box.
         Try
 
-            Dim f As New AssignmentEditor
-            f.Group = ParentTab.Group
-            f.Playlists = ParentTab.Playlists
-            f.Tickers = ParentTab.Tickers
-            f._fmain = ParentObject
-            f._CanSave = False
-            f.Assignments = ParentTab._properties.Assignments
-            If f.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                If f.Changed Then
-                    ' The shared flag must be set before assigning, because the Assignments setter
-                    ' raises Changed only while it is True.
-                    GroupProperties.AssignmentsChanged = True
-                    ParentTab._properties.Assignments = f.Assignments
+            Using f As New AssignmentEditor
+                f.Group = ParentTab.Group
+                f.Playlists = ParentTab.Playlists
+                f.Tickers = ParentTab.Tickers
+                f._fmain = ParentObject
+                f._CanSave = False
+                f.Assignments = ParentTab._properties.Assignments
+                If f.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                    If f.Changed Then
+                        ' The shared flag must be set before assigning, because the Assignments setter
+                        ' raises Changed only while it is True.
+                        GroupProperties.AssignmentsChanged = True
+                        ParentTab._properties.Assignments = f.Assignments
+                    End If
                 End If
-            End If
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, modProductInfo.ccProgramName)
         End Try

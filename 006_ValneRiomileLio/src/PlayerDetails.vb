@@ -48,23 +48,24 @@ Public Class PlayerDetails
     Private Sub ToolStripMenuItemAssignments_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemAssignments.Click
 
         Try
-            Dim frmAssignments As New AssignmentEditor
-            frmAssignments.Player = Player
-            frmAssignments.Playlists = ParentTab.Playlists
-            frmAssignments.Assignments = ParentTab._properties.Assignments
-            frmAssignments.Tickers = ParentTab.Tickers
+            Using frmAssignments As New AssignmentEditor
+                frmAssignments.Player = Player
+                frmAssignments.Playlists = ParentTab.Playlists
+                frmAssignments.Assignments = ParentTab._properties.Assignments
+                frmAssignments.Tickers = ParentTab.Tickers
 
-            frmAssignments._fmain = ParentObject
+                frmAssignments._fmain = ParentObject
 
-            ' Assignments are written back only on OK with Changed set. Cancel or an unchanged
-            ' dialog leaves ParentTab's assignments untouched.
-            If frmAssignments.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                If frmAssignments.Changed Then
-                    PlayerProperties.AssignmentsChanged = True
-                    ParentTab._properties.Assignments = frmAssignments.Assignments
+                ' Assignments are written back only on OK with Changed set. Cancel or an unchanged
+                ' dialog leaves ParentTab's assignments untouched.
+                If frmAssignments.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                    If frmAssignments.Changed Then
+                        PlayerProperties.AssignmentsChanged = True
+                        ParentTab._properties.Assignments = frmAssignments.Assignments
+                    End If
+
                 End If
-
-            End If
+            End Using
         Catch ex As Exception
             ' Any failure while building or showing the editor is only reported, and the tile
             ' stays as it was.

@@ -243,24 +243,25 @@ Public Class PlayerThumbnail
     Private Sub OpenAssignments()
         Try
             Me.Cursor = Cursors.WaitCursor
-            Dim f As New AssignmentEditor
-            f.Player = _player
-            f.Playlists = _playlists
-            f.Tickers = _tickers
-            f.Assignments = _server.Assignments(_clientid, _player.DBID, False)
-            f._fmain = ParentObject
-            f._server = _server
-            f._CanSave = True
-            ' The normal cursor is restored before the dialog, so the wait cursor does not stay up
-            ' while the user edits.
-            Me.Cursor = Cursors.Default
-            If f.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                ' The save happens only when the dialog ends with OK and reports changes.
-                If f.Changed = True Then
-                    Me.Cursor = Cursors.WaitCursor
-                    _server.SaveAssignments(_clientid, 0, _player.DBID, f.Assignments)
+            Using f As New AssignmentEditor
+                f.Player = _player
+                f.Playlists = _playlists
+                f.Tickers = _tickers
+                f.Assignments = _server.Assignments(_clientid, _player.DBID, False)
+                f._fmain = ParentObject
+                f._server = _server
+                f._CanSave = True
+                ' The normal cursor is restored before the dialog, so the wait cursor does not stay up
+                ' while the user edits.
+                Me.Cursor = Cursors.Default
+                If f.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                    ' The save happens only when the dialog ends with OK and reports changes.
+                    If f.Changed = True Then
+                        Me.Cursor = Cursors.WaitCursor
+                        _server.SaveAssignments(_clientid, 0, _player.DBID, f.Assignments)
+                    End If
                 End If
-            End If
+            End Using
             Me.Cursor = Cursors.Default
         Catch ex As Exception
             Me.Cursor = Cursors.Default

@@ -208,6 +208,7 @@ Partial Public Class frmMain
                                 Me.Cursor = Cursors.Default
                             End If
                         End If
+                        editor.Dispose()
                         Me.Cursor = Cursors.Default
                     ElseIf TypeOf node.Tag Is Server.Group Then
                         Me.Cursor = Cursors.WaitCursor
@@ -239,6 +240,7 @@ Partial Public Class frmMain
                                 Me.Cursor = Cursors.Default
                             End If
                         End If
+                        editor2.Dispose()
                         Me.Cursor = Cursors.Default
                     End If
                 End If
