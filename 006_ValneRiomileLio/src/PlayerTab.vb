@@ -86,6 +86,7 @@ Partial Public Class PlayerTab
             _tmrInfo = New System.Timers.Timer
             With _tmrInfo
                 .AutoReset = True
+                .SynchronizingObject = Me
                 .Interval = 5000
                 .Start()
             End With
@@ -309,7 +310,9 @@ Partial Public Class PlayerTab
     Public Sub Save()
         ' AssignmentsChanged is reached through the class, so one flag is shared by all player
         ' tabs; saving any tab writes its assignments and clears the flag for the rest.
-        Server.EditPlayer(_clientid, Player)
+        Dim editedPlayer As Server.Player = Player
+        If editedPlayer Is Nothing Then Exit Sub
+        Server.EditPlayer(_clientid, editedPlayer)
         If PlayerProperties.AssignmentsChanged Then
             Server.SaveAssignments(_clientid, 0, _player.DBID, _properties.Assignments)
             PlayerProperties.AssignmentsChanged = False
@@ -318,7 +321,7 @@ Partial Public Class PlayerTab
     End Sub
 
     ''' <summary>
-    ''' Timers.Timer raises Elapsed on a thread-pool thread, so the timer is stopped while this runs
+    ''' Elapsed is raised on the tab's thread through SynchronizingObject; the timer is stopped while this runs
     ''' to keep ticks from overlapping, and restarted in Finally so checking goes on even after an
     ''' error, which is swallowed.
     ''' </summary>
