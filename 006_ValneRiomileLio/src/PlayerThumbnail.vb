@@ -381,6 +381,7 @@ Public Class PlayerThumbnail
             Next
         Catch ex As Exception
             LogDebug("Error PlayerThumbnail tmrUpdate: " & ex.Message)
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, ccProgramName)
         End Try
     End Sub
 
