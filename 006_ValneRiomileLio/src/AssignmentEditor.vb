@@ -1057,10 +1057,9 @@ Public Class AssignmentEditor
         If Not (ass.Mondays And ass.Tuesdays And ass.Wednesdays And ass.Thursdays And ass.Fridays And ass.Saturdays And ass.Sundays) Then
             s &= "on "
             Dim ss As String = ""
-            ' WeekdayName with FirstDayOfWeek.System counts from the system's first day of the
-            ' week, so the numbering depends on whether the week starts on Monday. With a Monday
-            ' start, Mondays and Fridays give "on" followed by the names of Monday and Friday, in
-            ' that order.
+            ' Days are listed from Monday when the system's week starts on Monday and from Sunday
+            ' otherwise, as in the assignment dialogs. With a Monday start, Mondays and Fridays
+            ' give "on" followed by the names of Monday and Friday, in that order.
             If DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = DayOfWeek.Monday Then
                 If ass.Mondays Then ss &= WeekdayName(1, , FirstDayOfWeek.System) & ", "
                 If ass.Tuesdays Then ss &= WeekdayName(2, , FirstDayOfWeek.System) & ", "
@@ -1070,13 +1069,13 @@ Public Class AssignmentEditor
                 If ass.Saturdays Then ss &= WeekdayName(6, , FirstDayOfWeek.System) & ", "
                 If ass.Sundays Then ss &= WeekdayName(7, , FirstDayOfWeek.System) & ", "
             Else
-                If ass.Sundays Then ss &= WeekdayName(1, , FirstDayOfWeek.System) & ", "
-                If ass.Mondays Then ss &= WeekdayName(2, , FirstDayOfWeek.System) & ", "
-                If ass.Tuesdays Then ss &= WeekdayName(3, , FirstDayOfWeek.System) & ", "
-                If ass.Wednesdays Then ss &= WeekdayName(4, , FirstDayOfWeek.System) & ", "
-                If ass.Thursdays Then ss &= WeekdayName(5, , FirstDayOfWeek.System) & ", "
-                If ass.Fridays Then ss &= WeekdayName(6, , FirstDayOfWeek.System) & ", "
-                If ass.Saturdays Then ss &= WeekdayName(7, , FirstDayOfWeek.System) & ", "
+                If ass.Sundays Then ss &= WeekdayName(1, , FirstDayOfWeek.Sunday) & ", "
+                If ass.Mondays Then ss &= WeekdayName(2, , FirstDayOfWeek.Sunday) & ", "
+                If ass.Tuesdays Then ss &= WeekdayName(3, , FirstDayOfWeek.Sunday) & ", "
+                If ass.Wednesdays Then ss &= WeekdayName(4, , FirstDayOfWeek.Sunday) & ", "
+                If ass.Thursdays Then ss &= WeekdayName(5, , FirstDayOfWeek.Sunday) & ", "
+                If ass.Fridays Then ss &= WeekdayName(6, , FirstDayOfWeek.Sunday) & ", "
+                If ass.Saturdays Then ss &= WeekdayName(7, , FirstDayOfWeek.Sunday) & ", "
             End If
             ' Drops the ", " after the last day.
             If ss.EndsWith(", ") Then ss = ss.Substring(0, Len(ss) - 2)

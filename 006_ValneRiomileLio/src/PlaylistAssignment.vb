@@ -112,9 +112,9 @@ Public Class PlaylistAssignment
                     .TimeTo = New System.TimeSpan(time.Hour, time.Minute, time.Second)
                 End If
 
-                ' The weekday boxes are labelled from the system's first day of week. So on a
-                ' Monday-first system box 1 is Monday. Otherwise box 1 is taken as Sunday. The
-                ' setter must use the same mapping.
+                ' The weekday boxes are labelled from Monday on a Monday-first system and from
+                ' Sunday otherwise (see New), so box 1 is Monday or Sunday. The setter must use
+                ' the same mapping.
                 If System.Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = System.DayOfWeek.Monday Then
                     .Mondays = Me.CheckBoxDay1.Checked
                     .Tuesdays = Me.CheckBoxDay2.Checked
@@ -242,18 +242,19 @@ Public Class PlaylistAssignment
                 Return
             End If
 
-            ' The time boxes are parsed even when All day is checked, so their hidden text must
-            ' still convert.
-            Dim hFrom As Date = CDate(MaskedTextBoxTimeFrom.Text)
-            Dim timeFrom As TimeSpan = New System.TimeSpan(hFrom.Hour, hFrom.Minute, hFrom.Second)
-            Dim hTo As Date = CDate(MaskedTextBoxTimeTo.Text)
-            Dim timeTo As TimeSpan = New System.TimeSpan(hTo.Hour, hTo.Minute, hTo.Second)
-            ' Only an end strictly before the start is rejected. For example, 18:00 to 08:00
-            ' fails, while 08:00 to 08:00 passes.
-            If timeTo < timeFrom And Not (timeFrom = New System.TimeSpan(0, 0, 0) And timeFrom = timeTo) Then
-                MsgBox("Start time must be before End time.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, ccProgramName)
-                Me.DialogResult = DialogResult.None
-                Return
+            ' The time boxes are parsed only when All day is off; All day ignores their text.
+            If Not CheckBoxAllDay.Checked Then
+                Dim hFrom As Date = CDate(MaskedTextBoxTimeFrom.Text)
+                Dim timeFrom As TimeSpan = New System.TimeSpan(hFrom.Hour, hFrom.Minute, hFrom.Second)
+                Dim hTo As Date = CDate(MaskedTextBoxTimeTo.Text)
+                Dim timeTo As TimeSpan = New System.TimeSpan(hTo.Hour, hTo.Minute, hTo.Second)
+                ' Only an end strictly before the start is rejected. For example, 18:00 to 08:00
+                ' fails, while 08:00 to 08:00 passes.
+                If timeTo < timeFrom And Not (timeFrom = New System.TimeSpan(0, 0, 0) And timeFrom = timeTo) Then
+                    MsgBox("Start time must be before End time.", MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, ccProgramName)
+                    Me.DialogResult = DialogResult.None
+                    Return
+                End If
             End If
 
             If Not CheckBoxDay1.Checked And Not CheckBoxDay2.Checked And _
@@ -267,9 +268,9 @@ Public Class PlaylistAssignment
 
         Catch ep As Exception
             If Not ep Is Nothing Then
-                ' Any parse failure above leaves this handler as a new Exception that carries only
-                ' the message text.
-                Throw New Exception("Error occured: " & ep.Message)
+                ' Any parse failure above is reported and the dialog stays open.
+                MsgBox("Error occured: " & ep.Message, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkOnly, ccProgramName)
+                Me.DialogResult = DialogResult.None
             End If
         End Try
 
@@ -309,14 +310,15 @@ Public Class PlaylistAssignment
         Me.ComboBoxPriority.Items.Add(PlaylistPriority.Low)
         Me.ComboBoxPriority.SelectedItem = PlaylistPriority.AboveNormal
 
-        ' WeekdayName counts from the system's first day, so the labels follow the culture.
-        Me.CheckBoxDay1.Text = WeekdayName(1, , FirstDayOfWeek.System)
-        Me.CheckBoxDay2.Text = WeekdayName(2, , FirstDayOfWeek.System)
-        Me.CheckBoxDay3.Text = WeekdayName(3, , FirstDayOfWeek.System)
-        Me.CheckBoxDay4.Text = WeekdayName(4, , FirstDayOfWeek.System)
-        Me.CheckBoxDay5.Text = WeekdayName(5, , FirstDayOfWeek.System)
-        Me.CheckBoxDay6.Text = WeekdayName(6, , FirstDayOfWeek.System)
-        Me.CheckBoxDay7.Text = WeekdayName(7, , FirstDayOfWeek.System)
+        ' WeekdayName counts from Monday on a Monday-first system and from Sunday otherwise.
+        Dim firstDay As FirstDayOfWeek = If(System.Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = System.DayOfWeek.Monday, FirstDayOfWeek.Monday, FirstDayOfWeek.Sunday)
+        Me.CheckBoxDay1.Text = WeekdayName(1, , firstDay)
+        Me.CheckBoxDay2.Text = WeekdayName(2, , firstDay)
+        Me.CheckBoxDay3.Text = WeekdayName(3, , firstDay)
+        Me.CheckBoxDay4.Text = WeekdayName(4, , firstDay)
+        Me.CheckBoxDay5.Text = WeekdayName(5, , firstDay)
+        Me.CheckBoxDay6.Text = WeekdayName(6, , firstDay)
+        Me.CheckBoxDay7.Text = WeekdayName(7, , firstDay)
 
         ' Every day starts checked. The "no days" check fires only if the user clears them all.
         Me.CheckBoxDay1.Checked = True
