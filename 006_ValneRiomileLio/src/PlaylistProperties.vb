@@ -98,30 +98,31 @@ Friend Class FilteredFileNameEditor
         ''' one.
         ''' </summary>
         Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
-            Dim iofd As New OpenFileDialog()
+            Using iofd As New OpenFileDialog()
 
-            If value IsNot Nothing Then
-                iofd.FileName = value.ToString()
-            End If
+                If value IsNot Nothing Then
+                    iofd.FileName = value.ToString()
+                End If
 
-            ' The grid must be editing a PlaylistItemProperties whose PlaylistProperties is set,
-            ' or this cast or the next line throws.
-            Dim itm As PlaylistItemProperties = DirectCast(context.Instance, PlaylistItemProperties)
-            ' Only Video and Music playlists get a filter; any other type opens the dialog without
-            ' one.
-            If itm.PlaylistProperties.Type = ValneRio.MileLio.Server.PlaylistType.Video Then
-                iofd.Filter = "Multimedia files|*.bmp;*.jpg;*.gif;*.png;*.ppt;*.pps;*.pptx;*.pptm;*.avi;*.wmv;*.mpeg;*.asf;*.wmd;*.mpg;*.divx;*.vob;*asx;*.wax;*.m3u;*.wvx;*.wmx;*.mid;*.m1v;*.mpa;*.mpe;*.ifo;*.asf;*.wm;*.swf|Images|*.bmp;*.jpg;*.gif;*.png|Microsoft PowerPoint presentations|*.ppt;*.pps;*.pptx;*.pptm|Video files|*.avi;*.wmv;*.mpeg;*.asf;*.wmd;*.mpg;*.divx;*.vob;*asx;*.wax;*.m3u;*.wvx;*.wmx;*.mid;*.m1v;*.mpa;*.mpe;*.ifo;*.asf;*.wm|Flash files|*.swf|All Files|*.*"
-            ElseIf itm.PlaylistProperties.Type = ValneRio.MileLio.Server.PlaylistType.Music Then
-                iofd.Filter = "Music files|*.mp2;*.mp3;*.wav;*.wma|All Files|*.*"
-            End If
+                ' The grid must be editing a PlaylistItemProperties whose PlaylistProperties is set,
+                ' or this cast or the next line throws.
+                Dim itm As PlaylistItemProperties = DirectCast(context.Instance, PlaylistItemProperties)
+                ' Only Video and Music playlists get a filter; any other type opens the dialog without
+                ' one.
+                If itm.PlaylistProperties.Type = ValneRio.MileLio.Server.PlaylistType.Video Then
+                    iofd.Filter = "Multimedia files|*.bmp;*.jpg;*.gif;*.png;*.ppt;*.pps;*.pptx;*.pptm;*.avi;*.wmv;*.mpeg;*.asf;*.wmd;*.mpg;*.divx;*.vob;*asx;*.wax;*.m3u;*.wvx;*.wmx;*.mid;*.m1v;*.mpa;*.mpe;*.ifo;*.asf;*.wm;*.swf|Images|*.bmp;*.jpg;*.gif;*.png|Microsoft PowerPoint presentations|*.ppt;*.pps;*.pptx;*.pptm|Video files|*.avi;*.wmv;*.mpeg;*.asf;*.wmd;*.mpg;*.divx;*.vob;*asx;*.wax;*.m3u;*.wvx;*.wmx;*.mid;*.m1v;*.mpa;*.mpe;*.ifo;*.asf;*.wm|Flash files|*.swf|All Files|*.*"
+                ElseIf itm.PlaylistProperties.Type = ValneRio.MileLio.Server.PlaylistType.Music Then
+                    iofd.Filter = "Music files|*.mp2;*.mp3;*.wav;*.wma|All Files|*.*"
+                End If
 
-            ' On Cancel the base editor returns the incoming value, so the property keeps its old
-            ' value.
-            If iofd.ShowDialog() = DialogResult.OK Then
-                Return iofd.FileName
-            End If
+                ' On Cancel the base editor returns the incoming value, so the property keeps its old
+                ' value.
+                If iofd.ShowDialog() = DialogResult.OK Then
+                    Return iofd.FileName
+                End If
 
-            Return MyBase.EditValue(context, provider, value)
+                Return MyBase.EditValue(context, provider, value)
+            End Using
 
         End Function
     End Class
@@ -138,19 +139,20 @@ Friend Class FilteredFolderEditor
         End Function
 
         Public Overrides Function EditValue(ByVal context As System.ComponentModel.ITypeDescriptorContext, ByVal provider As System.IServiceProvider, ByVal value As Object) As Object
-            Dim iofd As New FolderBrowserDialog()
+            Using iofd As New FolderBrowserDialog()
 
-            If value IsNot Nothing Then
-                iofd.SelectedPath = value.ToString()
-            End If
+                If value IsNot Nothing Then
+                    iofd.SelectedPath = value.ToString()
+                End If
 
-            iofd.Description = "Select a folder you want to use."
+                iofd.Description = "Select a folder you want to use."
 
-            If iofd.ShowDialog() = DialogResult.OK Then
-                Return iofd.SelectedPath
-            End If
+                If iofd.ShowDialog() = DialogResult.OK Then
+                    Return iofd.SelectedPath
+                End If
 
-            Return MyBase.EditValue(context, provider, value)
+                Return MyBase.EditValue(context, provider, value)
+            End Using
 
         End Function
     End Class
