@@ -292,12 +292,13 @@ Partial Public Class PlayerTab
                 ' The warning appears at most once per tab, and never again once "do not show" is
                 ' checked.
                 If Not _ModifiedWarningShown And _ShowWarningPlayerModified Then
-                    Dim Form As New frmWarningPlayerModified
-                    ' Set before ShowDialog, so the warning is marked as shown before the dialog
-                    ' opens.
-                    _ModifiedWarningShown = True
-                    Form.ShowDialog()
-                    If Form.chbDoNotShow.Checked Then _ShowWarningPlayerModified = False
+                    Using Form As New frmWarningPlayerModified
+                        ' Set before ShowDialog, so the warning is marked as shown before the dialog
+                        ' opens.
+                        _ModifiedWarningShown = True
+                        Form.ShowDialog()
+                        If Form.chbDoNotShow.Checked Then _ShowWarningPlayerModified = False
+                    End Using
                 End If
             End If
 

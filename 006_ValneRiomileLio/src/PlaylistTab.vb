@@ -81,10 +81,11 @@ Public Class PlaylistTab
                 ' The flag is set before the dialog opens, so this tab warns at most once. The
                 ' checkbox turns the warning off through _ShowWarningPlaylistModified.
                 If ((_ModifiedWarningShown = False) And (_ShowWarningPlaylistModified)) Then
-                    Dim frm As New frmWarningPlaylistModified
-                    _ModifiedWarningShown = True
-                    frm.ShowDialog()
-                    If frm.chbDoNotShow.Checked Then _ShowWarningPlaylistModified = False
+                    Using frm As New frmWarningPlaylistModified
+                        _ModifiedWarningShown = True
+                        frm.ShowDialog()
+                        If frm.chbDoNotShow.Checked Then _ShowWarningPlaylistModified = False
+                    End Using
                 End If
 
             End If

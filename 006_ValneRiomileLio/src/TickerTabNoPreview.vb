@@ -55,10 +55,11 @@ Public Class TickerTabNoPreview
             Else
                 Me.Text = "Ticker " & _ticker.Name & " *"
                 If Not _ModifiedWarningShown And _ShowWarningTickerModified Then
-                    Dim Form As New frmWarningTickerModified
-                    _ModifiedWarningShown = True
-                    Form.ShowDialog()
-                    If Form.chbDoNotShow.Checked Then _ShowWarningTickerModified = False
+                    Using Form As New frmWarningTickerModified
+                        _ModifiedWarningShown = True
+                        Form.ShowDialog()
+                        If Form.chbDoNotShow.Checked Then _ShowWarningTickerModified = False
+                    End Using
                 End If
             End If
             ParentObject.DropDownCommandSave.Enabled = _isModified
