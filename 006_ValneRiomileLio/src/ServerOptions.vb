@@ -301,6 +301,7 @@ Public Class ServerOptions
                 If editorService.ShowDialog(EditorForm) = Windows.Forms.DialogResult.OK Then
                     value = EditorForm.MappedDrives
                 End If
+                EditorForm.Dispose()
 
                 'Return the value, the value may be unchanged if the user clicked Cancel
                 Return value
