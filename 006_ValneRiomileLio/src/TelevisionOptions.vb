@@ -79,6 +79,7 @@ Public Class TelevisionOptions
                 If editorService.ShowDialog(EditorForm) = Windows.Forms.DialogResult.OK Then
                     value = EditorForm.Channels
                 End If
+                EditorForm.Dispose()
 
                 'Return the value, the value may be unchanged if the user clicked Cancel
                 Return value
