@@ -106,9 +106,9 @@ Public Class TickerAssignment
                     time = CDate(MaskedTextBoxTimeTo.Text)
                     .TimeTo = New TimeSpan(time.Hour, time.Minute, time.Second)
                 End If
-                ' Day1 is the culture's first weekday, so the checkbox-to-day mapping follows the
-                ' same rule as the WeekdayName labels set in New. The else branch treats Day1 as
-                ' Sunday. The setter below must stay in step with this mapping.
+                ' Day1 is Monday on a Monday-first system and Sunday otherwise, the same rule as
+                ' the WeekdayName labels set in New. The setter below must stay in step with this
+                ' mapping.
                 If System.Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = System.DayOfWeek.Monday Then
                     .Mondays = CheckBoxDay1.Checked
                     .Tuesdays = CheckBoxDay2.Checked
@@ -209,12 +209,14 @@ Public Class TickerAssignment
                 Else
                     Dim tsTimeFrom As TimeSpan
                     Dim tsTimeTo As TimeSpan
-                    ' Both time boxes are parsed even when All day is checked. The disabled boxes
-                    ' keep their text, which is 08:00 and 18:00 unless changed.
-                    Dim time As Date = CDate(MaskedTextBoxTimeFrom.Text)
-                    tsTimeFrom = New TimeSpan(time.Hour, time.Minute, time.Second)
-                    time = CDate(MaskedTextBoxTimeTo.Text)
-                    tsTimeTo = New TimeSpan(time.Hour, time.Minute, time.Second)
+                    ' The time boxes are parsed only when All day is off; All day ignores their
+                    ' text and leaves both times at 00:00.
+                    If Not CheckBoxAllDay.Checked Then
+                        Dim time As Date = CDate(MaskedTextBoxTimeFrom.Text)
+                        tsTimeFrom = New TimeSpan(time.Hour, time.Minute, time.Second)
+                        time = CDate(MaskedTextBoxTimeTo.Text)
+                        tsTimeTo = New TimeSpan(time.Hour, time.Minute, time.Second)
+                    End If
 
                     ' An end before the start is rejected, for example 18:00 to 08:00. An end
                     ' equal to the start passes.
@@ -234,9 +236,10 @@ Public Class TickerAssignment
 
         Catch ex As Exception
             If Not ex Is Nothing Then
-                ' Any failure here, such as CDate on unparseable time text, leaves as a new
-                ' Exception that carries only the message.
-                Throw New Exception("Error occured: " & ex.Message)
+                ' Any failure here, such as CDate on unparseable time text, is shown as a
+                ' message and keeps the dialog open.
+                MsgBox("Error occured: " & ex.Message, MsgBoxStyle.Exclamation, ccProgramName)
+                Me.DialogResult = Windows.Forms.DialogResult.None
             End If
         End Try
     End Sub
@@ -266,14 +269,15 @@ Public Class TickerAssignment
         ' valid.
         MaskedTextBoxTimeFrom.Text = "08:00"
         MaskedTextBoxTimeTo.Text = "18:00"
-        ' FirstDayOfWeek.System numbers from the system's first day. Label 1 is that day.
-        CheckBoxDay1.Text = WeekdayName(1, False, FirstDayOfWeek.System)
-        CheckBoxDay2.Text = WeekdayName(2, False, FirstDayOfWeek.System)
-        CheckBoxDay3.Text = WeekdayName(3, False, FirstDayOfWeek.System)
-        CheckBoxDay4.Text = WeekdayName(4, False, FirstDayOfWeek.System)
-        CheckBoxDay5.Text = WeekdayName(5, False, FirstDayOfWeek.System)
-        CheckBoxDay6.Text = WeekdayName(6, False, FirstDayOfWeek.System)
-        CheckBoxDay7.Text = WeekdayName(7, False, FirstDayOfWeek.System)
+        ' Label 1 is Monday on a Monday-first system and Sunday otherwise.
+        Dim firstDay As FirstDayOfWeek = If(System.Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = System.DayOfWeek.Monday, FirstDayOfWeek.Monday, FirstDayOfWeek.Sunday)
+        CheckBoxDay1.Text = WeekdayName(1, False, firstDay)
+        CheckBoxDay2.Text = WeekdayName(2, False, firstDay)
+        CheckBoxDay3.Text = WeekdayName(3, False, firstDay)
+        CheckBoxDay4.Text = WeekdayName(4, False, firstDay)
+        CheckBoxDay5.Text = WeekdayName(5, False, firstDay)
+        CheckBoxDay6.Text = WeekdayName(6, False, firstDay)
+        CheckBoxDay7.Text = WeekdayName(7, False, firstDay)
         ' All days start checked so the weekday check passes by default.
         CheckBoxDay1.Checked = True
         CheckBoxDay2.Checked = True
