@@ -45,6 +45,7 @@ Public Class TickerDetails
             ' the list.
             If family.Name.ToUpper = "ARIAL" Then MyFont = family.Name
         Next
+        ObjFonts.Dispose()
     End Sub
 
 #End Region
