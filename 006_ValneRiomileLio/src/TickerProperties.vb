@@ -317,7 +317,7 @@ Public Class TickerProperties
             If destinationType Is GetType(String) Then
                 Return True
             End If
-            Return MyBase.CanConvertFrom(context, destinationType)
+            Return MyBase.CanConvertTo(context, destinationType)
 
         End Function
 
@@ -452,6 +452,7 @@ Public Class TickerProperties
         ''' Data Link dialog returns after the user confirms.
         ''' </summary>
         Public Overloads Overrides Function EditValue(ByVal context As ITypeDescriptorContext, ByVal provider As IServiceProvider, ByVal value As Object) As Object
+            Dim original As Object = value
             Try
                 If Not context Is Nothing And Not context.Instance Is Nothing And Not provider Is Nothing Then
                     Me.service = CType(provider.GetService(GetType(IWindowsFormsEditorService)), IWindowsFormsEditorService)
@@ -477,6 +478,7 @@ Public Class TickerProperties
                 Return value
             Catch ex As Exception
                 MsgBox("Error: " & ex.Message, MsgBoxStyle.Exclamation, ccProgramName)
+                Return original
 
             End Try
         End Function
