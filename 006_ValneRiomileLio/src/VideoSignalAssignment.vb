@@ -112,9 +112,9 @@ Public Class VideoSignalAssignment
                     aDateTime = CDate(MaskedTextBoxTimeTo.Text)
                     .TimeTo = New TimeSpan(aDateTime.Hour, aDateTime.Minute, aDateTime.Second)
                 End If
-                ' The weekday boxes follow the culture's first day of week. With Monday first,
-                ' Day1 is Monday and Day7 is Sunday. Otherwise Day1 is Sunday. This mapping must
-                ' match the constructor's WeekdayName labels and the setter below.
+                ' With Monday as the culture's first day of week, Day1 is Monday and Day7 is
+                ' Sunday. Otherwise Day1 is Sunday. This mapping must match the constructor's
+                ' WeekdayName labels and the setter below.
                 If Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = DayOfWeek.Monday Then
                     .Mondays = CheckBoxDay1.Checked
                     .Tuesdays = CheckBoxDay2.Checked
@@ -155,8 +155,10 @@ Public Class VideoSignalAssignment
             If Not Value Is Nothing Then
 
                 ' The range test treats the first and last list items as the lowest and highest
-                ' channels, so the list must hold at least one channel in ascending order.
-                If Value.TVChannel >= getTVChannel(ComboboxTVChannel.Items(0)) And Value.TVChannel <= getTVChannel(ComboboxTVChannel.Items(ComboboxTVChannel.Items.Count - 1)) Then
+                ' channels, so the list must be in ascending order. An empty list selects nothing.
+                If ComboboxTVChannel.Items.Count = 0 Then
+                    ' No channels to select.
+                ElseIf Value.TVChannel >= getTVChannel(ComboboxTVChannel.Items(0)) And Value.TVChannel <= getTVChannel(ComboboxTVChannel.Items(ComboboxTVChannel.Items.Count - 1)) Then
                     Dim I As Double
                     For I = 0 To ComboboxTVChannel.Items.Count - 1
                         ' The loop keeps going after a match, so the last matching item wins. A
@@ -327,20 +329,22 @@ Public Class VideoSignalAssignment
                 Exit Sub
             End If
 
-            Dim aDateTimeFrom As DateTime
-            ' The times are parsed even when All day is checked, because the disabled boxes keep
-            ' their text.
-            aDateTimeFrom = CDate(MaskedTextBoxTimeFrom.Text)
-            Dim aTimeFrom As New TimeSpan(aDateTimeFrom.Hour, aDateTimeFrom.Minute, aDateTimeFrom.Second)
-            Dim aDateTimeTo As DateTime
-            aDateTimeTo = CDate(MaskedTextBoxTimeTo.Text)
-            Dim aTimeTo As New TimeSpan(aDateTimeTo.Hour, aDateTimeTo.Minute, aDateTimeTo.Second)
-            ' Equal times pass. An end before the start, e.g. 18:00 to 08:00, is rejected, so a
-            ' span cannot cross midnight.
-            If aTimeTo < aTimeFrom And Not (aTimeFrom = New TimeSpan(0, 0, 0) And aTimeFrom = aTimeTo) Then
-                MsgBox("Start time must be before End time.", MsgBoxStyle.Exclamation, ccProgramName)
-                Me.DialogResult = Windows.Forms.DialogResult.None
-                Exit Sub
+            ' The times are parsed only when All day is off; All day ignores the disabled boxes'
+            ' text.
+            If CheckBoxAllDay.Checked = False Then
+                Dim aDateTimeFrom As DateTime
+                aDateTimeFrom = CDate(MaskedTextBoxTimeFrom.Text)
+                Dim aTimeFrom As New TimeSpan(aDateTimeFrom.Hour, aDateTimeFrom.Minute, aDateTimeFrom.Second)
+                Dim aDateTimeTo As DateTime
+                aDateTimeTo = CDate(MaskedTextBoxTimeTo.Text)
+                Dim aTimeTo As New TimeSpan(aDateTimeTo.Hour, aDateTimeTo.Minute, aDateTimeTo.Second)
+                ' Equal times pass. An end before the start, e.g. 18:00 to 08:00, is rejected, so a
+                ' span cannot cross midnight.
+                If aTimeTo < aTimeFrom And Not (aTimeFrom = New TimeSpan(0, 0, 0) And aTimeFrom = aTimeTo) Then
+                    MsgBox("Start time must be before End time.", MsgBoxStyle.Exclamation, ccProgramName)
+                    Me.DialogResult = Windows.Forms.DialogResult.None
+                    Exit Sub
+                End If
             End If
             ' At least one weekday is required.
             If CheckBoxDay1.Checked = False And CheckBoxDay2.Checked = False And CheckBoxDay3.Checked = False And CheckBoxDay4.Checked = False And CheckBoxDay5.Checked = False And CheckBoxDay6.Checked = False And CheckBoxDay7.Checked = False Then
@@ -350,7 +354,8 @@ Public Class VideoSignalAssignment
             End If
         Catch ex As Exception
             If Not ex Is Nothing Then
-                Throw New Exception("Error occured: " & ex.Message)
+                MsgBox("Error occured: " & ex.Message, MsgBoxStyle.Exclamation, ccProgramName)
+                Me.DialogResult = Windows.Forms.DialogResult.None
             End If
         End Try
     End Sub
@@ -376,13 +381,14 @@ Public Class VideoSignalAssignment
 		' These defaults stay disabled while All day is checked, which it is by default.
 		Me.MaskedTextBoxTimeFrom.Text = "08:00"
 		Me.MaskedTextBoxTimeTo.Text = "18:00"
-		Me.CheckBoxDay1.Text = WeekdayName(1, , FirstDayOfWeek.System)
-		Me.CheckBoxDay2.Text = WeekdayName(2, , FirstDayOfWeek.System)
-		Me.CheckBoxDay3.Text = WeekdayName(3, , FirstDayOfWeek.System)
-		Me.CheckBoxDay4.Text = WeekdayName(4, , FirstDayOfWeek.System)
-		Me.CheckBoxDay5.Text = WeekdayName(5, , FirstDayOfWeek.System)
-		Me.CheckBoxDay6.Text = WeekdayName(6, , FirstDayOfWeek.System)
-		Me.CheckBoxDay7.Text = WeekdayName(7, , FirstDayOfWeek.System)
+		Dim aFirstDay As FirstDayOfWeek = If(Globalization.DateTimeFormatInfo.CurrentInfo.FirstDayOfWeek = DayOfWeek.Monday, FirstDayOfWeek.Monday, FirstDayOfWeek.Sunday)
+		Me.CheckBoxDay1.Text = WeekdayName(1, , aFirstDay)
+		Me.CheckBoxDay2.Text = WeekdayName(2, , aFirstDay)
+		Me.CheckBoxDay3.Text = WeekdayName(3, , aFirstDay)
+		Me.CheckBoxDay4.Text = WeekdayName(4, , aFirstDay)
+		Me.CheckBoxDay5.Text = WeekdayName(5, , aFirstDay)
+		Me.CheckBoxDay6.Text = WeekdayName(6, , aFirstDay)
+		Me.CheckBoxDay7.Text = WeekdayName(7, , aFirstDay)
 		' All days start checked, so the at-least-one-day check passes unless the user clears
 		' them.
 		Me.CheckBoxDay1.Checked = True
