@@ -264,13 +264,13 @@ Public Class Hoster
     End Sub
 
     ''' <summary>
-    ''' Failures from the time sync are swallowed and not reported.
+    ''' Failures from the time sync are reported in the scheduler's output window.
     ''' </summary>
     Public Overrides Sub SetSystemTime(ByVal value As DateTime)
         Try
             TimeSyncronise.ServerSystemTime(value)
         Catch ex As Exception
-
+            If Main IsNot Nothing Then Main.OutputWindowApplication.Add("Error setting system time: " & ex.Message)
         End Try
     End Sub
 

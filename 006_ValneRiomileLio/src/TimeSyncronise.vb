@@ -17,24 +17,20 @@ Public Module TimeSyncronise
 #End Region
     ''' <summary>
     ''' SetSystemTime takes UTC, so value must already be UTC. wDayOfWeek stays 0 because the
-    ''' call ignores it. A zero return or an exception leaves the clock unchanged without
-    ''' notice.
+    ''' call ignores it. A zero return throws, like any other failure, and leaves the clock
+    ''' unchanged.
     ''' </summary>
     Public Sub ServerSystemTime(ByVal value As DateTime)
-        Try
-            Dim st As SYSTEMTIME
-            With st
-                .wYear = value.Year
-                .wMonth = value.Month
-                .wDay = value.Day
-                .wHour = value.Hour
-                .wMinute = value.Minute
-                .wSecond = value.Second
-                .wMilliseconds = value.Millisecond
-            End With
-            SetSystemTime(st)
-        Catch ex As Exception
-            Exit Sub
-        End Try
+        Dim st As SYSTEMTIME
+        With st
+            .wYear = value.Year
+            .wMonth = value.Month
+            .wDay = value.Day
+            .wHour = value.Hour
+            .wMinute = value.Minute
+            .wSecond = value.Second
+            .wMilliseconds = value.Millisecond
+        End With
+        If SetSystemTime(st) = 0 Then Throw New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error())
     End Sub
 End Module

@@ -24,7 +24,9 @@ Partial Public Class frmMain
 
             mySt.wMilliseconds = value.Millisecond
 
-            SetSystemTime(mySt)
+            If SetSystemTime(mySt) = 0 Then
+                OutputWindowApplication.Add("Error setting system time: " & New System.ComponentModel.Win32Exception(Marshal.GetLastWin32Error()).Message)
+            End If
 
         Catch ex As Exception
             OutputWindowApplication.Add("Error setting system time: " & ex.Message)
@@ -118,7 +120,10 @@ Partial Public Class frmMain
                 End If
             Next
         Catch ex As Exception
-
+            OutputWindowApplication.Add("Error while closing: " & ex.Message)
+            MsgBox(ex.Message, CType(MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, MsgBoxStyle), ccProgramName)
+            e.Cancel = True
+            Exit Sub
         End Try
 
 
@@ -189,6 +194,7 @@ Partial Public Class frmMain
         'Initiate the main timer
         _tmr = New Timers.Timer()
         _tmr.Interval = 1000
+        _tmr.SynchronizingObject = Me
         _tmr.AutoReset = False
         _tmr.Start()
 
@@ -262,16 +268,6 @@ Partial Public Class frmMain
 
             If ChannelServices.RegisteredChannels.Length = 0 Then
 
-                _channel = New System.Runtime.Remoting.Channels.Tcp.TcpChannel(0)
-
-                If ServerPublicMachineName <> "" Then
-                    Dim hash As Hashtable = New Hashtable
-                    hash.Add("port", ServerPortNumber)
-                    hash.Add("machineName", ServerPublicMachineName)
-                    _channel = New System.Runtime.Remoting.Channels.Tcp.TcpChannel(hash, Nothing, Nothing)
-                End If
-
-
                 Dim serverFormatter As New BinaryServerFormatterSinkProvider
                 Dim clientFormatter As New BinaryClientFormatterSinkProvider
                 Dim props As IDictionary = New Hashtable
@@ -280,6 +276,10 @@ Partial Public Class frmMain
 
                 props("name") = ccProgramName
                 props("port") = 0
+
+                If ServerPublicMachineName <> "" Then
+                    props("machineName") = ServerPublicMachineName
+                End If
 
                 _channel = New Channels.Tcp.TcpChannel(props, clientFormatter, serverFormatter)
                 ChannelServices.RegisterChannel(_channel, False)
