@@ -91,7 +91,7 @@ Partial Public Class frmMain
                 ' No ticker assignments possible
                 LinkLabelAssignTicker.Enabled = False
                 ButtonCommandNewTickerAssignment.Enabled = False
-                DropDownCommandNewAssignment.Enabled = False
+                DropDownCommandNewAssignment.Enabled = (_players.Count > 0) And (_playlists.Count > 0)
 
             End If
 
@@ -277,6 +277,9 @@ Partial Public Class frmMain
             tvTickers.Nodes.Clear()
 
             ' Clear player control
+            For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+                FlowLayoutPanel1.Controls(parControlIndex).Dispose()
+            Next
             FlowLayoutPanel1.Controls.Clear()
         Catch ex As Exception
             ' Catch any error
@@ -423,6 +426,9 @@ Partial Public Class frmMain
             Dim parIndex As Int32
 
             ' Clear player control
+            For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+                FlowLayoutPanel1.Controls(parControlIndex).Dispose()
+            Next
             FlowLayoutPanel1.Controls.Clear()
 
             ' Get players
@@ -696,6 +702,7 @@ Partial Public Class frmMain
                 parNewPlayerThumbnail.Server = _server
                 parNewPlayerThumbnail.Player = parPlayerThumbnailEventArgs.Value
                 parNewPlayerThumbnail.Playlists = _server.Playlists(_clientid)
+                parNewPlayerThumbnail.Tickers = _server.Tickers(_clientid)
                 parNewPlayerThumbnail.PlayerName = parPlayerThumbnailEventArgs.Value.Name
                 parNewPlayerThumbnail.ParentObject = Me
 
@@ -736,6 +743,7 @@ Partial Public Class frmMain
                 For Each parPlayerThumbnail In .Controls
                     If parPlayerThumbnail.Tag = parPlayerEventArgs.Value.DBID Then
                         .Controls.Remove(parPlayerThumbnail)
+                        parPlayerThumbnail.Dispose()
                         ' Exit For stops at the first match, so at most one thumbnail is removed
                         ' per DBID.
                         Exit For

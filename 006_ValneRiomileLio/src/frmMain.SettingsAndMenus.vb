@@ -131,6 +131,7 @@ Partial Public Class frmMain
                             ' Each new thumbnail fetches its own playlist collection from the
                             ' server.
                             .Playlists = _server.Playlists(_clientid)
+                            .Tickers = _server.Tickers(_clientid)
                             .PlayerName = Player.Name
                             .ParentObject = Me
                             ' Keeps a 4:3 ratio that scales with the size option. For example,
@@ -148,6 +149,7 @@ Partial Public Class frmMain
                             ' Exit For is required after Remove, because changing Controls while
                             ' enumerating it breaks the enumeration.
                             FlowLayoutPanel1.Controls.Remove(ptn)
+                            ptn.Dispose()
                             Exit For
                         End If
                     Next ptn
@@ -377,6 +379,9 @@ Partial Public Class frmMain
         SyncLock _players
             Select Case ShowPlayers
                 Case ShowPlayersMode.ShowAll
+                    For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+                        FlowLayoutPanel1.Controls(parControlIndex).Dispose()
+                    Next
                     FlowLayoutPanel1.Controls.Clear()
                     For i = 1 To _players.Count
                         player = _players(i)
@@ -402,6 +407,9 @@ Partial Public Class frmMain
                             End If
                         Next ptn
                     Next j
+                    For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+                        FlowLayoutPanel1.Controls(parControlIndex).Dispose()
+                    Next
                     FlowLayoutPanel1.Controls.Clear()
                     For Each player In active
                         AddPlayerThumbnailThread(player, True)
