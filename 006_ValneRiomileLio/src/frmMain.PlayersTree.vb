@@ -117,7 +117,7 @@ Partial Public Class frmMain
     ''' the tabs are built, including the server calls.
     ''' </summary>
     Public Sub OpenPlayerInfo(ByVal name As String)
-        SyncLock _players
+        SyncLock _playersSyncRoot
             Dim n As Integer
             For n = 1 To _players.Count
                 Dim aPlayer As MileLio.Server.Player = CType(_players.Item(n), MileLio.Server.Player)
@@ -188,7 +188,7 @@ Partial Public Class frmMain
     Public Sub OpenPlayerLogging(ByVal name As String)
         Dim exist As Boolean = False
         Dim s As MileLio.Server.Player = Nothing
-        SyncLock _players
+        SyncLock _playersSyncRoot
             Dim n As Integer
             For n = 1 To _players.Count
                 Dim aPlayer As MileLio.Server.Player = CType(_players.Item(n), MileLio.Server.Player)
@@ -254,7 +254,7 @@ Partial Public Class frmMain
     Public Sub PlayerSelected(ByVal name As String)
         Dim exist As Boolean = False
         Dim s As MileLio.Server.Player = Nothing
-        SyncLock _players
+        SyncLock _playersSyncRoot
             Dim n As Integer
             For n = 1 To _players.Count
                 Dim aPlayer As MileLio.Server.Player = CType(_players.Item(n), MileLio.Server.Player)

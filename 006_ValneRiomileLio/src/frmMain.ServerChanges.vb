@@ -3,6 +3,8 @@ Imports ValneRio.MileLio.Server
 Partial Public Class frmMain
     Inherits Form
 
+    Private ReadOnly _playersSyncRoot As New Object()
+
     Private Sub ChangePlayer(ByVal o As Object, ByVal e As EventArgs)
         ' The assignment casts e, so e must be a PlayerEventArgs.
         Dim PlayerEventArgs As PlayerEventArgs = e
@@ -17,7 +19,7 @@ Partial Public Class frmMain
                 End If
             End If
         Next
-        SyncLock _players
+        SyncLock _playersSyncRoot
             ' Replaces the cached player list with the server's current list for _clientid.
             _players = _server.Players(_clientid)
         End SyncLock
@@ -107,7 +109,7 @@ Partial Public Class frmMain
                     End If
                 Next
             End With
-            SyncLock _players
+            SyncLock _playersSyncRoot
                 _players = _server.Players(_clientid)
             End SyncLock
             SetControls()

@@ -576,7 +576,7 @@ Partial Public Class frmMain
         Dim parPlayerThumbnail As PlayerThumbnail, parNewPlayerThumbnail As PlayerThumbnail
 
         ' Get new players
-        SyncLock _players
+        SyncLock _playersSyncRoot
             ' Get players
             _players = _server.Players(_clientid)
         End SyncLock

@@ -347,9 +347,9 @@ Partial Public Class frmMain
         Dim player As Player
         ShowPlayers = ShowPlayersMode.ShowAll
         SaveSetting(ccProgramName, "UI", "ShowPlayers", CStr(ShowPlayers))
-        ' Locks _players so another thread holding the same lock cannot change the collection
+        ' Holds the player-list lock so another thread holding the same lock cannot change the list
         ' during the loop.
-        SyncLock _players
+        SyncLock _playersSyncRoot
             For i = 1 To _players.Count
                 player = _players(i)
                 ' Existing thumbnails are not cleared first, and every player starts as not alive.
@@ -376,7 +376,7 @@ Partial Public Class frmMain
     Private Sub ToolStripMenuItem3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItem3.Click
         Dim player As Player
         Dim i As Integer
-        SyncLock _players
+        SyncLock _playersSyncRoot
             Select Case ShowPlayers
                 Case ShowPlayersMode.ShowAll
                     For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1

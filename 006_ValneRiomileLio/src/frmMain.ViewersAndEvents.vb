@@ -392,9 +392,9 @@ Partial Public Class frmMain
     Public Sub PlayerSignalReceived(ByVal id As Double)
         Try
             If _players Is Nothing Then Return
-            ' Serializes concurrent signals against each other and against other code that locks
-            ' _players.
-            SyncLock _players
+            ' Serializes concurrent signals against each other and against other code that holds the
+            ' player-list lock.
+            SyncLock _playersSyncRoot
                 LogDebug("PlayerSignalReceived " & id)
                 If Not _playerAliveTimestamps Is Nothing Then
                     ' A Collection key must be unique, so the old timestamp is removed before the
