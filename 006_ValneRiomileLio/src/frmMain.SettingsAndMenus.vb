@@ -142,7 +142,7 @@ Partial Public Class frmMain
                         End With
                     End If
                 End If
-            ElseIf ShowPlayers = ShowPlayersMode.ShowActiveOnly AndAlso FlowLayoutPanel1.Controls.ContainsKey(CStr(Player.DBID)) Then
+            ElseIf ShowPlayers = ShowPlayersMode.ShowActiveOnly Then
                 With FlowLayoutPanel1
                     For Each ptn In .Controls
                         If ptn.Tag = Player.DBID Then
