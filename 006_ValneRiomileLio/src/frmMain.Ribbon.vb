@@ -9,7 +9,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Fills the options dialog from server settings and shows it. On OK it writes every option
     ''' back. The defaults assigned first stay in place for any setting that is missing or not
-    ''' numeric. Any exception ends the handler silently, and the Finally block always restores the
+    ''' numeric. Any exception ends the handler with a message, and the Finally block always restores the
     ''' cursor.
     ''' </summary>
     Private Sub ButtonCommandServerOptions_Click(ByVal sender As System.Object, ByVal e As Janus.Windows.Ribbon.CommandEventArgs) Handles ButtonCommandServerOptions.Click
@@ -72,8 +72,8 @@ Partial Public Class frmMain
                     .SchedulerAuthentication = s
                 End If
                 ' Upload mode "0" maps to ManuallyStart. Any other value is cast with CInt, so a
-                ' non-numeric string throws. The catch below then ends the load silently, without
-                ' showing the dialog.
+                ' non-numeric string throws. The catch below then reports the error and ends the load
+                ' without showing the dialog.
                 s = _server.GetSetting(_clientid, "FTP upload mode")
                 If IsDBNull(s) Then
                     .Upload = ValneRio.MileLio.Server.FTPUploadPlayersMode.ManuallyStart
@@ -161,6 +161,7 @@ Partial Public Class frmMain
                 End With
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, ccProgramName)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -220,6 +221,7 @@ Partial Public Class frmMain
             ' Runs after both OK and Cancel, so the controls are refreshed either way.
             SetControls()
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation, ccProgramName)
         Finally
             Me.Cursor = Cursors.Default
         End Try
@@ -419,10 +421,10 @@ Partial Public Class frmMain
         DropDownCommandOpen.Enabled = False
     End Sub
     Private Sub DropDownCommandOpen_Click(ByVal sender As Object, ByVal e As Janus.Windows.Ribbon.CommandEventArgs) Handles DropDownCommandOpen.Click
-        ' Only the players and playlists trees are handled here, picked by the name of the focused
-        ' control from the outer split container inward. Tickers are opened from the context menu
-        ' or by double-click instead.
-        If SplitContainerMain.ActiveControl.Name = SplitContainerTop.Name Then
+        ' The players, playlists and tickers trees are handled here, picked by the name of the focused
+        ' control from the outer split container inward. Tickers can also be opened from the context
+        ' menu or by double-click.
+        If Not SplitContainerMain.ActiveControl Is Nothing AndAlso SplitContainerMain.ActiveControl.Name = SplitContainerTop.Name AndAlso Not SplitContainerTop.ActiveControl Is Nothing Then
             If SplitContainerTop.ActiveControl.Name = tvPlayers.Name Then
                 If tvPlayers.SelectedNode Is Nothing = False Then
                     OpenPlayersTreeNode()
@@ -430,6 +432,10 @@ Partial Public Class frmMain
             ElseIf SplitContainerTop.ActiveControl.Name = tvPlaylists.Name Then
                 If tvPlaylists.SelectedNode Is Nothing = False Then
                     OpenPlaylistsTreeNode()
+                End If
+            ElseIf SplitContainerTop.ActiveControl.Name = tvTickers.Name Then
+                If tvTickers.SelectedNode Is Nothing = False Then
+                    OpenTickersTreeNode()
                 End If
             End If
 
