@@ -5,6 +5,7 @@ Public Class frmSoftwareDistribution
   Private _dt As DataTable
   Private _completionSignaled As Boolean = False
   Private _nbrErrors As Double
+  Private _folder As String
 
   Private Const ccCloseText As String = "Close"
 
@@ -32,6 +33,8 @@ Public Class frmSoftwareDistribution
     lblP3Intro.Text = "Verify the files you want to distribute. Configuration files are best excluded."
     lblP4Intro.Text = "Select the computer(s) you want to distribute to."
     lblP5Intro.Text = "Execution report."
+
+    BackgroundWorker1.WorkerSupportsCancellation = True
 
     SetControls()
 
@@ -249,6 +252,7 @@ Public Class frmSoftwareDistribution
       Next
 
       ' Start thread & return.
+      _folder = txtP2SelectedFolder.Text
       BackgroundWorker1.RunWorkerAsync()
 
     End If
@@ -262,15 +266,15 @@ Public Class frmSoftwareDistribution
       Dim efiles As IEnumerator = _htfiles.GetEnumerator
       _completionSignaled = False
       _nbrErrors = 0
-      While ecomputers.MoveNext
+      While ecomputers.MoveNext AndAlso Not BackgroundWorker1.CancellationPending
         Try
           ' Each player has one row, built on page 5 from the same checked names, so the lookup
           ' expects a match. Status and errors are written back into that row.
           drc = _dt.Select("Player='" & QuoteSafe(ecomputers.Current.value) & "'")(0)
           ' The same file enumerator is reused for every player, so it is rewound before each one.
           efiles.Reset()
-          While efiles.MoveNext
-            drc.Item("Status") = "Transferring " & efiles.Current.value
+          While efiles.MoveNext AndAlso Not BackgroundWorker1.CancellationPending
+            SetRowItem(drc, "Status", "Transferring " & efiles.Current.value)
             Dim fi As New IO.FileInfo(efiles.Current.value)
             Dim fs As IO.FileStream = fi.OpenRead
             Dim Length As Long = fs.Length
@@ -281,69 +285,88 @@ Public Class frmSoftwareDistribution
             ' The name sent is the path relative to the chosen folder, without its leading
             ' separator. For example, folder "C:\New" and file "C:\New\bin\a.dll" give
             ' "bin\a.dll".
-            Server.PutFile(_clientid, ecomputers.Current.value, Mid$(efiles.Current.value, Len(txtP2SelectedFolder.Text) + 2), buffer)
-            If ProgressBar1.Value < ProgressBar1.Maximum Then ProgressBar1.Value += 1
+            Server.PutFile(_clientid, ecomputers.Current.value, Mid$(efiles.Current.value, Len(_folder) + 1).TrimStart(IO.Path.DirectorySeparatorChar, IO.Path.AltDirectorySeparatorChar), buffer)
+            StepProgress(1)
           End While
+          If BackgroundWorker1.CancellationPending Then Exit While
           ' Pauze.
           For ctr1 As Integer = 1 To 5
             System.Threading.Thread.Sleep(1000)
-            If ProgressBar1.Value < ProgressBar1.Maximum Then ProgressBar1.Value += 1
+            StepProgress(1)
           Next
-          drc.Item("Status") = "Completed"
+          SetRowItem(drc, "Status", "Completed")
           ' "None" is written only if no earlier error text exists for this player.
-          If drc.Item("Errors") = "" Then drc.Item("Errors") = "None"
+          If drc.Item("Errors") = "" Then SetRowItem(drc, "Errors", "None")
         Catch ex As Exception
           ' Only transfer failures are counted here. A failed restart is logged in the grid but
           ' does not change the count.
           _nbrErrors += 1
           ' Add to progress bar.
-          ctr = chlbP3Files.CheckedIndices.Count - 1
-          ' The jump is applied only while it stays below Maximum, and the Finally block fills the
+          ctr = _htfiles.Count - 1
+          ' The jump is applied only while it stays within Maximum, and the completion handler fills the
           ' bar anyway.
-          If ProgressBar1.Value + ctr + 10 < ProgressBar1.Maximum Then ProgressBar1.Value += ctr + 10
+          StepProgress(ctr + 10)
           ' A failure ends this player's remaining transfers, but the restart loop below still
           ' tries every player.
-          drc.Item("Status") = ""
+          SetRowItem(drc, "Status", "")
           If drc.Item("Errors") = "" Then
-            drc.Item("Errors") = efiles.Current.value & ": " & ex.Message
+            SetRowItem(drc, "Errors", efiles.Current.value & ": " & ex.Message)
           Else
-            drc.Item("Errors") = drc.Item("Errors") & " - " & efiles.Current.value & ": " & ex.Message
+            SetRowItem(drc, "Errors", drc.Item("Errors") & " - " & efiles.Current.value & ": " & ex.Message)
           End If
         End Try
       End While
       ' Pauze 20 seconds or until the clients all are restarted.
       For ctr1 As Integer = 1 To 20
-        ' This always waits the full 20 seconds; nothing ends it early.
+        ' This waits the full 20 seconds unless the run is cancelled.
+        If BackgroundWorker1.CancellationPending Then Exit For
         System.Threading.Thread.Sleep(1000)
-        If ProgressBar1.Value < ProgressBar1.Maximum Then ProgressBar1.Value += 1
+        StepProgress(1)
       Next
       ' Restart players.
       ecomputers.Reset()
-      While ecomputers.MoveNext
+      While ecomputers.MoveNext AndAlso Not BackgroundWorker1.CancellationPending
         Try
           drc = _dt.Select("Player='" & QuoteSafe(ecomputers.Current.value) & "'")(0)
           Server.RestartPlayer(_clientid, ecomputers.Current.value)
-          If ProgressBar1.Value < ProgressBar1.Maximum Then ProgressBar1.Value += 1
+          StepProgress(1)
         Catch ex As Exception
-          drc.Item("Status") = ""
+          SetRowItem(drc, "Status", "")
           If drc.Item("Errors") = "" Then
-            drc.Item("Errors") = ex.Message
+            SetRowItem(drc, "Errors", ex.Message)
           Else
-            drc.Item("Errors") = drc.Item("Errors") & " - " & ex.Message
+            SetRowItem(drc, "Errors", drc.Item("Errors") & " - " & ex.Message)
           End If
         End Try
       End While
 
     Catch ex As Exception
-      ProgressBar1.Value = ProgressBar1.Maximum
+      StepProgress(-1)
       MsgBox(ex.Message)
     Finally
-      ' The bar is filled and the Run button becomes Close whether the run succeeded or threw.
-      ProgressBar1.Value = ProgressBar1.Maximum
-      btnCancel.Enabled = False
-      btnRun.Text = ccCloseText
-      btnRun.Enabled = True
+      e.Cancel = BackgroundWorker1.CancellationPending
     End Try
+  End Sub
+
+  Private Delegate Sub StepProgressDelegate(ByVal steps As Integer)
+  Private Delegate Sub SetRowItemDelegate(ByVal drc As DataRow, ByVal column As String, ByVal value As String)
+
+  Private Sub StepProgress(ByVal steps As Integer)
+    If Me.InvokeRequired Then
+      Me.Invoke(New StepProgressDelegate(AddressOf StepProgress), steps)
+    ElseIf steps < 0 Then
+      ProgressBar1.Value = ProgressBar1.Maximum
+    ElseIf ProgressBar1.Value + steps <= ProgressBar1.Maximum Then
+      ProgressBar1.Value += steps
+    End If
+  End Sub
+
+  Private Sub SetRowItem(ByVal drc As DataRow, ByVal column As String, ByVal value As String)
+    If Me.InvokeRequired Then
+      Me.Invoke(New SetRowItemDelegate(AddressOf SetRowItem), drc, column, value)
+    Else
+      drc.Item(column) = value
+    End If
   End Sub
 
   Private Sub txtP2SelectedFolder_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtP2SelectedFolder.TextChanged
@@ -359,8 +382,13 @@ Public Class frmSoftwareDistribution
   End Sub
 
   Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As System.Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+    ' The bar is filled and the Run button becomes Close whether the run succeeded or threw.
+    ProgressBar1.Value = ProgressBar1.Maximum
+    btnCancel.Enabled = False
+    btnRun.Text = ccCloseText
+    btnRun.Enabled = True
     ' The flag is reset at the start of each run, so Completed is raised at most once per run.
-    If _completionSignaled Then
+    If _completionSignaled OrElse e.Cancelled Then
       Exit Sub
     Else
       _completionSignaled = True
