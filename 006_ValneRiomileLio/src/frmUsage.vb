@@ -12,6 +12,7 @@ Public Class frmUsage
     End Sub
 
     Private _Players As Collection
+    Private _Retrieving As Boolean
     Public Server As ValneRio.MileLio.Server
     Public ParentObject As frmMain
 
@@ -108,6 +109,7 @@ Public Class frmUsage
     End Sub
 
     Private Sub ButtonClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonClear.Click
+        If _Retrieving Then Exit Sub
         DataGridView1.DataSource = Nothing
         Me.ButtonExport.Enabled = False
     End Sub
@@ -121,6 +123,8 @@ Public Class frmUsage
         Dim i As Double
         Dim ConsolidatedTable As DataTable
 
+        If _Retrieving Then Exit Sub
+        _Retrieving = True
         Try
             If Me.CheckBoxConsolidate.Checked Then
                 ' Display progress
@@ -351,11 +355,19 @@ Public Class frmUsage
             Me.Cursor = Cursors.Default
             ' Hide progress
             Me.PanelProcessing.Visible = False
+            _Retrieving = False
         End Try
     End Sub
 
     Private Sub CheckedListBoxPlayers_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CheckedListBoxPlayers.SelectedValueChanged
         SetControls()
+    End Sub
+
+    Private Sub CheckedListBoxPlayers_ItemCheck(ByVal sender As Object, ByVal e As ItemCheckEventArgs) Handles CheckedListBoxPlayers.ItemCheck, CheckedListBoxPlaylistTypes.ItemCheck
+        ' ItemCheck fires before the new state is stored, so the update runs afterwards.
+        If Me.IsHandleCreated Then
+            Me.BeginInvoke(New MethodInvoker(AddressOf SetControls))
+        End If
     End Sub
 
     Private Sub ButtonExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonExport.Click
