@@ -170,6 +170,8 @@ Friend Module modLogging
 
         Catch ex As Exception
             Return False
+        Finally
+            objEventLog.Dispose()
         End Try
 
     End Function
