@@ -37,13 +37,15 @@ Public Module modFunctions
 
     ''' <summary>
     ''' Expands placeholders of the form ={VAR NOW format}=, as the scheduler's ticker preview does:
-    ''' ={VAR NOW dd MMM}= becomes the current day and abbreviated month. The = delimiters drop out.
+    ''' ={VAR NOW dd MMM}= becomes the current day and abbreviated month. The = delimiters drop out;
+    ''' every other = stays.
     ''' Any exception returns the input unchanged.
     ''' </summary>
     Public Function GetFixedTickerText(ByVal s As String) As String
         Try
             If s.Contains("={VAR ") Then
                 Dim t() As String = s.Split("="c)
+                Dim isVar(t.Length - 1) As Boolean
                 For I As Integer = 0 To t.Length - 1
                     If t(I).StartsWith("{VAR ") Then
                         Dim u As Integer = t(I).IndexOf("}")
@@ -57,11 +59,17 @@ Public Module modFunctions
                             Next
                             If w.Length >= 3 AndAlso w(0) = "{VAR" AndAlso w(1) = "NOW" Then
                                 t(I) = t(I).Replace(v, Now.ToString(w(2).Substring(0, w(2).Length - 1)))
+                                isVar(I) = True
                             End If
                         End If
                     End If
                 Next
-                Return String.Concat(t)
+                Dim result As String = t(0)
+                For I As Integer = 1 To t.Length - 1
+                    If Not isVar(I) AndAlso Not isVar(I - 1) Then result &= "="
+                    result &= t(I)
+                Next
+                Return result
             End If
             Return s
         Catch ex As Exception

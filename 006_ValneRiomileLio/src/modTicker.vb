@@ -26,6 +26,7 @@ Friend Module modTicker
         Try
             If s.Contains("={VAR ") Then
                 Dim t() As String = s.Split("="c)
+                Dim isVar(t.GetUpperBound(0)) As Boolean
                 Dim tmps As String
                 For I As Double = t.GetLowerBound(0) To t.GetUpperBound(0)
                     If t(I).StartsWith("{VAR ") Then
@@ -43,13 +44,15 @@ Friend Module modTicker
                                 w(2) = w(2).Substring(0, w(2).Length - 1)
                                 Dim tmp As String = Now.ToString(w(2))
                                 t(I) = t(I).Replace(v, tmp)
+                                isVar(I) = True
                             End If
                         End If
                     End If
                 Next
-                ' Pieces are joined with no separator, so the = delimiters and every other = in
-                ' the text disappear.
+                ' Pieces are joined with =, except around expanded placeholders, so only their
+                ' = delimiters disappear.
                 For I As Double = t.GetLowerBound(0) To t.GetUpperBound(0)
+                    If I > t.GetLowerBound(0) AndAlso Not isVar(I) AndAlso Not isVar(I - 1) Then tmps &= "="
                     tmps &= t(I)
                 Next
                 Return tmps
