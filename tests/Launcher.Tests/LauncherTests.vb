@@ -43,4 +43,35 @@ Public Class LauncherTests
         Directory.Delete(root, True)
     End Sub
 
+    ''' <summary>
+    ''' With no PlayerKernel.EXE beside it, Player.EXE logs that it could not start the kernel (and tells
+    ''' the user) instead of ending silently.
+    ''' </summary>
+    <Fact>
+    Public Sub MissingKernelIsLoggedNotSilent()
+        Dim root = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Dim prog = Path.Combine(root, "prog")
+        Dim logs = Path.Combine(root, "eventlog")
+        Directory.CreateDirectory(prog)
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Player.EXE"), Path.Combine(prog, "Player.EXE"))
+
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(prog, "Player.EXE") & """")
+        psi.UseShellExecute = False
+        psi.EnvironmentVariables("HOME") = Path.Combine(root, "home")
+        psi.EnvironmentVariables("XDG_CONFIG_HOME") = Path.Combine(root, "home", ".config")
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        psi.EnvironmentVariables("MONO_EVENTLOG_TYPE") = "local:" & logs
+        Dim logged = False
+        Using p = Process.Start(psi)
+            Dim until = Now.AddSeconds(30)
+            While Not logged AndAlso Now < until AndAlso Not p.HasExited
+                Threading.Thread.Sleep(200)
+                logged = Directory.Exists(logs) AndAlso Directory.GetFiles(logs, "*", SearchOption.AllDirectories).Any(Function(f) File.ReadAllText(f).Contains("Could not locate and start file"))
+            End While
+            If Not p.HasExited Then p.Kill()
+        End Using
+        Assert.True(logged)
+        Directory.Delete(root, True)
+    End Sub
+
 End Class

@@ -262,3 +262,32 @@ Public Class RuleTests
     End Sub
 
 End Class
+
+Public Class ScheduleCultureTests
+
+    ''' <summary>
+    ''' The schedule is found whatever the computer's culture: Finnish writes times as 12.00.00 and
+    ''' Thai counts the years in another calendar.
+    ''' </summary>
+    <Theory>
+    <InlineData("fi-FI")>
+    <InlineData("th-TH")>
+    Public Sub ScheduleIsFoundUnderTheComputersCulture(ByVal name As String)
+        Configure(True)  ' the test site first: it sets the config folder
+        myPlayer.Player = New Player With {.DBID = "1", .Name = "CULTURE"}
+        myLocalDatabase.Groups = New Collection
+        myLocalDatabase.GroupPlayers = New Collection
+        myLocalDatabase.Tickers = New Collection
+        myLocalDatabase.Playlists = New Collection From {New Playlist With {.DBID = "1", .Name = "Local " & name, .Type = PlaylistType.Video}}
+        myLocalDatabase.Assignments = New Collection From {AllDay(New Assignment With {.DBID = "1", .Player = "CULTURE", .Playlist = "Local " & name, .Type = AssignmentType.Video, .Priority = PlaylistPriority.P1})}
+        ' The culture is set on a thread of its own, so that no timer of the other tests takes it on.
+        Dim t As New Thread(Sub()
+                                Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(name)
+                                myLocalDatabase.RefreshPlaylists(AssignmentType.Video)
+                            End Sub)
+        t.Start()
+        t.Join()
+        Assert.Equal("Local " & name, myLocalDatabase.CurrentPlaylist(AssignmentType.Video)?.Name)
+    End Sub
+
+End Class

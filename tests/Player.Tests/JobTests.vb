@@ -283,3 +283,112 @@ Public Class ViewerJobs
     End Sub
 
 End Class
+
+''' <summary>
+''' Playing from the synchronized folder: an item whose file lies in the player's synchronized
+''' folder is copied from that local mirror, and a newer version of the file, mirrored there, is
+''' copied anew and shown when the item comes round again.
+''' </summary>
+Public Class SynchronizedFolderJobs
+    Implements IClassFixture(Of RunningViewer)
+
+    Public Sub New(ByVal viewer As RunningViewer)
+    End Sub
+
+    <Fact>
+    Public Sub AChangedFileOfTheSynchronizedFolderIsShown()
+        Dim remote As String = Path.Combine(Path.GetTempPath, "player-remote-" & Guid.NewGuid.ToString("N"))
+        Dim local As String = Path.Combine(Path.GetTempPath, "player-local-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(remote)
+        File.Copy(Path.Combine(Media, "Red.png"), Path.Combine(remote, "x.png"))
+        Dim player As Player = Find(Of Player)(Instance.Players(SchedulerSession()), Environment.MachineName)
+        Try
+            player.FolderSynchronization = True : player.RemoteFolder = remote : player.LocalFolder = local : player.SynchronizeSchedule = PlayerSynchronizeSchedule.Each24Hours
+            Instance.EditPlayer(SchedulerSession(), player)
+            Assert.True(WaitFor(Function() File.Exists(Path.Combine(local, "x.png"))), "not mirrored")
+            ' the file name as the scheduler keeps it on Windows, where the folder is matched
+            Instance.AddPlaylist(SchedulerSession(), New Playlist With {.Name = "Mirrored", .Type = PlaylistType.Video, .CopyLocal = True, .AdvanceTime = 1})
+            Instance.SavePlaylistItems(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Mirrored"), New Collection From {New PlaylistItem With {.Sequence = 1, .FileName = remote & "\x.png"}, New PlaylistItem With {.Sequence = 2, .FileName = Path.Combine(Media, "Lime.png")}})
+            Instance.AddAssignment(SchedulerSession(), AllDay(New Assignment With {.Player = Environment.MachineName, .Playlist = "Mirrored", .Type = AssignmentType.Video, .Priority = PlaylistPriority.P1}))
+            Assert.True(WaitFor(Function() myViewer.VideoLayer.Playlist IsNot Nothing AndAlso myViewer.VideoLayer.Playlist.Name = "Mirrored", 20), "playlist not taken over")
+            Assert.True(Shows(Color.Red), "mirrored file not shown")
+            File.Copy(Path.Combine(Media, "Blue.png"), Path.Combine(remote, "x.png"), True)
+            File.SetLastWriteTimeUtc(Path.Combine(remote, "x.png"), Date.UtcNow.AddHours(1))
+            Instance.SynchronizeFolder(SchedulerSession(), player.Name)
+            Assert.True(WaitFor(Function() File.GetLastWriteTimeUtc(Path.Combine(local, "x.png")) = File.GetLastWriteTimeUtc(Path.Combine(remote, "x.png"))), "change not mirrored")
+            Assert.True(Shows(Color.Blue), "changed file not shown")
+        Finally
+            Instance.DeletePlaylist(SchedulerSession(), Find(Of Playlist)(Instance.Playlists(SchedulerSession()), "Mirrored"))
+            player.FolderSynchronization = False
+            Instance.EditPlayer(SchedulerSession(), player)
+        End Try
+    End Sub
+
+End Class
+
+Public Class TunerJobs
+
+    ''' <summary>
+    ''' A channel the tuner does not take and a configured video device that is missing: the video
+    ''' signal still starts.
+    ''' </summary>
+    <Fact>
+    Public Sub VideoSignalStartsWhenTheTunerRefusesTheChannel()
+        Configure(True)  ' the test site first: it sets the config folder
+        myPlayer.Player = New Player With {.Name = Environment.MachineName}
+        Dim config As String = _configfile
+        _configfile = Path.Combine(Path.GetTempPath, "player-tv-" & Guid.NewGuid.ToString("N") & ".xml")
+        Try
+            myLogging.SaveConfigFileSetting(_configfile, "VideoDeviceIndex", "3")
+            Using tv As New frmTV
+                tv.Start(New clsLocalDatabase.Schedule With {.TVChannel = 100})
+                Assert.True(tv.Ready)
+            End Using
+        Finally
+            _configfile = config
+        End Try
+    End Sub
+
+End Class
+
+Public Class SynchronizationJobs
+
+    ''' <summary>
+    ''' Folder synchronization switched on before a server folder is set: when it falls due no run
+    ''' can start, and the next time is taken from the schedule again.
+    ''' </summary>
+    <Fact>
+    Public Sub SynchronizationStaysScheduledWhenNoRunCanStart()
+        Dim local As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, "player-sync-" & Guid.NewGuid.ToString("N"))).FullName
+        Configure(True)
+        Try
+            myServer.Start()
+            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
+            myPlayer.Player = New Player With {.Name = Environment.MachineName, .FolderSynchronization = True, .RemoteFolder = "", .LocalFolder = local, .SynchronizeSchedule = PlayerSynchronizeSchedule.Each15Minutes}
+            mySynchronization.NextSynchronization = Now
+            Assert.True(WaitFor(Function() mySynchronization.NextSynchronization > Now AndAlso mySynchronization.NextSynchronization <= Now.AddMinutes(15), 5), "not scheduled again")
+        Finally
+            myPlayer.Player.FolderSynchronization = False
+            mySynchronization.CalculateNextSynchronization()
+            myServer.Stop()
+        End Try
+    End Sub
+
+End Class
+
+Public Class TelevisionJobs
+
+    ''' <summary>
+    ''' A player whose sound is switched off keeps the video signal silent.
+    ''' </summary>
+    <Fact>
+    Public Sub VideoSignalIsSilentWithSoundOff()
+        Configure(True)  ' the test site first: it sets the config folder
+        myPlayer.Player = New Player With {.Name = Environment.MachineName, .SoundEnabled = False, .SoundVolume = 80}
+        Using tv As New frmTV
+            tv.Playlist(New clsLocalDatabase.Schedule With {.TVChannel = 5})
+            Assert.Equal(-10000, tv.Pptv1.ltmmCapture.Volume)
+        End Using
+    End Sub
+
+End Class

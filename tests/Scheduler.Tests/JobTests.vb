@@ -568,6 +568,97 @@ Public Class JobTests
             h.Other.IsAlive(_clientid)
         End Using
     End Sub
+
+    ' ---- the console's jobs on plain input: server data, distribution, ticker text
+
+    <Fact>
+    Public Sub NewAssignmentIsOfferedWithPlayersAndPlaylistsButNoTickers()
+        Using h As New Harness(Sub(s, id)
+                                   s.AddPlayer(id, New Player With {.Name = "PC1"})
+                                   s.AddPlaylist(id, New Playlist With {.Name = "Clips", .Type = PlaylistType.Video})
+                               End Sub)
+            Assert.True(h.Form.ButtonCommandNewPlaylistAssignment.Enabled)
+            Assert.True(h.Form.DropDownCommandNewAssignment.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TickerPreviewKeepsTheEqualSignsOfItsText()
+        Using h As New Harness(AddressOf Seed)
+            Dim f As frmMain = h.Form
+            f.tvTickers.SelectedNode = f.tvTickers.Nodes(0)
+            h.Run("tvTickers_DoubleClick", f.tvTickers, EventArgs.Empty)
+            Dim tab As TickerTab = f.TabControlMain.TabPages.OfType(Of TickerTab).Single
+            tab.ShowProperties()
+            Dim props As TickerProperties = f.PropertyGrid1.SelectedObject
+            Harness.WithDialog(Of frmWarningTickerModified)(Sub() props.Text = New TickerProperties.MultiLineString("1+1=2 in ={VAR NOW yyyy}="), Sub(d) d.Close())
+            Assert.Equal("1+1=2 in " & Now.Year, tab.Controls.OfType(Of Control).SelectMany(Function(c) c.Controls.OfType(Of ucfTicker).Concat(If(TypeOf c Is ucfTicker, {CType(c, ucfTicker)}, {}))).First.TickerText)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SoftwareDistributionFromAFolderEndingInASeparatorKeepsTheFileNames()
+        Using h As New Harness(AddressOf Seed)
+            Dim pid As Guid = h.Other.Connect("*", "PC1", False, New FakePlayer, "", New Hashtable)
+            h.KeepAlive(pid)
+            Harness.Pump(Function() h.Form.PlayerIsAlive("PC1"))
+            Dim folder As String = Path.Combine(h.Folder, "release")
+            Directory.CreateDirectory(Path.Combine(folder, "lib"))
+            File.WriteAllText(Path.Combine(folder, "lib", "a.dll"), "lib")
+            Harness.WithDialog(Of frmSoftwareDistribution)(Sub() h.Run("ButtonCommandDistributeNewSoftware_Click", Nothing, Nothing),
+                Sub(d)
+                    d.chkAgree.Checked = True
+                    d.btnNext.PerformClick()
+                    d.txtP2SelectedFolder.Text = folder & Path.DirectorySeparatorChar
+                    d.btnNext.PerformClick()
+                    d.btnNext.PerformClick()
+                    d.btnP4Select.PerformClick()
+                    d.btnNext.PerformClick()
+                    Harness.MessageOf(
+                        Sub()
+                            d.btnRun.PerformClick()
+                            Harness.Pump(Function() d.btnRun.Text = "Close", 60)
+                        End Sub)
+                    d.btnRun.PerformClick()
+                End Sub)
+            Dim sent = h.Other.GetNotifications(pid).Cast(Of Object).ToList
+            Assert.Equal({Path.Combine("lib", "a.dll")}, sent.OfType(Of ValneRio.MileLio.Notifications.tPutFile).Select(Function(p) p.FileName))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClosingKeepsTheWindowOpenWhenTheSaveItWasToldToDoFails()
+        Using h As New Harness(AddressOf Seed)
+            Dim f As frmMain = h.Form
+            f.OpenPlayerInfo("PC1")
+            Dim tab As PlayerTab = f.TabControlMain.TabPages.OfType(Of PlayerTab).Single
+            Harness.WithDialog(Of frmWarningPlayerModified)(Sub() tab._properties.Description = "lobby", Sub(d) d.Close())
+            ' the session ends, so the save throws; the form's timer stays out of it
+            h.SetField("_canconnect", False)
+            f._server.Disconnect(_clientid)
+            Dim shown As New List(Of String)
+            Dim tmr As New Windows.Forms.Timer With {.Interval = 50}
+            AddHandler tmr.Tick,
+                Sub()
+                    For Each box As Form In Harness.OpenForms.Where(Function(x) x.Modal AndAlso x.GetType.Name = "MessageBoxForm")
+                        Dim text As String = box.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+                        If shown.Contains(text) Then Continue For
+                        shown.Add(text)
+                        box.DialogResult = If(shown.Count = 1, DialogResult.Yes, DialogResult.OK)
+                    Next
+                End Sub
+            tmr.Start()
+            Try
+                f.Close()
+            Finally
+                tmr.Dispose()
+            End Try
+            Assert.Equal("Do you want to save the changes?", shown.First)
+            Assert.Equal(2, shown.Count)
+            Assert.False(f.IsDisposed)
+            Assert.Contains(tab, f.TabControlMain.TabPages.Cast(Of TabPage))
+        End Using
+    End Sub
 End Class
 
 ''' <summary>A player's callback object (the player part is not in this test).</summary>

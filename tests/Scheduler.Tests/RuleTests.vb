@@ -93,4 +93,77 @@ Public Class RuleTests
             Assert.True(h.Form.ButtonCommandNewTelevisionAssignment.Enabled)
         End Using
     End Sub
+
+    ' The assignment dialogs: their weekday boxes and their OK button.
+
+    ''' <summary>A new assignment dialog of each kind, for player PC1.</summary>
+    Private Shared Function NewAssignmentDialogs() As Form()
+        Dim pc1 As New Player With {.Name = "PC1"}
+        Dim mms As New MMSAssignment With {.Player = pc1}
+        mms.TextBoxMMSChannel.Text = "mms://127.0.0.1/live"
+        Return {New PlaylistAssignment With {.Player = pc1, .Playlists = New Collection From {New Playlist With {.Name = "Clips"}}},
+                New TickerAssignment With {.Player = pc1}, New VideoSignalAssignment With {.Player = pc1}, mms}
+    End Function
+
+    <Fact>
+    Public Sub EachWeekdayBoxOfTheAssignmentDialogsStoresTheDayItShows()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Dim saturdayFirst As Globalization.CultureInfo = CType(Globalization.CultureInfo.GetCultureInfo("en-US").Clone, Globalization.CultureInfo)
+        saturdayFirst.DateTimeFormat.FirstDayOfWeek = DayOfWeek.Saturday
+        Threading.Thread.CurrentThread.CurrentCulture = saturdayFirst
+        Try
+            For Each d As Form In NewAssignmentDialogs()
+                Using d
+                    Dim boxes = Enumerable.Range(1, 7).Select(Function(n) CType(d.Controls.Find("CheckBoxDay" & n, True)(0), CheckBox)).ToList
+                    For Each box As CheckBox In boxes
+                        boxes.ForEach(Sub(b) b.Checked = b Is box)
+                        Dim a As Assignment = CObj(d).Assignment
+                        Dim stored As Boolean() = {a.Sundays, a.Mondays, a.Tuesdays, a.Wednesdays, a.Thursdays, a.Fridays, a.Saturdays}
+                        Assert.Equal({box.Text}, Enumerable.Range(0, 7).Where(Function(i) stored(i)).Select(Function(i) saturdayFirst.DateTimeFormat.DayNames(i)))
+                    Next
+                End Using
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OKOfTheAssignmentDialogsTakesAllDayAndReportsABadTime()
+        For Each d As Form In NewAssignmentDialogs()
+            Using d
+                Dim find As Func(Of String, Control) = Function(name) d.Controls.Find(name, True)(0)
+                Dim allDay As CheckBox = find("CheckBoxAllDay")
+                Dim messages As New List(Of String)
+                Dim results As New List(Of DialogResult)
+                ' an end before the start, then All day: the disabled time boxes count no more
+                Harness.WithDialog(Of Form)(Sub() d.ShowDialog(),
+                    Sub(f)
+                        allDay.Checked = False
+                        find("MaskedTextBoxTimeFrom").Text = "18:00"
+                        find("MaskedTextBoxTimeTo").Text = "08:00"
+                        allDay.Checked = True
+                        messages.Add(Harness.MessageOf(Sub() CType(find("btnOK"), Button).PerformClick()))
+                        results.Add(d.DialogResult)
+                        If d.DialogResult = DialogResult.None Then d.DialogResult = DialogResult.Cancel
+                    End Sub)
+                ' an incomplete time: a message, and the dialog stays open
+                Harness.WithDialog(Of Form)(Sub() d.ShowDialog(),
+                    Sub(f)
+                        allDay.Checked = False
+                        find("MaskedTextBoxTimeFrom").Text = ""
+                        Try
+                            messages.Add(Harness.MessageOf(Sub() CType(find("btnOK"), Button).PerformClick()))
+                        Catch ex As Exception
+                            messages.Add("thrown: " & ex.Message)
+                        End Try
+                        results.Add(d.DialogResult)
+                        d.DialogResult = DialogResult.Cancel
+                    End Sub)
+                Assert.Null(messages(0))
+                Assert.StartsWith("Error occured: ", messages(1))
+                Assert.Equal("OK None", String.Join(" ", results))
+            End Using
+        Next
+    End Sub
 End Class
