@@ -121,7 +121,7 @@ Partial Public Class frmMain
             Next
         Catch ex As Exception
             OutputWindowApplication.Add("Error while closing: " & ex.Message)
-            MsgBox(ex.Message, CType(MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, MsgBoxStyle), ccProgramName)
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical, ccProgramName)
             e.Cancel = True
             Exit Sub
         End Try
