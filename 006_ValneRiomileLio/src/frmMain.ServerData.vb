@@ -256,6 +256,16 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Empties the player panel. Each thumbnail is disposed, as a control taken off a form is not.
+    ''' </summary>
+    Private Sub ClearPlayerThumbnails()
+        For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
+            FlowLayoutPanel1.Controls(parControlIndex).Dispose()
+        Next
+        FlowLayoutPanel1.Controls.Clear()
+    End Sub
+
+    ''' <summary>
     ''' tvPlayers and tvTickers are emptied completely, but tvPlaylists keeps its two root nodes and
     ''' loses only their children. If tvPlaylists has fewer than two roots, the exception skips the
     ''' remaining clears.
@@ -277,10 +287,7 @@ Partial Public Class frmMain
             tvTickers.Nodes.Clear()
 
             ' Clear player control
-            For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
-                FlowLayoutPanel1.Controls(parControlIndex).Dispose()
-            Next
-            FlowLayoutPanel1.Controls.Clear()
+            ClearPlayerThumbnails()
         Catch ex As Exception
             ' Catch any error
         End Try
@@ -426,10 +433,7 @@ Partial Public Class frmMain
             Dim parIndex As Int32
 
             ' Clear player control
-            For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
-                FlowLayoutPanel1.Controls(parControlIndex).Dispose()
-            Next
-            FlowLayoutPanel1.Controls.Clear()
+            ClearPlayerThumbnails()
 
             ' Get players
             _players = _server.Players(_clientid)

@@ -379,10 +379,7 @@ Partial Public Class frmMain
         SyncLock _playersSyncRoot
             Select Case ShowPlayers
                 Case ShowPlayersMode.ShowAll
-                    For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
-                        FlowLayoutPanel1.Controls(parControlIndex).Dispose()
-                    Next
-                    FlowLayoutPanel1.Controls.Clear()
+                    ClearPlayerThumbnails()
                     For i = 1 To _players.Count
                         player = _players(i)
                         ' A player counts as alive here only when it has an alive timestamp.
@@ -407,10 +404,7 @@ Partial Public Class frmMain
                             End If
                         Next ptn
                     Next j
-                    For parControlIndex As Integer = FlowLayoutPanel1.Controls.Count - 1 To 0 Step -1
-                        FlowLayoutPanel1.Controls(parControlIndex).Dispose()
-                    Next
-                    FlowLayoutPanel1.Controls.Clear()
+                    ClearPlayerThumbnails()
                     For Each player In active
                         AddPlayerThumbnailThread(player, True)
                     Next player
