@@ -71,9 +71,9 @@ Public Class GroupDetails
                 f.Assignments = ParentTab._properties.Assignments
                 If f.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     If f.Changed Then
-                        ' The shared flag must be set before assigning, because the Assignments setter
+                        ' The flag must be set before assigning, because the Assignments setter
                         ' raises Changed only while it is True.
-                        GroupProperties.AssignmentsChanged = True
+                        ParentTab._properties.AssignmentsChanged = True
                         ParentTab._properties.Assignments = f.Assignments
                     End If
                 End If

@@ -53,7 +53,7 @@ Public Class GroupProperties
         _group = value
         _name = value.Name
         _description = value.Description
-        ' This clears the shared flag for all instances, not only this one.
+        ' A new group's properties start with unchanged assignments.
         AssignmentsChanged = False
     End Sub
     ''' <summary>
@@ -78,7 +78,7 @@ Public Class GroupProperties
         End Get
         Set(ByVal value As Collection)
             ' Changed is raised before the new collection is stored, so handlers still read the
-            ' old one. It fires only while the shared AssignmentsChanged flag is True.
+            ' old one. It fires only while this object's AssignmentsChanged flag is True.
             If AssignmentsChanged Then
                 RaiseEvent Changed()
             End If
@@ -86,10 +86,10 @@ Public Class GroupProperties
         End Set
     End Property
     ''' <summary>
-    ''' Shared by every GroupProperties instance. Each constructor resets it to False, and both
-    ''' assignment editors set it.
+    ''' One per GroupProperties instance, so per group tab. Each constructor resets it to False,
+    ''' and both assignment editors set it.
     ''' </summary>
-    Public Shared AssignmentsChanged As Boolean
+    Public AssignmentsChanged As Boolean
     Private _Assignments As Collection
 
     <Category("Current playlist"), _
@@ -151,7 +151,7 @@ Public Class GroupProperties
             If edSvc.ShowDialog(f) = DialogResult.OK Then
                 value = f.Assignments
                 If f.Changed Then
-                    AssignmentsChanged = True
+                    context.Instance.AssignmentsChanged = True
                 End If
             End If
             Return value

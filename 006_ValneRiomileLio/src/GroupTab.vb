@@ -136,11 +136,11 @@ Public Class GroupTab
             Next
             Server.SaveGroupPlayers(_clientid, Group, coll)
 
-            ' The flag belongs to the GroupProperties type, not to this tab, and is cleared
-            ' only after the assignments are saved.
-            If GroupProperties.AssignmentsChanged Then
+            ' The flag belongs to this tab's properties, and is cleared only after the
+            ' assignments are saved.
+            If _properties.AssignmentsChanged Then
                 Server.SaveAssignments(_clientid, _Group.DBID, 0, _properties.Assignments)
-                GroupProperties.AssignmentsChanged = False
+                _properties.AssignmentsChanged = False
             End If
 
             Modified = False

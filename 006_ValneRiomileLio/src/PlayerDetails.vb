@@ -60,7 +60,7 @@ Public Class PlayerDetails
                 ' dialog leaves ParentTab's assignments untouched.
                 If frmAssignments.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     If frmAssignments.Changed Then
-                        PlayerProperties.AssignmentsChanged = True
+                        ParentTab._properties.AssignmentsChanged = True
                         ParentTab._properties.Assignments = frmAssignments.Assignments
                     End If
 

@@ -11,8 +11,8 @@ Public Class PlayerProperties
     Public _player As IServer.Player
     Public Event Changed()
 
-    ''' <summary>Shared like GroupProperties.AssignmentsChanged; each constructor resets it.</summary>
-    Public Shared AssignmentsChanged As Boolean
+    ''' <summary>One per instance like GroupProperties.AssignmentsChanged; each constructor resets it.</summary>
+    Public AssignmentsChanged As Boolean
     Public Shared _playlists As Collection
     Public Shared _Tickers As Collection
     Private _Assignments As Collection
@@ -379,7 +379,7 @@ Public Class PlayerProperties
             f.Assignments = value
             If edSvc.ShowDialog(f) = DialogResult.OK Then
                 value = f.Assignments
-                If f.Changed Then AssignmentsChanged = True
+                If f.Changed Then context.Instance.AssignmentsChanged = True
             End If
             Return value
         End Function

@@ -309,14 +309,14 @@ Partial Public Class PlayerTab
     End Property
 
     Public Sub Save()
-        ' AssignmentsChanged is reached through the class, so one flag is shared by all player
-        ' tabs; saving any tab writes its assignments and clears the flag for the rest.
+        ' AssignmentsChanged belongs to this tab's properties; saving writes its assignments and
+        ' clears it.
         Dim editedPlayer As Server.Player = Player
         If editedPlayer Is Nothing Then Exit Sub
         Server.EditPlayer(_clientid, editedPlayer)
-        If PlayerProperties.AssignmentsChanged Then
+        If _properties.AssignmentsChanged Then
             Server.SaveAssignments(_clientid, 0, _player.DBID, _properties.Assignments)
-            PlayerProperties.AssignmentsChanged = False
+            _properties.AssignmentsChanged = False
         End If
         Modified = False
     End Sub

@@ -133,7 +133,7 @@ Public Class JobTests
             Assert.NotNull(warning)
             Assert.Equal("Player PC1 *", tab.Text)
             Assert.True(f.QATBSave.Enabled)
-            PlayerProperties.AssignmentsChanged = True
+            props.AssignmentsChanged = True
             props.Assignments = New Collection From {New Assignment With {.DBID = "-1", .Player = "PC1", .Playlist = "Clips", .Type = 1, .Priority = 102, .DateFrom = Today, .DateTo = Today}}
             h.Run("DropDownCommandSave_Click", Nothing, Nothing)
             Assert.Equal("Player PC1", tab.Text)
@@ -163,13 +163,54 @@ Public Class JobTests
                     Harness.WithDialog(Of PlaylistAssignment)(Sub() Harness.Call(ed, "OpenNewVideoPlaylistAssignment"), Sub(d) d.btnOK.PerformClick())
                     ed.DialogResult = DialogResult.OK
                 End Sub)
-            Assert.True(GroupProperties.AssignmentsChanged)
+            Assert.True(tab._properties.AssignmentsChanged)
             f.ControlMainSaveSelectedTab()
             Assert.Equal("Group G1", tab.Text)
             Assert.Equal("PC1", CType(h.Other.GroupPlayers(h.OtherId, 1)(1), GroupPlayer).Player)
             Dim a As Assignment = h.Other.Assignments(h.OtherId)(1)
             Assert.Equal("G1", a.Group)
             Assert.Equal("Clips", a.Playlist)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Assignments edited in one player's or group's tab are that tab's: another tab saved first
+    ''' neither writes them nor forgets them, and the tab's own save writes them.
+    ''' </summary>
+    <Fact>
+    Public Sub AssignmentsEditedInATabAreSavedByThatTab()
+        Using h As New Harness(Sub(s, id)
+                                   Seed(s, id)
+                                   s.AddPlayer(id, New Player With {.Name = "PC2"})
+                                   s.AddGroup(id, New Group With {.Name = "G2"})
+                               End Sub)
+            Dim f As frmMain = h.Form
+            _ShowWarningPlayerModified = False
+            Dim addVideo = Sub(details As Control)
+                               Harness.WithDialog(Of AssignmentEditor)(Sub() Harness.Call(details, "ToolStripMenuItemAssignments_Click", Nothing, EventArgs.Empty),
+                                   Sub(ed)
+                                       Harness.WithDialog(Of PlaylistAssignment)(Sub() Harness.Call(ed, "OpenNewVideoPlaylistAssignment"), Sub(d) d.btnOK.PerformClick())
+                                       ed.DialogResult = DialogResult.OK
+                                   End Sub)
+                           End Sub
+            f.OpenPlayerInfo("PC1")
+            f.OpenPlayerInfo("PC2")
+            For Each name As String In {"G1", "G2"}
+                f.tvPlayers.SelectedNode = Named(f.tvPlayers.Nodes, name)
+                h.Run("ToolStripPlayersOpen_Click", Nothing, EventArgs.Empty)
+            Next
+            Dim players As List(Of PlayerTab) = f.TabControlMain.TabPages.OfType(Of PlayerTab).ToList
+            Dim groups As List(Of GroupTab) = f.TabControlMain.TabPages.OfType(Of GroupTab).ToList
+            addVideo(players(0).Controls.OfType(Of PlayerDetails).Single)
+            addVideo(groups(0).Controls.OfType(Of GroupDetails).Single)
+            players(1).Save()
+            groups(1).Save()
+            Assert.Equal(0, h.Other.Assignments(h.OtherId).Count)
+            players(0).Save()
+            groups(0).Save()
+            Dim saved = h.Other.Assignments(h.OtherId).Cast(Of Assignment).ToList
+            Assert.Equal({players(0).Player.Name, ""}, saved.Select(Function(a) a.Player & "").OrderByDescending(Function(n) n))
+            Assert.Equal({groups(0).Group.Name, ""}, saved.Select(Function(a) a.Group & "").OrderByDescending(Function(n) n))
         End Using
     End Sub
 
