@@ -196,16 +196,19 @@ Partial Public Class frmViewer
         ' below.
         Me.BringToFront()
         Me.Refresh()
-        ' If this runs on the UI thread, the sleep and the loop below block it. The splash with
-        ' the company name and progress bar stays shown meanwhile.
+        ' If this runs on the UI thread, the sleep blocks it. The splash with the company name
+        ' and progress bar stays shown meanwhile.
         Thread.Sleep(3000)
 
         ':: wait for server connection which loads the config
-        Do While Not myServer.Connected = True
-            ' This waits with no timeout. If the server never connects, Start does not return and
-            ' no layers are created.
+        Do While Not myServer.Connected = True And Not Stopping
+            ' This waits with no timeout, so no layers are created until the server connects or
+            ' the viewer is stopped. The form's messages are handled each second meanwhile, so it
+            ' keeps painting and answering, and a stop can reach it.
+            System.Windows.Forms.Application.DoEvents()
             Threading.Thread.Sleep(1000)
         Loop
+        If Stopping Then Exit Sub
 
         'hide logo etc
         Me.lblCompanyName.Visible = False

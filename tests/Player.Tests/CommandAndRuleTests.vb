@@ -34,6 +34,24 @@ Public Class CommandTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' A viewer started before the server connects (from the tray menu) waits for the connection,
+    ''' which loads its schedule, answering meanwhile, and a stop ends it without one.
+    ''' </summary>
+    <Fact>
+    Public Sub ViewerStartedBeforeTheConnectionAnswersWhileItWaits()
+        Configure(True)
+        Dim viewer As New Thread(AddressOf modVars.StartViewer)
+        viewer.SetApartmentState(ApartmentState.STA)
+        viewer.Start()
+        Assert.True(WaitFor(Function() myViewer IsNot Nothing AndAlso myViewer.Running), "viewer not started")
+        Thread.Sleep(4000)  ' past the splash, into the wait for the server
+        Assert.True(myViewer.BeginInvoke(New MethodInvoker(AddressOf myViewer.Refresh)).AsyncWaitHandle.WaitOne(5000), "viewer not answering")
+        myViewer.Stop()  ' as the tray menu's Stop does
+        Assert.True(WaitFor(Function() myViewer Is Nothing), "viewer not stopped")
+        Assert.False(myServer.Connected)
+    End Sub
+
     Private Function ReadLog() As String
         Try
             Using r As New StreamReader(New FileStream(myLogging.LogFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
