@@ -85,8 +85,9 @@ Public Class frmMain
 
 
             ' Only the config file's own folder is watched, not subfolders, and only last-write
-            ' changes are reported.
+            ' changes are reported, on this form's thread, as they open the viewer and dialogs.
             fswSettings = New FileSystemWatcher(Path.GetDirectoryName(_configfile))
+            fswSettings.SynchronizingObject = Me
             fswSettings.EnableRaisingEvents = True
             fswSettings.IncludeSubdirectories = False
             fswSettings.NotifyFilter = NotifyFilters.LastWrite
@@ -414,7 +415,7 @@ Public Class frmMain
 
         ' The ServerSettings flag is reset to "0" before the settings dialog opens, so the saves of
         ' the dialog do not open it again. It is read and reset under a lock: Mono raises Changed
-        ' twice for one write, on two threads at once, and only one of them may open the dialog.
+        ' twice for one write, and only one of them may open the dialog.
         SyncLock fswSettings
             myText = myLogging.GetConfigFileSetting(_configfile, "ServerSettings") & ""
             If myText = "1" Then myLogging.SaveConfigFileSetting(_configfile, "ServerSettings", "0")

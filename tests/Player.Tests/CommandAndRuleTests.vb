@@ -134,8 +134,8 @@ Public Class TrayTests
     ''' <summary>
     ''' The tray program: its menu starts and stops the viewer; the settings file is watched, and
     ''' ScreenSaverActive set there starts the viewer as a screen saver, which ends, and says so in
-    ''' the file, when the mouse is moved. ServerSettings set there opens the settings dialog once:
-    ''' its OK saves the connection and connects again.
+    ''' the file, when the mouse is moved. ServerSettings set there opens the settings dialog once,
+    ''' on the tray's own thread: its OK saves the connection and connects again.
     ''' </summary>
     <Fact>
     Public Sub TrayMenuAndWatchedSettingsRunTheViewer()
@@ -143,18 +143,25 @@ Public Class TrayTests
         Dim config As String = Path.Combine(Path.GetDirectoryName(Path.GetDirectoryName(Microsoft.VisualBasic.FileIO.SpecialDirectories.CurrentUserApplicationData)), "mileLio Player.xml")
         Directory.CreateDirectory(Path.GetDirectoryName(config))
         File.WriteAllText(config, "<configuration><appSettings><add key=""ServerComputerName"" value=""127.0.0.1"" /><add key=""ServerPortNumber"" value=""" & Port & """ /><add key=""StartWarningGiven"" value=""1"" /></appSettings></configuration>")
-        Dim main As New frmMain
+        ' the tray runs on a thread of its own, as the program's main form does
+        Dim main As frmMain = Nothing
+        Dim tray As New Thread(Sub()
+                                   main = New frmMain
+                                   Application.Run(main)
+                               End Sub)
+        tray.SetApartmentState(ApartmentState.STA)
+        tray.Start()
+        Dim onTray = Sub(a As MethodInvoker) main.Invoke(a)
         Try
-            main.Show()
+            Assert.True(WaitFor(Function() main IsNot Nothing AndAlso main.IsHandleCreated AndAlso myServer.Connected), "not connected")
             Assert.Equal(config, _configfile)
-            Assert.True(WaitFor(Function() myServer.Connected), "not connected")
-            main.ContextMenuStrip1.Show(0, 0)
+            onTray(Sub() main.ContextMenuStrip1.Show(0, 0))
             Assert.False(main.StopToolStripMenuItem.Enabled)
-            main.StartToolStripMenuItem.PerformClick()
+            onTray(AddressOf main.StartToolStripMenuItem.PerformClick)
             Assert.True(WaitFor(Function() myViewer IsNot Nothing AndAlso myViewer.VideoLayer IsNot Nothing, 20), "viewer not started")
-            main.ContextMenuStrip1.Show(0, 0)
+            onTray(Sub() main.ContextMenuStrip1.Show(0, 0))
             Assert.False(main.StartToolStripMenuItem.Enabled)
-            main.StopToolStripMenuItem.PerformClick()
+            onTray(AddressOf main.StopToolStripMenuItem.PerformClick)
             Assert.True(WaitFor(Function() myViewer Is Nothing), "viewer not stopped")
 
             myLogging.SaveConfigFileSetting(_configfile, "ScreenSaverActive", "1")
@@ -166,6 +173,7 @@ Public Class TrayTests
 
             myLogging.SaveConfigFileSetting(_configfile, "ServerSettings", "1")
             Assert.True(WaitFor(Function() SettingsDialogs.Length = 1), "settings not opened")
+            Assert.Same(tray, SettingsDialogs(0).Invoke(New Func(Of Thread)(Function() Thread.CurrentThread)))
             Dim ok As Button = SettingsDialogs(0).Controls.Find("btnOK", True)(0)
             ok.Invoke(New MethodInvoker(AddressOf ok.PerformClick))
             Assert.True(WaitFor(Function() SettingsDialogs.Length = 0), "settings not closed")
@@ -175,8 +183,8 @@ Public Class TrayTests
             Assert.Equal("0", myLogging.GetConfigFileSetting(_configfile, "ServerSettings"))
             Assert.Equal(CStr(Port), myLogging.GetConfigFileSetting(_configfile, "ServerPortNumber"))
         Finally
-            main.Close()
-            main.Dispose()
+            If main IsNot Nothing AndAlso main.IsHandleCreated Then onTray(AddressOf main.Close)
+            tray.Join(10000)
             myServer.Stop()  ' as the program's exit (CloseAll) does, so the next test connects anew
         End Try
     End Sub
