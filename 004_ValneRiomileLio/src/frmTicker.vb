@@ -7,6 +7,7 @@ Public Class frmTicker
 
     Public Sub Start()
         PrepareTicker()
+        Me.Visible = True   ' Show me, on the thread that calls Start and owns the form
         Dim thread As System.Threading.Thread = New System.Threading.Thread(AddressOf AnimateTicker)
         ' WPF objects need a single-threaded apartment, and the apartment state has to be set
         ' before Start.
@@ -32,11 +33,9 @@ Public Class frmTicker
         Ticker1.Width = Me.Width
     End Sub
     ''' <summary>
-    ''' Runs on the thread made in Start, not the UI thread; Load turns off cross-thread checks for
-    ''' this form.
+    ''' Runs on the thread made in Start, not the UI thread; the form is already shown by then.
     ''' </summary>
     Sub AnimateTicker()
-        Me.Visible = True   ' Show me 
         Ticker1.Animate(True, Me)
     End Sub
     ''' <summary>
