@@ -479,7 +479,8 @@ Partial Public Class frmViewer
                                 For i2 As Integer = 1 To p.TitleMaster.Shapes.Count
                                     sh = p.TitleMaster.Shapes.Item(i2)
                                     If sh.Type = Microsoft.Office.Core.MsoShapeType.msoMedia Or sh.Type = Microsoft.Office.Core.MsoShapeType.msoLinkedPicture Then
-                                        ScanForSyncFilesShape(p.Slides(i2), sh)
+                                        ' A title master shape lies on no slide, so there is none to recreate it on.
+                                        ScanForSyncFilesShape(Nothing, sh)
                                     End If
                                 Next
                             End If
